@@ -1,0 +1,267 @@
+Namespace JalnoLor
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmIar_ConsultarCatSat
+    Inherits System.Windows.Forms.Form
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Se necesita para Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents imlToolBar As System.Windows.Forms.ImageList
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtNombre As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents DataGridTableStyle1 As System.Windows.Forms.DataGridTableStyle
+    Friend WithEvents Clave As DataGridTextBoxColumnNoActiveCell
+    Friend WithEvents Descripcion As DataGridTextBoxColumnNoActiveCell
+    Friend WithEvents lblReg As System.Windows.Forms.Label
+    Friend WithEvents Nivel As DataGridTextBoxColumnNoActiveCell
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents NuevoToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ImprimirToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents InsertarToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PicLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents grdConc As System.Windows.Forms.DataGrid
+    'NOTA: el Diseñador de Windows Forms requiere el siguiente procedimiento
+    'Se puede modificar usando el Diseñador de Windows Forms.  
+    'No lo modifique con el editor de código.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmIar_ConsultarCatSat))
+        Me.imlToolBar = New System.Windows.Forms.ImageList(Me.components)
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.txtNombre = New System.Windows.Forms.TextBox()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.grdConc = New System.Windows.Forms.DataGrid()
+        Me.DataGridTableStyle1 = New System.Windows.Forms.DataGridTableStyle()
+        Me.Clave = New DataGridTextBoxColumnNoActiveCell()
+        Me.Nivel = New DataGridTextBoxColumnNoActiveCell()
+        Me.Descripcion = New DataGridTextBoxColumnNoActiveCell()
+        Me.lblReg = New System.Windows.Forms.Label()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.NuevoToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ImprimirToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.InsertarToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.PicLogo = New System.Windows.Forms.PictureBox()
+        Me.GroupBox2.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        CType(Me.grdConc, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.ToolStrip1.SuspendLayout()
+        CType(Me.PicLogo, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'imlToolBar
+        '
+        Me.imlToolBar.ImageStream = CType(resources.GetObject("imlToolBar.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.imlToolBar.TransparentColor = System.Drawing.Color.Transparent
+        Me.imlToolBar.Images.SetKeyName(0, "")
+        Me.imlToolBar.Images.SetKeyName(1, "")
+        Me.imlToolBar.Images.SetKeyName(2, "")
+        Me.imlToolBar.Images.SetKeyName(3, "")
+        '
+        'txtNombre
+        '
+        Me.txtNombre.Location = New System.Drawing.Point(8, 24)
+        Me.txtNombre.MaxLength = 60
+        Me.txtNombre.Name = "txtNombre"
+        Me.txtNombre.Size = New System.Drawing.Size(240, 20)
+        Me.txtNombre.TabIndex = 0
+        Me.ToolTip1.SetToolTip(Me.txtNombre, "Descripción del centro de costo")
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.Label2)
+        Me.GroupBox2.Controls.Add(Me.txtNombre)
+        Me.GroupBox2.Location = New System.Drawing.Point(240, 605)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(256, 48)
+        Me.GroupBox2.TabIndex = 0
+        Me.GroupBox2.TabStop = False
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(8, 8)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(240, 16)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Búsqueda por descripción"
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.grdConc)
+        Me.GroupBox1.Location = New System.Drawing.Point(8, 44)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(488, 555)
+        Me.GroupBox1.TabIndex = 66
+        Me.GroupBox1.TabStop = False
+        '
+        'grdConc
+        '
+        Me.grdConc.BackgroundColor = System.Drawing.SystemColors.Window
+        Me.grdConc.CaptionForeColor = System.Drawing.Color.White
+        Me.grdConc.CaptionVisible = False
+        Me.grdConc.DataMember = ""
+        Me.grdConc.HeaderForeColor = System.Drawing.SystemColors.ControlText
+        Me.grdConc.Location = New System.Drawing.Point(8, 12)
+        Me.grdConc.Name = "grdConc"
+        Me.grdConc.ReadOnly = True
+        Me.grdConc.Size = New System.Drawing.Size(472, 536)
+        Me.grdConc.TabIndex = 57
+        Me.grdConc.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DataGridTableStyle1})
+        '
+        'DataGridTableStyle1
+        '
+        Me.DataGridTableStyle1.BackColor = System.Drawing.SystemColors.InactiveBorder
+        Me.DataGridTableStyle1.DataGrid = Me.grdConc
+        Me.DataGridTableStyle1.GridColumnStyles.AddRange(New System.Windows.Forms.DataGridColumnStyle() {Me.Clave, Me.Nivel, Me.Descripcion})
+        Me.DataGridTableStyle1.HeaderBackColor = System.Drawing.Color.DodgerBlue
+        Me.DataGridTableStyle1.HeaderForeColor = System.Drawing.SystemColors.Window
+        Me.DataGridTableStyle1.MappingName = "grdConc"
+        Me.DataGridTableStyle1.ReadOnly = True
+        Me.DataGridTableStyle1.RowHeadersVisible = False
+        '
+        'Clave
+        '
+        Me.Clave.Format = ""
+        Me.Clave.FormatInfo = Nothing
+        Me.Clave.HeaderText = "Clave"
+        Me.Clave.MappingName = "aCve"
+        Me.Clave.NullText = ""
+        Me.Clave.ReadOnly = True
+        Me.Clave.Width = 50
+        '
+        'Nivel
+        '
+        Me.Nivel.Alignment = System.Windows.Forms.HorizontalAlignment.Center
+        Me.Nivel.Format = ""
+        Me.Nivel.FormatInfo = Nothing
+        Me.Nivel.HeaderText = "N"
+        Me.Nivel.MappingName = "aNiv"
+        Me.Nivel.NullText = ""
+        Me.Nivel.ReadOnly = True
+        Me.Nivel.Width = 25
+        '
+        'Descripcion
+        '
+        Me.Descripcion.Format = ""
+        Me.Descripcion.FormatInfo = Nothing
+        Me.Descripcion.HeaderText = "Descripción"
+        Me.Descripcion.MappingName = "aDes"
+        Me.Descripcion.NullText = ""
+        Me.Descripcion.ReadOnly = True
+        Me.Descripcion.Width = 380
+        '
+        'lblReg
+        '
+        Me.lblReg.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblReg.Location = New System.Drawing.Point(16, 602)
+        Me.lblReg.Name = "lblReg"
+        Me.lblReg.Size = New System.Drawing.Size(41, 16)
+        Me.lblReg.TabIndex = 165
+        Me.lblReg.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.ImageScalingSize = New System.Drawing.Size(22, 22)
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripSeparator1, Me.NuevoToolStripButton, Me.ImprimirToolStripButton, Me.InsertarToolStripButton, Me.ToolStripSeparator2})
+        Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.Size = New System.Drawing.Size(504, 44)
+        Me.ToolStrip1.TabIndex = 180
+        Me.ToolStrip1.Text = "ToolStrip1"
+        '
+        'ToolStripSeparator1
+        '
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, 44)
+        '
+        'NuevoToolStripButton
+        '
+        Me.NuevoToolStripButton.Image = CType(resources.GetObject("NuevoToolStripButton.Image"), System.Drawing.Image)
+        Me.NuevoToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.NuevoToolStripButton.Name = "NuevoToolStripButton"
+        Me.NuevoToolStripButton.Size = New System.Drawing.Size(46, 41)
+        Me.NuevoToolStripButton.Text = "&Nuevo"
+        Me.NuevoToolStripButton.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        Me.NuevoToolStripButton.ToolTipText = "Nuevo agente"
+        '
+        'ImprimirToolStripButton
+        '
+        Me.ImprimirToolStripButton.Image = CType(resources.GetObject("ImprimirToolStripButton.Image"), System.Drawing.Image)
+        Me.ImprimirToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ImprimirToolStripButton.Name = "ImprimirToolStripButton"
+        Me.ImprimirToolStripButton.Size = New System.Drawing.Size(57, 41)
+        Me.ImprimirToolStripButton.Text = "&Imprimir"
+        Me.ImprimirToolStripButton.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        '
+        'InsertarToolStripButton
+        '
+        Me.InsertarToolStripButton.Image = CType(resources.GetObject("InsertarToolStripButton.Image"), System.Drawing.Image)
+        Me.InsertarToolStripButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.InsertarToolStripButton.Name = "InsertarToolStripButton"
+        Me.InsertarToolStripButton.Size = New System.Drawing.Size(50, 41)
+        Me.InsertarToolStripButton.Text = "&Insertar"
+        Me.InsertarToolStripButton.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+        '
+        'ToolStripSeparator2
+        '
+        Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(6, 44)
+        '
+        'PicLogo
+        '
+        Me.PicLogo.Image = CType(resources.GetObject("PicLogo.Image"), System.Drawing.Image)
+        Me.PicLogo.Location = New System.Drawing.Point(16, 634)
+        Me.PicLogo.Name = "PicLogo"
+        Me.PicLogo.Size = New System.Drawing.Size(52, 22)
+        Me.PicLogo.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.PicLogo.TabIndex = 182
+        Me.PicLogo.TabStop = False
+        '
+        'frmIar_ConsultarCatSat
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(504, 668)
+        Me.Controls.Add(Me.PicLogo)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.Controls.Add(Me.lblReg)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmIar_ConsultarCatSat"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Sistema Interfase Pdv - Consultar catálogo SAT"
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        CType(Me.grdConc, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        CType(Me.PicLogo, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+End Class
+End Namespace
