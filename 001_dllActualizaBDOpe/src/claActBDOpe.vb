@@ -116,4 +116,108 @@ Partial Public Class claActBDOpe
         bolDllAutVersion = bolError
         Return bolDllAutVersion
     End Function
+    ''' <summary>
+    ''' Positions 1 to 34 of the vector belong to the steps of claseActualizaBDOpe; this library owns
+    ''' positions 35 to 44. Each step runs only while its position is not "1" and marks it last.
+    ''' </summary>
+    Private Sub Verifica_Version()
+        'CATALOGO DE COBROS
+        Leer_TablaVersion()
+        If Mid$(strVector, 35, 1) <> "1" Then
+            Alta_Cobros()
+            Mid$(strVector, 35, 1) = "1"
+            Actualiza_Vector()
+        End If
+        'COLUMNAS DEL REPORTE
+        Leer_TablaVersion()
+        If Mid$(strVector, 36, 1) <> "1" Then
+            For intKont = 1 To 12
+                strNum = Format(intKont, "00")
+                Alta_Col()
+            Next
+            Mid$(strVector, 36, 1) = "1"
+            Actualiza_Vector()
+        End If
+        'VECTORES DE PARAMETROS A 250 POSICIONES
+        Leer_TablaVersion()
+        If Mid$(strVector, 37, 1) <> "1" Then
+            Leer_Parametros()
+            Grabar_parametros()
+            Mid$(strVector, 37, 1) = "1"
+            Actualiza_Vector()
+        End If
+        'CATALOGO DE BANCOS SAT
+        Leer_TablaVersion()
+        If Mid$(strVector, 38, 1) <> "1" Then
+            strVersion = "CREATE TABLE OpeSatBan (OpeSatBan_Cve char(3) NOT NULL, OpeSatBan_Nom char(80), PRIMARY KEY (OpeSatBan_Cve))"
+            Actualiza_BDOpe()
+            Alta_BancosSat()
+            Mid$(strVector, 38, 1) = "1"
+            Actualiza_Vector()
+        End If
+        Leer_TablaVersion()
+        If Mid$(strVector, 39, 1) <> "1" Then
+            Actualizar_CatBanSat()
+            Mid$(strVector, 39, 1) = "1"
+            Actualiza_Vector()
+        End If
+        'CATALOGO DE PRODUCTOS Y SERVICIOS SAT
+        Leer_TablaVersion()
+        If Mid$(strVector, 40, 1) <> "1" Then
+            strVersion = "CREATE TABLE OpeSatProdServ (OpeSatProdServ_Cve char(8) NOT NULL, OpeSatProdServ_Des char(180), PRIMARY KEY (OpeSatProdServ_Cve))"
+            Actualiza_BDOpe()
+            Alta_CatSatProdServ()
+            Mid$(strVector, 40, 1) = "1"
+            Actualiza_Vector()
+        End If
+        Leer_TablaVersion()
+        If Mid$(strVector, 41, 1) <> "1" Then
+            Crear_CatalogoProductosSat()
+            Mid$(strVector, 41, 1) = "1"
+            Actualiza_Vector()
+        End If
+        'CATALOGO DE UNIDADES SAT
+        Leer_TablaVersion()
+        If Mid$(strVector, 42, 1) <> "1" Then
+            Crear_CatalogoUnidadesSat()
+            Mid$(strVector, 42, 1) = "1"
+            Actualiza_Vector()
+        End If
+        'CATALOGO DE BANCOS SAT CON RAZON SOCIAL Y RFC
+        Leer_TablaVersion()
+        If Mid$(strVector, 43, 1) <> "1" Then
+            strVersion = "ALTER TABLE OpeSatBan ADD OpeSatBan_Des char(180)"
+            Actualiza_BDOpe()
+            strVersion = "ALTER TABLE OpeSatBan ADD OpeSatBan_Rfc char(13)"
+            Actualiza_BDOpe()
+            Alta_CatBanSat()
+            Mid$(strVector, 43, 1) = "1"
+            Actualiza_Vector()
+        End If
+        Leer_TablaVersion()
+        If Mid$(strVector, 44, 1) <> "1" Then
+            Actualizar_BcoSat()
+            Mid$(strVector, 44, 1) = "1"
+            Actualiza_Vector()
+        End If
+        Validar_Version()
+    End Sub
+    ''' <summary>
+    ''' Stores strVector in every OpeVersion row, the way each step records its position.
+    ''' </summary>
+    Private Sub Actualiza_Vector()
+        Try
+            cnnBDOpe.ConnectionString = modstrcnnBDOpe
+            cnnBDOpe.Open()
+            cmdVersion = New SqlCommand("UPDATE OpeVersion SET OpeVersion_Vector = @Vector", cnnBDOpe)
+            cmdVersion.Parameters.AddWithValue("@Vector", strVector)
+            cmdVersion.ExecuteNonQuery()
+        Catch ex As Exception
+            Beep()
+        Finally
+            cmdVersion.Dispose()
+            cnnBDOpe.Close()
+            cnnBDOpe.Dispose()
+        End Try
+    End Sub
 End Class
