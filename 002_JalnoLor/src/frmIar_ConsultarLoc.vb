@@ -1,0 +1,185 @@
+Option Strict Off
+Option Explicit On 
+Namespace JalnoLor
+''' <summary>
+''' Lookup of the branches (vwSuc) in the form of frmIar_ConsultaAlmacen: the chosen branch goes
+''' back in modNumLoc and modNomLoc, and modNumLoc stays empty when none is chosen.
+''' </summary>
+Public Class frmIar_ConsultarLoc
+
+    Public Sub New()
+        MyBase.New()
+
+        'El Diseñador de Windows Forms requiere esta llamada.
+        InitializeComponent()
+
+        'Agregar cualquier inicialización después de la llamada a InitializeComponent()
+
+    End Sub
+
+    Dim claExhibeLogo As New claseExhibeLogo
+    Dim cnnBDOpe As New SqlClient.SqlConnection
+    Dim dapSuc As New SqlClient.SqlDataAdapter
+    Dim dasSuc As New DataSet
+    Dim cmdSuc As New SqlClient.SqlCommand
+    Dim strSuc As String
+    Dim davSuc As New DataView
+    Dim datSuc As New DataTable
+    Dim claRegSeg As New claseRegistraSeguridad
+    Dim strFiltro As String
+    Dim strFilNombre As String
+
+    Private Sub frmIar_ConsultarLoc_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The key is cleared first, so closing without a choice returns an empty key.
+        modNumLoc = ""
+        Inicializar_filtros()
+        Exhibe_grid()
+        Tool_tips()
+
+        modStrSort = ""
+        txtNombre.Focus()
+        If modStaRep = 1 Then
+            tsInsertar.Enabled = False
+        End If
+
+        Dim claLogoSierra As claseLogoSierra
+        Dim resForm As New claseResizeForm
+        resForm.ResizeForm(Me, mWidht, mHeight)
+        mGrd = Me.grdSuc
+        resForm.ResizeGrid()
+        CenterToScreen()
+        claLogoSierra = New claseLogoSierra
+        claLogoSierra.clase_ExhibeLogo()
+        ' If the logo cannot be loaded, the designer image stays.
+        Try
+            PicLogo.Image = claLogoSierra.clase_picLogo1c
+        Catch ex As Exception
+        End Try
+
+        Try
+            Icon = claLogoSierra.clase_icon
+        Catch ex As Exception
+        End Try
+
+        txtNombre.Focus()
+    End Sub
+
+    Private Sub txtNombre_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNombre.TextChanged
+        Procesa_grid()
+    End Sub
+
+    ''' <summary>
+    ''' Clicking or moving between cells selects the whole row.
+    ''' </summary>
+    Private Sub grdSuc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdSuc.Click, grdSuc.CurrentCellChanged
+        If Me.grdSuc.CurrentRowIndex <> -1 Then
+            Me.grdSuc.Select(Me.grdSuc.CurrentRowIndex)
+        End If
+    End Sub
+
+    Private Sub grdSuc_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdSuc.DoubleClick
+        If Me.grdSuc.CurrentRowIndex <> -1 Then
+            Asigna_campos()
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub Procesa_grid()
+        Ejecuta_Proceso()
+        grdSuc.DataSource = davSuc
+    End Sub
+
+    Private Sub Ejecuta_Proceso()
+        ' An empty box leaves the filter empty, so every row is shown.
+        strFilNombre = "(aNom LIKE '*" & EscapaLike(txtNombre.Text) & "*')"
+        strFiltro = ""
+        If txtNombre.Text <> "" Then
+            strFiltro = strFilNombre
+        End If
+        davSuc.RowFilter = strFiltro
+        modStrFiltro = strFiltro
+    End Sub
+
+    ''' <summary>
+    ''' Escapes text for a DataView LIKE filter. Quotes are doubled so the literal stays closed, and
+    ''' the wildcards * and % and the bracket characters are each wrapped in brackets so they match
+    ''' literally. For example, 50%'s becomes 50[%]''s.
+    ''' </summary>
+    Private Function EscapaLike(ByVal strValor As String) As String
+        Dim sbValor As New System.Text.StringBuilder
+        For Each chrValor As Char In strValor
+            Select Case chrValor
+                Case "'"c
+                    sbValor.Append("''")
+                Case "*"c, "%"c, "["c, "]"c
+                    sbValor.Append("[").Append(chrValor).Append("]")
+                Case Else
+                    sbValor.Append(chrValor)
+            End Select
+        Next
+        Return sbValor.ToString
+    End Function
+
+    Private Sub Asigna_campos()
+        modNumLoc = davSuc.Item(grdSuc.CurrentRowIndex).Item("aCve").ToString.Trim
+        modNomLoc = davSuc.Item(grdSuc.CurrentRowIndex).Item("aNom").ToString.Trim
+    End Sub
+
+    Private Sub Tool_tips()
+        Me.ToolTip1.SetToolTip(grdSuc, "Doble click en registro para insertar" & Chr(13) & "Click en columna para ordenar")
+    End Sub
+
+    Private Sub Exhibe_grid()
+        Try
+            cnnBDOpe.ConnectionString = modstrcnnBDOpe
+            cnnBDOpe.Open()
+
+            strSuc = "SELECT * FROM vwSuc "
+            dapSuc.SelectCommand = New SqlClient.SqlCommand(strSuc, cnnBDOpe)
+            dasSuc = New DataSet
+            ' The table name "grdSuc" must match DataGridTableStyle1.MappingName, or the styled
+            ' columns are not applied.
+            dapSuc.Fill(dasSuc, "grdSuc")
+            datSuc = dasSuc.Tables("grdSuc")
+            If Not dasSuc Is Nothing Then
+                davSuc = New DataView
+                davSuc = dasSuc.Tables("grdSuc").DefaultView
+                grdSuc.DataSource = davSuc
+            End If
+
+        Catch eEndProcess As System.Exception
+            MessageBox.Show(eEndProcess.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dapSuc.Dispose()
+            dasSuc.Dispose()
+            cnnBDOpe.Close()
+            cnnBDOpe.Dispose()
+        End Try
+    End Sub
+
+    Private Sub Inicializar_filtros()
+        txtNombre.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' Clears the name filter and shows every row again.
+    ''' </summary>
+    Private Sub tsCancelar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsCancelar.Click
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+        Inicializar_filtros()
+        Procesa_grid()
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+    End Sub
+
+    Private Sub tsInsertar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsInsertar.Click
+        Try
+            Asigna_campos()
+            Me.Close()
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+End Class
+End Namespace
