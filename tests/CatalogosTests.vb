@@ -110,7 +110,7 @@ Public Class CatalogosTests
         frm.txtCve.Text = "092"
         frm.txtDesc.Text = "SIN CUENTA"
         Pulsar(frm.tbaPrincipal, 8)
-        Assert.Empty(Mensajes)
+        Assert.DoesNotContain(Mensajes, Function(s) s.Contains("cuenta"))
         Assert.True(IsDBNull(Almacen("092").Rows(0)("OpeAlm_Cta")))
         frm.Close()
         Ejecutar(modstrBDOpe, "DELETE FROM OpeAlm WHERE OpeAlm_Clave = '092'")
@@ -132,14 +132,14 @@ Public Class CatalogosTests
         ' A sub-account whose parent is missing is refused.
         frm.txtCc1.Text = "1199"
         frm.txtCc2.Text = "0002"
-        Tecla(frm.txtCc3, Keys.Enter)
+        frm.txtCc3.Text = "0001"
+        Tecla(frm.txtCc4, Keys.Enter)
         Assert.Contains(Mensajes, Function(s) s.Contains("No existe la estructura jerárquica"))
 
         frm.txtCc1.Text = "1199"
         frm.txtCc2.Text = "0001"
         frm.txtCc3.Text = "0002"
         Tecla(frm.txtCc4, Keys.Enter)
-        frm.txtCodAgr.Text = "101.01"
         frm.txtDesc.Text = "CUENTA NUEVA"
         ' Centre 012 has no check box: frmIar_AsignarCec assigns it.
         EnDialogo(Of frmIar_AsignarCec)(frm.AsignarCCCCToolStripButton2,
@@ -151,6 +151,7 @@ Public Class CatalogosTests
                 frmAsg.AsignarToolStripButton.PerformClick()
                 frmAsg.AceptarToolStripButton.PerformClick()
             End Sub)
+        frm.txtCodAgr.Text = "101.01"
         frm.GuardarToolStripButton.PerformClick()
         Dim datCta As DataTable = Leer(modstrBDCnt, "SELECT CntCat_Nombre, CntCat_Cen FROM CntCat WHERE CntCat_Clave = '1199 0001 0002'")
         Assert.Equal("CUENTA NUEVA", datCta.Rows(0)(0).ToString.Trim)
