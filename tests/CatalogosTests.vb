@@ -72,6 +72,8 @@ Public Class CatalogosTests
         Assert.Equal(0, Almacen("091").Rows.Count)
         frm.txtCc1.Text = "1199"
         frm.txtCc2.Text = "0001"
+        Pulsar(frm.tbaPrincipal, 8)
+        Assert.Contains(Mensajes, Function(s) s.Contains("Solo se permiten cuentas contables de último nivel"))
         frm.txtCc3.Text = "0001"
         Pulsar(frm.tbaPrincipal, 8)
         Assert.Equal("1199 0001 0001", Almacen("091").Rows(0)("OpeAlm_Cta").ToString.Trim)
