@@ -45,7 +45,7 @@ Public Class MantenimientoTests
 
     ''' <summary>Clicks the print button and returns the report frmIar_ImpReportes shows.</summary>
     Private Function Imprimir(ByVal btnImprimir As ToolStripButton) As String
-        strReporte = Nothing
+        strReporte = ""
         tmrReporte.Start()
         btnImprimir.PerformClick()
         tmrReporte.Stop()
@@ -54,10 +54,13 @@ Public Class MantenimientoTests
 
     Private Sub tmrReporte_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrReporte.Tick
         For Each frmRep As frmIar_ImpReportes In Application.OpenForms.OfType(Of frmIar_ImpReportes).ToList()
-            Dim strArchivo As String = Path.GetTempFileName()
-            CType(frmRep.crvReporte.ReportSource, ReportDocument).ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, strArchivo)
-            strReporte = File.ReadAllText(strArchivo)
-            File.Delete(strArchivo)
+            ' A number frmIar_ImpReportes does not know leaves the viewer empty: no report.
+            If frmRep.crvReporte.ReportSource IsNot Nothing Then
+                Dim strArchivo As String = Path.GetTempFileName()
+                CType(frmRep.crvReporte.ReportSource, ReportDocument).ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, strArchivo)
+                strReporte = File.ReadAllText(strArchivo)
+                File.Delete(strArchivo)
+            End If
             frmRep.Close()
         Next
     End Sub
