@@ -253,11 +253,7 @@ Partial Public Class frmIar_AltInsVtaPdv
     ''' </summary>
     Private Sub Verificar_IvaUpc()
         Try
-            ' Month and day are two digits and the year four, e.g. month 3 and day 5 give "0305"
-            ' followed by the year, matching a backup named BKmmddaaaa.zip.
-            strFechaBk = Format(dtpFecha.Value.Month, "00") & _
-                         Format(dtpFecha.Value.Day, "00") & _
-                         dtpFecha.Value.Year
+            strFechaBk = dtpFecha.Value.Year & Format(dtpFecha.Value.Month, "00") & Format(dtpFecha.Value.Day, "00")
             strBKaaaammdd = "BK" & strFechaBk & ".zip"
             strFechag = Format(dtpFecha.Value.Date, "yyyyMMdd")
             ' Order matters: old files are cleared, the day's backup is copied, then unpacked, and
@@ -265,6 +261,9 @@ Partial Public Class frmIar_AltInsVtaPdv
             Borrar_archivos()
             Copia_BKmmddaaaa()
             Descompacta_Bk()
+            Asignar_conexion()
+            Separar_BD2()
+            Adjuntar_BD()
             If Valida_archivosTrfIar() Then
                 bolErrTransf = False
                 Cargar_tabla_Plus()
@@ -386,6 +385,7 @@ Partial Public Class frmIar_AltInsVtaPdv
             FileClose(3)
         Catch exc As Exception
         End Try
+        Separar_BD()
     End Sub
     ''' <summary>
     ''' PrintLine sits outside the Try so the line still ends even when Print fails.
