@@ -180,6 +180,8 @@ Partial Public Class frmIar_AltInsVtaPdv
                 davCdx = New DataView()
                 davCdx = dasCdx.Tables("tabCdx").DefaultView
 
+                ' Bajo Mono un DataGrid fija su fila actual sólo con su ventana creada, y grdCdx está oculto.
+                Dim hndGrd As IntPtr = grdCdx.Handle
                 grdCdx.DataSource = davCdx
 
                 ' CurrentRowIndex is -1 when the view is empty, so the first row is selected only

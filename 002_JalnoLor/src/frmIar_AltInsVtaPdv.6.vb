@@ -486,7 +486,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         intK = 0
         For intI = 0 To davCta.Count - 1
             Try
-                strCve = davCta(intI)("aCon").ToString
+                strPtr = davCta(intI)("aCon").ToString
                 ' Pads strPtr to five digits, so "42" gives "00042". If strPtr is longer than five
                 ' characters the count is negative, StrDup throws, and strPtr becomes "00000".
                 strCve = StrDup(5 - (Len(strPtr)), "0") & strPtr
