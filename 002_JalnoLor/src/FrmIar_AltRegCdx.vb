@@ -350,11 +350,22 @@ Partial Public Class frmIar_AltRegCdx
 
     End Sub
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
 #End Region
 
 #Region "Declaraciones"
 
-    Private cnnBDOpeIva As SqlConnection
+    Private cnnBDOpeIva As New SqlConnection
     Private decIva As Decimal
     Private strPF As String
     Private strPathWget As String
@@ -378,8 +389,9 @@ Partial Public Class frmIar_AltRegCdx
 
     Private strMesOpe As String
     Private strMsgLog As String
+    Private MsgErr(10) As String
 #End Region
-    Private Sub frmCnt_ManCarVta_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub frmCnt_ManCarVta_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         Msg_Error()
         ' AMD64 means a 64-bit process, where the utility sits under the 32-bit Program Files

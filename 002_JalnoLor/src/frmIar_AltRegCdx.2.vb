@@ -7,32 +7,32 @@ Partial Public Class frmIar_AltRegCdx
 #Region " Declaraciones "
     Inherits System.Windows.Forms.Form
 
-    Dim cnnBDOpe As SqlConnection
-    Dim cnnBDOpeCli As SqlConnection
-    Dim cnnBDOpeCdx As SqlConnection
-    Dim cnnBDOpeDoc As SqlConnection
-    Dim cnnBDOpeVta As SqlConnection
-    Dim cnnBDOpeAlm As SqlConnection
-    Dim cnnBDOpeIns As SqlConnection
-    Dim dapCli As SqlDataAdapter
+    Dim cnnBDOpe As New SqlConnection
+    Dim cnnBDOpeCli As New SqlConnection
+    Dim cnnBDOpeCdx As New SqlConnection
+    Dim cnnBDOpeDoc As New SqlConnection
+    Dim cnnBDOpeVta As New SqlConnection
+    Dim cnnBDOpeAlm As New SqlConnection
+    Dim cnnBDOpeIns As New SqlConnection
+    Dim dapCli As New SqlDataAdapter
     Dim darCli As SqlDataReader
     Dim cmdCli As SqlCommand
     Dim strCli As String
-    Dim dapIns As SqlDataAdapter
+    Dim dapIns As New SqlDataAdapter
     Dim cmdIns As SqlCommand
     Dim darIns As SqlDataReader
     Dim strIns As String
     Dim strFolio As String
-    Dim dasCdx As DataSet
-    Dim dapAlm As SqlDataAdapter
-    Dim dasAlm As DataSet
+    Dim dasCdx As New DataSet
+    Dim dapAlm As New SqlDataAdapter
+    Dim dasAlm As New DataSet
     Dim strAlm As String
     Dim davAlm As DataView
     Dim datAlm As DataTable
     Dim davCdx2 As DataView
     Dim strTipo As String
     Dim davTip As DataView
-    Dim dasVta As DataSet
+    Dim dasVta As New DataSet
     Dim strVta As String
     Dim davVta As DataView
     Dim intMax As Integer

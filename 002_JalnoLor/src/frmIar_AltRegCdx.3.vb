@@ -4,50 +4,50 @@ Partial Public Class frmIar_AltRegCdx
     Inherits System.Windows.Forms.Form
 
     'Variables de conexion
-    Dim cnnBDOpeTip As SqlConnection 'Conexión para mostrar tabla Tipos
-    Dim cnnBDOpePlu As SqlConnection
-    Dim cnnBDOpeIar As SqlConnection
-    Dim cnnBDOpeRec As SqlConnection
-    Dim cnnBDOpeCdxPru As SqlConnection
+    Dim cnnBDOpeTip As New SqlConnection 'Conexión para mostrar tabla Tipos
+    Dim cnnBDOpePlu As New SqlConnection
+    Dim cnnBDOpeIar As New SqlConnection
+    Dim cnnBDOpeRec As New SqlConnection
+    Dim cnnBDOpeCdxPru As New SqlConnection
 
     'Variables de la tabla Ope
-    Dim dapOpe As SqlDataAdapter
+    Dim dapOpe As New SqlDataAdapter
     Dim strOpe As String
 
     'Variables de la tabla Iar
-    Dim dapIar As SqlDataAdapter
+    Dim dapIar As New SqlDataAdapter
     Dim cmdIar As SqlCommand
     Dim darIar As SqlDataReader
     Dim strIar As String
 
     'Variables de la tabla Plu
-    Dim dapPlu As SqlDataAdapter
+    Dim dapPlu As New SqlDataAdapter
     Dim cmdPlu As SqlCommand
     Dim darPlu As SqlDataReader
     Dim strPlu As String
 
     'Variables de la tabla PluCat
-    Dim dapCdc As SqlDataAdapter
+    Dim dapCdc As New SqlDataAdapter
     Dim strCdc As String
 
     'Variables de la tabla Rec
-    Dim dapRec As SqlDataAdapter
+    Dim dapRec As New SqlDataAdapter
     Dim cmdRec As SqlCommand
     Dim strRec As String
     Dim darRec As SqlDataReader
 
-    Dim dapCdx As SqlDataAdapter
+    Dim dapCdx As New SqlDataAdapter
     Dim strCdx As String
     Dim davCdx As DataView
     Dim datCdx As DataTable
 
     'Variables de la tabla Tipos
-    Dim dapTip As SqlDataAdapter
-    Dim dasTip As DataSet
+    Dim dapTip As New SqlDataAdapter
+    Dim dasTip As New DataSet
     Dim datTip As DataTable
 
     'Variables de la tabla Vta
-    Dim dapVta As SqlDataAdapter
+    Dim dapVta As New SqlDataAdapter
     Dim datVta As DataTable
 
     Dim strDatos As String

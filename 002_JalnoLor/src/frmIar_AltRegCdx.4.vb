@@ -6,46 +6,46 @@ Namespace JalnoLor
 Partial Public Class frmIar_AltRegCdx
 	Inherits System.Windows.Forms.Form
 
-    Dim claCtoBas As claseCostoBasico
+    Dim claCtoBas As New claseCostoBasico
 
-    Dim cnnBDOpeInsRec As SqlConnection
-    Dim cnnBDOpeInsBas As SqlConnection
-  Dim cnnBDOpeInsC As SqlConnection
-  Dim cnnBDOpeBas As SqlConnection
-    Dim dapBas As SqlDataAdapter
+    Dim cnnBDOpeInsRec As New SqlConnection
+    Dim cnnBDOpeInsBas As New SqlConnection
+  Dim cnnBDOpeInsC As New SqlConnection
+  Dim cnnBDOpeBas As New SqlConnection
+    Dim dapBas As New SqlDataAdapter
     Dim cmdBas As SqlCommand
     Dim darBas As SqlDataReader
     Dim strBas As String
 
-    Dim dapCdxPru As SqlDataAdapter
-    Dim dasCdxPru As DataSet
+    Dim dapCdxPru As New SqlDataAdapter
+    Dim dasCdxPru As New DataSet
     Dim strCdxPru As String
     Dim davCdxPru As DataView
     Dim datCdxPru As DataTable
 
-    Private dapCua As SqlDataAdapter
+    Private dapCua As New SqlDataAdapter
     Private strCua As String
 
     Private davInsRec As DataView
-    Private dapInsRec As SqlDataAdapter
-    Private dasInsRec As DataSet
+    Private dapInsRec As New SqlDataAdapter
+    Private dasInsRec As New DataSet
     Private datInsRec As DataTable
     Private strInsRec As String
 
     Private davInsBas As DataView
-    Private dapInsBas As SqlDataAdapter
-    Private dasInsBas As DataSet
+    Private dapInsBas As New SqlDataAdapter
+    Private dasInsBas As New DataSet
     Private datInsBas As DataTable
     Private strInsBas As String
 
-    Dim dapInsC As SqlDataAdapter
+    Dim dapInsC As New SqlDataAdapter
     Dim strInsC As String
     Dim cmdInsC As SqlCommand
     Dim darInsC As SqlDataReader
 
     Dim intJ As Integer
     Dim intR As Integer
-    Dim strClavePrm As String
+    Dim strClavePrm As String = "0001"
 
     Dim strCveInsC As String
     Dim strPrm As String

@@ -3,18 +3,18 @@ Partial Public Class frmIar_AltRegCdx
 
     Inherits System.Windows.Forms.Form
     'Declaraciones para conexion con la BD de Operaciones
-    Dim cnnBDCnt As SqlClient.SqlConnection
-    Dim cnnBDOpeLoc As SqlClient.SqlConnection
-    Dim cnnBDOpeDoc2 As SqlClient.SqlConnection
-    Dim cnnBDOpeFolio As SqlClient.SqlConnection
+    Dim cnnBDCnt As New SqlClient.SqlConnection
+    Dim cnnBDOpeLoc As New SqlClient.SqlConnection
+    Dim cnnBDOpeDoc2 As New SqlClient.SqlConnection
+    Dim cnnBDOpeFolio As New SqlClient.SqlConnection
 
     'Declaraciones para almacenamiento y manejo de datos en forma local
     Dim cmdLoc As SqlClient.SqlCommand
-    Dim dapLoc As SqlClient.SqlDataAdapter
+    Dim dapLoc As New SqlClient.SqlDataAdapter
     Dim DarLoc As SqlClient.SqlDataReader
     Dim strLoc As String
 
-    Dim dapCnt As SqlClient.SqlDataAdapter
+    Dim dapCnt As New SqlClient.SqlDataAdapter
     Dim darCnt As SqlClient.SqlDataReader
     Dim cmdCnt As SqlClient.SqlCommand
 
@@ -22,8 +22,8 @@ Partial Public Class frmIar_AltRegCdx
     Dim cmdOpe As SqlClient.SqlCommand
 
     Dim davDoc As DataView
-    Dim dapDoc As SqlClient.SqlDataAdapter
-    Dim dasDoc As DataSet
+    Dim dapDoc As New SqlClient.SqlDataAdapter
+    Dim dasDoc As New DataSet
     Dim datDoc As DataTable
     Dim strDoc As String
 
@@ -31,8 +31,8 @@ Partial Public Class frmIar_AltRegCdx
     Dim darDoc As SqlClient.SqlDataReader
 
     Dim davDoc2 As DataView
-    Dim dapDoc2 As SqlClient.SqlDataAdapter
-    Dim dasDoc2 As DataSet
+    Dim dapDoc2 As New SqlClient.SqlDataAdapter
+    Dim dasDoc2 As New DataSet
     Dim datDoc2 As DataTable
     Dim strDoc2 As String
 
@@ -43,7 +43,7 @@ Partial Public Class frmIar_AltRegCdx
 
     Dim cmdIva As SqlClient.SqlCommand
     Dim darIva As SqlClient.SqlDataReader
-    Dim dapIva As SqlClient.SqlDataAdapter
+    Dim dapIva As New SqlClient.SqlDataAdapter
     Dim strIva As String
 
 

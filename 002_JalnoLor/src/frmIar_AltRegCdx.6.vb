@@ -4,17 +4,17 @@ Namespace JalnoLor
 Partial Public Class frmIar_AltRegCdx
     Inherits System.Windows.Forms.Form
 
-    Dim cnnBDCntCdx As System.Data.SqlClient.SqlConnection
-    Dim cnnBDCntFolio As System.Data.SqlClient.SqlConnection
-    Dim cnnBDSum As System.Data.SqlClient.SqlConnection
-    Dim dapCdx2 As System.Data.SqlClient.SqlDataAdapter
-    Dim dasCdx2 As DataSet
+    Dim cnnBDCntCdx As New System.Data.SqlClient.SqlConnection
+    Dim cnnBDCntFolio As New System.Data.SqlClient.SqlConnection
+    Dim cnnBDSum As New System.Data.SqlClient.SqlConnection
+    Dim dapCdx2 As New System.Data.SqlClient.SqlDataAdapter
+    Dim dasCdx2 As New DataSet
     Dim strCdx2 As String
     Dim cmdTip As System.Data.SqlClient.SqlCommand
     Dim darTip As System.Data.SqlClient.SqlDataReader
-    Dim dapPol As System.Data.SqlClient.SqlDataAdapter
+    Dim dapPol As New System.Data.SqlClient.SqlDataAdapter
     Dim strPol As String
-    Dim dapTipPol As System.Data.SqlClient.SqlDataAdapter
+    Dim dapTipPol As New System.Data.SqlClient.SqlDataAdapter
     Dim cmdTipPol As System.Data.SqlClient.SqlCommand
     Dim darTipPol As System.Data.SqlClient.SqlDataReader
     Dim strTipPol As String
