@@ -173,7 +173,6 @@ Partial Public Class frmIar_AltRegCdx
             Dim drwGridRow As DataRowView
             drwGridRow = davCdx.AddNew()
             drwGridRow.BeginEdit()
-            drwGridRow("aCon") = intI + 1
             drwGridRow("aCve") = strClaveDoc
             drwGridRow("aIns") = strClaveIns
             drwGridRow("aDes") = strNomIns
@@ -199,9 +198,8 @@ Partial Public Class frmIar_AltRegCdx
         'Graba en el cardex (OpeMov) los renglones del documento
         Try
             For intK = 0 To davCdx.Count - 1
-                cmdDatos = New SqlCommand("INSERT INTO OpeMov (OpeMov_Con, OpeMov_Cve, OpeMov_Ins, OpeMov_Can, OpeMov_Uni, OpeMov_Cto, OpeMov_Iva) " & _
-                                          "VALUES (@Con, @Cve, @Ins, @Can, @Uni, @Cto, @Iva)", cnnBDOpeCdx)
-                cmdDatos.Parameters.AddWithValue("@Con", davCdx(intK)("aCon"))
+                cmdDatos = New SqlCommand("INSERT INTO OpeMov (OpeMov_Cve, OpeMov_Ins, OpeMov_Can, OpeMov_Uni, OpeMov_Cto, OpeMov_Iva) " & _
+                                          "VALUES (@Cve, @Ins, @Can, @Uni, @Cto, @Iva)", cnnBDOpeCdx)
                 cmdDatos.Parameters.AddWithValue("@Cve", davCdx(intK)("aCve"))
                 cmdDatos.Parameters.AddWithValue("@Ins", davCdx(intK)("aIns"))
                 cmdDatos.Parameters.AddWithValue("@Can", davCdx(intK)("aCan"))
