@@ -231,7 +231,7 @@ Partial Public Class frmIar_AltRegCdx
         Cursor.Current = Cursors.Default
 
         ' "A" marks this security log entry as an alta.
-        strTipo = "A"
+        Module1.strTipo = "A"
         strActividad = "Alta: Registro en cardex de venta " _
         & strTip & ", " & strFolio & ", " & datFecVta.ToShortDateString & ", " _
         & lblNumLoc.Text & " " & strCveAlm & " " & strNomAlm & ", " & strCveCli & " " & strNomCli
