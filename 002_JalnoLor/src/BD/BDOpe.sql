@@ -78,9 +78,9 @@ CREATE TABLE OpeCc (OpeCc_Cve char(3) NOT NULL PRIMARY KEY, OpeCc_Nom char(80))
 GO
 CREATE TABLE OpePed (OpePed_Ped char(20) NOT NULL PRIMARY KEY, OpePed_Fec datetime, OpePed_Adu char(40))
 GO
-CREATE TABLE OpeDoc (OpeDoc_Cve char(10) NOT NULL PRIMARY KEY, OpeDoc_Tip char(1), OpeDoc_Num char(5), OpeDoc_Fac char(12), OpeDoc_Nom char(80), OpeDoc_Alo char(3), OpeDoc_Ald char(3), OpeDoc_Fec datetime, OpeDoc_Dsc decimal(18,4), OpeDoc_Tca decimal(18,4), OpeDoc_Ies decimal(18,4), OpeDoc_Iva decimal(18,4), OpeDoc_Mon char(1), OpeDoc_Ped char(20), OpeDoc_Fei datetime, OpeDoc_Adu char(40), OpeDoc_Tiv char(1), OpeDoc_Pol char(12), OpeDoc_Hoj char(10), OpeDoc_Ord char(10), OpeDoc_Age char(3), OpeDoc_Cc char(3), OpeDoc_FePed text, OpeDoc_FeFei text, OpeDoc_FeAdu text, OpeDoc_FeCadOri text, OpeDoc_FeSelDig text, OpeDoc_FeFec char(19), OpeDoc_FeNumCer char(20), OpeDoc_FeNumApr char(14), OpeDoc_FeAnoApr char(4), OpeDoc_FeSer char(10), OpeDoc_FeImp decimal(18,2), OpeDoc_FeSta char(1), OpeDoc_FeCanc datetime, OpeDoc_Uuid char(36), OpeDoc_FecCert char(19), OpeDoc_Qrc char(95), OpeDoc_CadOriCerSat text, OpeDoc_SelloSat text, OpeDoc_CertSat char(20), OpeDoc_RegFis char(80), OpeDoc_ForPag char(80), OpeDoc_MetPag char(80), OpeDoc_CtaPag char(80), OpeDoc_NumSuc char(3), OpeDoc_StaRem char(1), OpeDoc_StaPagRem char(1), OpeDoc_FacPagRem char(12), OpeDoc_FecPagRem datetime, OpeDoc_SubTot decimal(18,2), OpeDoc_RetIsr decimal(18,6), OpeDoc_RetIva decimal(18,6), OpeDoc_TipFac char(1))
+CREATE TABLE OpeDoc (OpeDoc_Cve char(18) NOT NULL PRIMARY KEY, OpeDoc_Tip char(1), OpeDoc_Num char(5), OpeDoc_Fac char(12), OpeDoc_Nom char(80), OpeDoc_Alo char(3), OpeDoc_Ald char(3), OpeDoc_Fec datetime, OpeDoc_Dsc decimal(18,4), OpeDoc_Tca decimal(18,4), OpeDoc_Ies decimal(18,4), OpeDoc_Iva decimal(18,4), OpeDoc_Mon char(1), OpeDoc_Ped char(20), OpeDoc_Fei datetime, OpeDoc_Adu char(40), OpeDoc_Tiv char(1), OpeDoc_Pol char(12), OpeDoc_Hoj char(10), OpeDoc_Ord char(10), OpeDoc_Age char(3), OpeDoc_Cc char(3), OpeDoc_FePed text, OpeDoc_FeFei text, OpeDoc_FeAdu text, OpeDoc_FeCadOri text, OpeDoc_FeSelDig text, OpeDoc_FeFec char(19), OpeDoc_FeNumCer char(20), OpeDoc_FeNumApr char(14), OpeDoc_FeAnoApr char(4), OpeDoc_FeSer char(10), OpeDoc_FeImp decimal(18,2), OpeDoc_FeSta char(1), OpeDoc_FeCanc datetime, OpeDoc_Uuid char(36), OpeDoc_FecCert char(19), OpeDoc_Qrc char(95), OpeDoc_CadOriCerSat text, OpeDoc_SelloSat text, OpeDoc_CertSat char(20), OpeDoc_RegFis char(80), OpeDoc_ForPag char(80), OpeDoc_MetPag char(80), OpeDoc_CtaPag char(80), OpeDoc_NumSuc char(3), OpeDoc_StaRem char(1), OpeDoc_StaPagRem char(1), OpeDoc_FacPagRem char(12), OpeDoc_FecPagRem datetime, OpeDoc_SubTot decimal(18,2), OpeDoc_RetIsr decimal(18,6), OpeDoc_RetIva decimal(18,6), OpeDoc_TipFac char(1))
 GO
-CREATE TABLE OpeMov (OpeMov_Con int PRIMARY KEY IDENTITY, OpeMov_Cve char(10), OpeMov_Ins char(6), OpeMov_Can decimal(18,4), OpeMov_Uni decimal(18,6), OpeMov_Cto decimal(18,4), OpeMov_Iva decimal(18,4), OpeMov_Pes decimal(18,4), OpeMov_Txt char(250))
+CREATE TABLE OpeMov (OpeMov_Con int PRIMARY KEY IDENTITY, OpeMov_Cve char(18), OpeMov_Ins char(6), OpeMov_Can decimal(18,4), OpeMov_Uni decimal(18,6), OpeMov_Cto decimal(18,4), OpeMov_Iva decimal(18,4), OpeMov_Pes decimal(18,4), OpeMov_Txt char(250))
 GO
 CREATE TABLE OpeIfi (OpeIfi_Cve char(10) NOT NULL PRIMARY KEY, OpeIfi_Alm char(3), OpeIfi_Ins char(6), OpeIfi_00 decimal(18,4), OpeIfi_01 decimal(18,4), OpeIfi_02 decimal(18,4), OpeIfi_03 decimal(18,4), OpeIfi_04 decimal(18,4), OpeIfi_05 decimal(18,4), OpeIfi_06 decimal(18,4), OpeIfi_07 decimal(18,4), OpeIfi_08 decimal(18,4), OpeIfi_09 decimal(18,4), OpeIfi_10 decimal(18,4), OpeIfi_11 decimal(18,4), OpeIfi_12 decimal(18,4))
 GO
@@ -130,7 +130,7 @@ CREATE VIEW vwPluDif AS SELECT aTip, aDti, COUNT(DISTINCT aPlu) AS aPlu FROM vwV
 GO
 CREATE VIEW vwPos AS SELECT OpePos_Cve AS aCve, OpePos_Des AS aDes FROM OpePos
 GO
-CREATE VIEW vwTipos AS SELECT OpeTip_Cve AS aCve, OpeTip_Des AS aDes, OpeTip_Plu AS aPlu, OpeTip_Cta AS aCta, OpeTip_Nom AS aNom FROM OpeTip
+CREATE VIEW vwTipos AS SELECT OpeTip_Cve AS aCve, OpeTip_Des AS aDes, OpeTip_Plu AS aPlu, OpeTip_Cta AS aCta, OpeTip_Nom AS aNom, OpeTip_Cta AS aCtaCnt FROM OpeTip
 GO
 CREATE VIEW vwRec AS SELECT OpeRec_Cve AS aCve, OpeRec_Des AS aDes, OpeRec_Uni AS aUni, OpeRec_Tip AS aTip, OpeRec_Ven AS aVen FROM OpeRec
 GO
@@ -148,11 +148,11 @@ CREATE VIEW vwCydAB3 AS SELECT TOP (100) PERCENT aPlu, aDes, SUM(aImp) AS aImp, 
 GO
 CREATE VIEW vwCydAB2 AS SELECT TOP (100) PERCENT aLoc, aPlu, aDes, SUM(aImp) AS aImp, SUM(aVtaA) AS aVtaA, SUM(aCtoA) AS aCtoA, 0.0000 AS aPorA, SUM(aVtaB) AS aVtaB, SUM(aCtoB) AS aCtoB, 0.0000 AS aPorB, 0.0000 AS aVtaAB, 0.0000 AS aCtoAB, 0.0000 AS aPorAB FROM vwCydAB GROUP BY aLoc, aPlu, aDes ORDER BY aPlu
 GO
-CREATE VIEW vwJus AS SELECT OpeJus_Cve AS aCve, OpeCli_Nom AS aNom, OpeJus_Tip AS aTip FROM OpeJus LEFT OUTER JOIN OpeCli ON OpeJus_Cve = OpeCli_Cve
+CREATE VIEW vwJus AS SELECT OpeJus_Cve AS aCve, OpeCli_Nom AS aNom, OpeCli_Nom AS aDes, OpeJus_Tip AS aTip FROM OpeJus LEFT OUTER JOIN OpeCli ON OpeJus_Cve = OpeCli_Cve
 GO
-CREATE VIEW vwCua AS SELECT OpeCua_Cve AS aCve, OpeCua_Pos AS aPos, OpeCua_Ins AS aIns, OpeIns_Des AS aDin, OpeIns_Tip AS aTip, OpeCua_Loc AS aLoc, OpeCua_Alm AS aAlm, OpeAlm_Desc AS aDal, OpeCua_Can AS aCan, OpeIns_Uco AS aUni, OpeCua_Imp AS aImp FROM OpeCua LEFT OUTER JOIN OpeIns ON OpeCua_Ins = OpeIns_Cve LEFT OUTER JOIN OpeAlm ON OpeCua_Alm = OpeAlm_Clave
+CREATE VIEW vwCua AS SELECT OpeCua_Cve AS aCve, OpeCua_Pos AS aPos, OpeCua_Ins AS aIns, OpeIns_Des AS aDin, OpeIns_Tip AS aTip, OpeCua_Loc AS aLoc, OpeCua_Alm AS aAlm, OpeAlm_Desc AS aDal, OpeCua_Can AS aCan, OpeIns_Uan AS aUni, OpeCua_Imp AS aImp, OpeIns_Fco AS aFco, OpeIns_Uco AS aUco FROM OpeCua LEFT OUTER JOIN OpeIns ON OpeCua_Ins = OpeIns_Cve LEFT OUTER JOIN OpeAlm ON OpeCua_Alm = OpeAlm_Clave
 GO
-CREATE VIEW vwCuaInsAlm AS SELECT aAlm, aDal, aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aAlm, aDal, aIns, aDin, aUni, aTip
+CREATE VIEW vwCuaInsAlm AS SELECT aAlm, aDal, aIns, aDin, aUni, aTip, aFco, aUco, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aAlm, aDal, aIns, aDin, aUni, aTip, aFco, aUco
 GO
 CREATE VIEW vwCuaInsIns AS SELECT aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aIns, aDin, aUni, aTip
 GO
@@ -199,4 +199,30 @@ GO
 INSERT INTO OpeVersion (OpeVersion_Vector) VALUES ('1111111111111111111111111111111111000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000')
 GO
 INSERT INTO OpePrm (OpePrm_Cve, OpePrm_Iva, OpePrm_Ivi, OpePrm_Per, OpePrm_VecCom, OpePrm_VecFac, OpePrm_VecSup, OpePrm_VecRep, OpePrm_VecSelFac, OpePrm_VecSelCom, OpePrm_Iva0, OpePrm_Iva1, OpePrm_Iva2, OpePrm_Iva3, OpePrm_Suc) VALUES ('0001', 16, '0', '01', '0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000', '0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000', '00000000', '0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000', '0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000', '0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000', 16, 11, 0, 0, '000')
+GO
+CREATE VIEW vwSuc AS SELECT OpeSuc_Cve AS aCve, OpeSuc_Nom AS aNom, OpeSuc_Url AS aUrl, OpeSuc_Sup AS aSup, OpeSuc_CarpVta AS aCarpVta, OpeSuc_IvaInc AS aIvaInc, OpeSuc_Iva AS aIva FROM OpeSuc
+GO
+CREATE PROCEDURE sp_Folio01Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 1
+GO
+CREATE PROCEDURE sp_Folio02Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 2
+GO
+CREATE PROCEDURE sp_Folio03Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 3
+GO
+CREATE PROCEDURE sp_Folio04Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 4
+GO
+CREATE PROCEDURE sp_Folio05Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 5
+GO
+CREATE PROCEDURE sp_Folio06Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 6
+GO
+CREATE PROCEDURE sp_Folio07Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 7
+GO
+CREATE PROCEDURE sp_Folio08Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 8
+GO
+CREATE PROCEDURE sp_Folio09Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 9
+GO
+CREATE PROCEDURE sp_Folio10Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 10
+GO
+CREATE PROCEDURE sp_Folio11Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 11
+GO
+CREATE PROCEDURE sp_Folio12Cnt @Tip varchar(2) AS SELECT COALESCE(MAX(CAST(OpeDoc_Fac AS int)), 0) + 1 FROM OpeDoc WHERE OpeDoc_Tip = @Tip AND MONTH(OpeDoc_Fec) = 12
 GO
