@@ -78,6 +78,18 @@ Public Module Entorno
         End Using
     End Function
 
+    ''' <summary>Creates database strBD in the stand-in from one of the program's scripts (002_JalnoLor/src/BD).</summary>
+    Public Sub CrearBase(ByVal strBD As String, ByVal strScript As String)
+        Ejecutar("master", "CREATE DATABASE " & strBD)
+        For Each strSql As String In Split(IO.File.ReadAllText(IO.Path.Combine(Environment.GetEnvironmentVariable("JALNOLOR_BD"), strScript)), vbLf & "GO")
+            If strSql.Trim <> "" Then Ejecutar(strBD, strSql)
+        Next
+    End Sub
+
+    Public Sub BorrarBase(ByVal strBD As String)
+        Ejecutar("master", "DROP DATABASE " & strBD)
+    End Sub
+
     ''' <summary>
     ''' From now on every message box is answered with resRespuesta (its button is clicked) and
     ''' its text kept in Mensajes. Under Mono a message box is an open form of its own.
