@@ -202,7 +202,8 @@ Module modMotor
                 Catch ex As SqliteException
                 End Try
             Case Else
-                res = Consulta(est, Traduce(lst, ColumnasTexto(est.Base)), dicParam)
+                If str0 = "insert" Then lst = SinIdentidad(est.Base, lst)
+                res = Consulta(est, Compara(est.Base, Traduce(lst, ColumnasTexto(est.Base))), dicParam)
                 Select Case str0
                     Case "insert" : res.Comando = &HC3
                     Case "update" : res.Comando = &HC5
@@ -212,6 +213,65 @@ Module modMotor
         End Select
         lstResultados.Add(res)
     End Sub
+
+    ' INSERT INTO t VALUES (...) sin lista de columnas: como SQL Server, se salta la columna IDENTITY
+    ' (en SQLite "INTEGER PRIMARY KEY") si los valores son tantos como las demas columnas.
+    Private Function SinIdentidad(ByVal strBase As String, ByVal lst As List(Of claToken)) As List(Of claToken)
+        Dim lstPal As List(Of claToken) = lst.Where(Function(t) t.Tipo <> "e"c).ToList()
+        Dim i As Integer = If(lstPal.Count > 1 AndAlso lstPal(1).Es("into"), 2, 1)
+        If lstPal.Count > i + 2 AndAlso lstPal(i).Es("dbo") AndAlso lstPal(i + 1).EsOp(".") Then i += 2
+        If lstPal.Count < i + 3 OrElse Not lstPal(i + 1).Es("values") OrElse Not lstPal(i + 2).EsOp("(") Then Return lst
+        Dim intAbre As Integer = lst.IndexOf(lstPal(i + 2))
+        Dim intValores As Integer = Comas(lst.GetRange(intAbre + 1, Cierra(lst, intAbre) - intAbre - 1)).Count
+        Dim lstCols As New List(Of String), bolIdentidad As Boolean = False
+        For Each objCol As Object() In Filas(strBase, "PRAGMA table_info(""" & lstPal(i).Nombre & """)")
+            If CStr(objCol(2)) = "INTEGER" AndAlso CLng(objCol(5)) > 0 Then bolIdentidad = True Else lstCols.Add("""" & CStr(objCol(1)) & """")
+        Next
+        If Not bolIdentidad OrElse lstCols.Count <> intValores Then Return lst
+        Dim lstNueva As New List(Of claToken)(lst)
+        lstNueva.Insert(lst.IndexOf(lstPal(i + 1)), New claToken("w"c, "(" & String.Join(", ", lstCols) & ") "))
+        Return lstNueva
+    End Function
+
+    ' Comparacion de una cadena o un parametro ('14', @p) con un numero: SQL Server pasa la cadena a numero; SQLite no,
+    ' si el otro lado no tiene afinidad (LEN(x), COUNT(*), una columna calculada de una vista): CAST(... AS NUMERIC).
+    Private Function Compara(ByVal strBase As String, ByVal strSql As String) As String
+        Dim lst As List(Of claToken) = Lexico(strSql)
+        Dim bolCambio As Boolean = False
+        For i As Integer = 0 To lst.Count - 1
+            If lst(i).Tipo <> "o"c OrElse Not {"=", "<>", "!=", "<", ">", "<=", ">="}.Contains(lst(i).Texto) Then Continue For
+            Dim a As Integer = Ant(lst, i), d As Integer = Sig(lst, i)
+            If a < 0 OrElse d >= lst.Count Then Continue For
+            Dim v As Integer, intIni As Integer, intFin As Integer
+            If "sv".Contains(lst(d).Tipo) Then
+                ' Operando a la izquierda: [nombre](...) o a.b
+                v = d : intFin = a : intIni = a
+                If lst(a).EsOp(")") Then
+                    Dim intNivel As Integer = 0
+                    For intIni = a To 0 Step -1
+                        If lst(intIni).EsOp(")") Then intNivel += 1
+                        If lst(intIni).EsOp("(") Then intNivel -= 1 : If intNivel = 0 Then Exit For
+                    Next
+                    If Ant(lst, intIni) >= 0 AndAlso lst(Ant(lst, intIni)).Tipo = "w"c Then intIni = Ant(lst, intIni)
+                Else
+                    While Ant(lst, intIni) > 0 AndAlso lst(Ant(lst, intIni)).EsOp(".") : intIni = Ant(lst, Ant(lst, intIni)) : End While
+                End If
+            ElseIf "sv".Contains(lst(a).Tipo) Then
+                ' Operando a la derecha.
+                v = a : intIni = d : intFin = d
+                While Sig(lst, intFin) + 1 < lst.Count AndAlso lst(Sig(lst, intFin)).EsOp(".") : intFin = Sig(lst, Sig(lst, intFin)) : End While
+                If Sig(lst, intFin) < lst.Count AndAlso lst(Sig(lst, intFin)).EsOp("(") AndAlso lst(intFin).Tipo = "w"c Then intFin = Cierra(lst, Sig(lst, intFin))
+                If lst(intFin).EsOp("(") Then intFin = Cierra(lst, intFin)
+            Else
+                Continue For
+            End If
+            Dim col As claColumna = TipoDeExpresion(strBase, Texto(lst.GetRange(intIni, intFin - intIni + 1)), Fuentes(strSql), 0)
+            If col Is Nothing OrElse Not {"int", "dec", "flt", "bit"}.Contains(col.Tipo) Then Continue For
+            lst(v) = New claToken("w"c, "CAST(" & lst(v).Texto & " AS NUMERIC)")
+            bolCambio = True
+        Next
+        Return If(bolCambio, Texto(lst), strSql)
+    End Function
 
     ' Ejecuta en SQLite y arma el resultado con sus tipos.
     Private Function Consulta(ByVal est As claEstado, ByVal strSql As String, ByVal dicParam As Dictionary(Of String, Object)) As claResultado
