@@ -1,0 +1,198 @@
+Imports System.IO
+Imports System.Reflection
+Imports CrystalDecisions.CrystalReports.Engine
+
+''' <summary>
+''' The report screens of the Reportes menu (R1 to R8): each is opened as its menu item opens it
+''' (modStaRep 1), computes and shows the rows this class puts in BDOpe, is filtered through its
+''' own boxes, and prints through frmIar_ImpReportes; the test reads the exported report.
+''' </summary>
+Public Class ReportesTests
+    Implements IDisposable
+
+    Private Shared ReadOnly datDia1 As New Date(2026, 3, 10)
+    Private Shared ReadOnly datDia2 As New Date(2026, 3, 11)
+    Private WithEvents tmrReporte As New Timer With {.Interval = 100}
+    Private strReporte As String
+    Private ReadOnly colVistos As New HashSet(Of Form)
+    Private frmPantalla As Form
+    Private ReadOnly strTrfIar As String = Mid(CurDir(), 1, 2) & "/TrfIar"
+    Private ReadOnly lstCreados As New List(Of String)
+
+    Public Sub New()
+        Preparar()
+        ' Behind the licence the main form leaves these set from OpePrm and the branch.
+        modVecCom = StrDup(136, "0") & "1" & StrDup(113, "0")
+        modVecFac = StrDup(250, "0")
+        modNumLoc = "001"
+        modNomLoc = "SUCURSAL CENTRO"
+        modIvi = "0"
+        ' The start leaves the POS utilities in the TrfIar folder of the working drive.
+        Directory.CreateDirectory(strTrfIar)
+        For Each strArchivo As String In {"SNC_Export.exe", "posb"}
+            If Not File.Exists(Path.Combine(strTrfIar, strArchivo)) Then File.WriteAllText(Path.Combine(strTrfIar, strArchivo), "") : lstCreados.Add(strArchivo)
+        Next
+        Sembrar()
+        ResponderMensajes()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If frmPantalla IsNot Nothing Then frmPantalla.Close() : frmPantalla.Dispose()
+        modStaRep = 0
+        Ejecutar(modstrBDOpe, "UPDATE OpePrm SET OpePrm_Suc = '000', OpePrm_NomSuc = NULL")
+        For Each strArchivo As String In lstCreados
+            File.Delete(Path.Combine(strTrfIar, strArchivo))
+        Next
+    End Sub
+
+    ''' <summary>Two sales of each kind: terminal 01 / location 1 / warehouse 001 / food, and
+    ''' terminal 02 / location 2 / warehouse 002 / drinks.</summary>
+    Private Shared Sub Sembrar()
+        For Each strTabla As String In {"OpeVta", "OpePlu", "OpeAlm", "OpePos", "OpeLoc", "OpeRec", "OpeTip", "OpeIar", "OpeAnv",
+                                         "OpeRot", "OpeCua", "OpeIns", "OpeAju", "OpeVnc", "OpeJus", "OpeCli", "OpeSuc", "OpeCyd", "OpeIfi", "OpeCif"}
+            Ejecutar(modstrBDOpe, "DELETE FROM " & strTabla)
+        Next
+        Dim O As String = modstrBDOpe
+        Ejecutar(O, "UPDATE OpePrm SET OpePrm_Suc = '001', OpePrm_NomSuc = 'SUCURSAL CENTRO'")
+        Ejecutar(O, "INSERT INTO OpeSuc (OpeSuc_Cve, OpeSuc_Nom) VALUES ('001', 'SUCURSAL CENTRO')")
+        Ejecutar(O, "INSERT INTO OpePos VALUES ('01', 'CAJA BARRA'), ('02', 'CAJA TERRAZA')")
+        Ejecutar(O, "INSERT INTO OpeLoc VALUES ('1', 'BARRA'), ('2', 'TERRAZA')")
+        Ejecutar(O, "INSERT INTO OpeAlm VALUES ('001', 'ALMACEN BARRA', '', '', '0'), ('002', 'ALMACEN TERRAZA', '', '', '0')")
+        Ejecutar(O, "INSERT INTO OpeTip VALUES ('0', 'ALIMENTOS', 10, '', ''), ('1', 'BEBIDAS', 5, '', '')")
+        Ejecutar(O, "INSERT INTO OpePlu (OpePlu_Plu, OpePlu_Nom, OpePlu_Tip) VALUES ('10001', 'PASTEL CHOCOLATE', '0'), ('20001', 'CAFE AMERICANO', '1')")
+        Ejecutar(O, "INSERT INTO OpeRec (OpeRec_Cve, OpeRec_Des, OpeRec_Tip) VALUES ('010001', 'PASTEL', '0'), ('020001', 'CAFE', '1')")
+        Ejecutar(O, "INSERT INTO OpeIar VALUES ('0110001', '01', '10001', '001', '1', '10', '100', '1', '001'), ('0220001', '02', '20001', '002', '2', '20', '200', '1', '001')")
+        Ejecutar(O, "INSERT INTO OpeVta VALUES ('0110001', '01', '10001', '1', '001', 2, 116, 40, 60, 0, '010001', 0, 16, 0, '0', 0, '001', '1'), " &
+                    "('0220001', '02', '20001', '2', '002', 5, 58, 10, 40, 0, '020001', 0, 8, 0, '0', 0, '001', '1')")
+        Ejecutar(O, "INSERT INTO OpeIns (OpeIns_Cve, OpeIns_Des, OpeIns_Uco, OpeIns_Uan, OpeIns_Fco, OpeIns_Tip) VALUES ('100001', 'HARINA', 'KG', 'KG', 1, '0'), ('200001', 'CAFE GRANO', 'KG', 'KG', 1, '1')")
+        Ejecutar(O, "INSERT INTO OpeCua VALUES ('01100001001', '01', '100001', '1', '001', 0.5, 20), ('02200001002', '02', '200001', '2', '002', 0.25, 10)")
+        Ejecutar(O, "INSERT INTO OpeAju VALUES ('10001', 'PASTEL CHOCOLATE', 1, 58), ('20001', 'CAFE AMERICANO', 2, 23)")
+        Ejecutar(O, "INSERT INTO OpeCli (OpeCli_Cve, OpeCli_Nom) VALUES ('00001', 'MERMA DE COCINA'), ('00002', 'CORTESIA GERENCIA')")
+        Ejecutar(O, "INSERT INTO OpeJus VALUES ('00001', '1'), ('00002', '2')")
+        Ejecutar(O, "INSERT INTO OpeCyd VALUES ('10001', 'PASTEL CHOCOLATE', 116, '', 100, 40, 0, 0, 0, 0, '1')")
+        For Each strInv As String In {"OpeIfi", "OpeCif"}
+            Ejecutar(O, "INSERT INTO " & strInv & " VALUES ('001100001', '001', '100001', 9, 9, 8, 7, 6, 5, 4, 3, 2, 1, 1, 1, 1), ('002200001', '002', '200001', 9, 9, 8, 7, 6, 5, 4, 3, 2, 1, 1, 1, 1)")
+        Next
+        For Each datDia As Date In {datDia1, datDia2}
+            Ejecutar(O, "INSERT INTO OpeAnv VALUES (@p0, '1', '0', '001', 1, 10, 2, 100, 16, 0, 40, 0, 0, '001'), (@p0, '2', '1', '002', 1, 5, 5, 50, 8, 0, 10, 0, 0, '001')", datDia)
+            Ejecutar(O, "INSERT INTO OpeRot VALUES (@p0, '0', 1, 10, 10, 0), (@p0, '1', 1, 5, 20, 0)", datDia)
+        Next
+    End Sub
+
+    Private Shared Function Miembro(ByVal objDe As Object, ByVal strNombre As String) As Object
+        Dim proMiembro As PropertyInfo = objDe.GetType.GetProperty(strNombre, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+        Return If(proMiembro Is Nothing, Nothing, proMiembro.GetValue(objDe))
+    End Function
+
+    ''' <summary>Opens the screen as its menu item does: modStaRep 1, then the form.</summary>
+    Private Function Abrir(ByVal strForma As String) As Form
+        modStaRep = 1
+        frmPantalla = CType(Activator.CreateInstance(GetType(frmIar_ImpReportes).Assembly.GetType("JalnoLor." & strForma)), Form)
+        frmPantalla.Show()
+        Esperar()
+        Return frmPantalla
+    End Function
+
+    ''' <summary>Clicks the screen's print button and returns the report frmIar_ImpReportes shows.</summary>
+    Private Function Imprimir() As String
+        strReporte = Nothing
+        tmrReporte.Start()
+        For Each strBoton As String In {"ImprimirToolStripButton1", "ImprimirToolStripButton", "tsImprimir"}
+            If Miembro(frmPantalla, strBoton) IsNot Nothing Then CType(Miembro(frmPantalla, strBoton), ToolStripButton).PerformClick() : Exit For
+        Next
+        tmrReporte.Stop()
+        Return strReporte
+    End Function
+
+    Private Sub tmrReporte_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrReporte.Tick
+        For Each frmRep As frmIar_ImpReportes In Application.OpenForms.OfType(Of frmIar_ImpReportes).ToList()
+            ' Read on the tick after it was first seen shown: by then ShowDialog is done building it.
+            If Not frmRep.Visible OrElse frmRep.crvReporte.ReportSource Is Nothing OrElse colVistos.Add(frmRep) Then Continue For
+            Dim strArchivo As String = Path.GetTempFileName()
+            CType(frmRep.crvReporte.ReportSource, ReportDocument).ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, strArchivo)
+            strReporte = File.ReadAllText(strArchivo)
+            File.Delete(strArchivo)
+            frmRep.Close()
+            frmPantalla.Activate()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' One case a menu job: the screen shows both sales, the filter box keeps one, and the printed
+    ''' report holds the kept row and the filter line, not the other row.
+    ''' </summary>
+    <Theory>
+    <InlineData("frmIar_ConsultaAlmacen", "txtNombre", "BARRA", "cyrAlmacen.rpt", "ALMACEN BARRA", "ALMACEN TERRAZA", "BARRA")>
+    <InlineData("frmIar_ConsultarTerminalesPos", "txtNombre", "TERRAZA", "cyrTerminalesPos.rpt", "CAJA TERRAZA", "CAJA BARRA", "TERRAZA")>
+    <InlineData("frmIar_ConsultarLocs", "txtNombre", "BARRA", "cyrLocalizaciones.rpt", "BARRA", "TERRAZA", "BARRA")>
+    <InlineData("frmIar_ConsultarConCtoJus", "txtNombre", "MERMA", "cyrConCtoJus.rpt", "MERMA DE COCINA", "CORTESIA GERENCIA", "001 SUCURSAL CENTRO")>
+    <InlineData("frmIar_CalcVtaPos", "txtPos", "01", "cyrVtaPluPos.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "01 CAJA BARRA")>
+    <InlineData("frmIar_CalcVtaLoc", "txtLoc", "2", "cyrVtaPluPos2.rpt", "CAFE AMERICANO", "PASTEL CHOCOLATE", "2 TERRAZA")>
+    <InlineData("frmIar_CalcVtaAlm", "txtAlm", "001", "cyrVtaPluAlm.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "001 ALMACEN BARRA")>
+    <InlineData("frmIar_CalcVtaPlu", "txtPlu", "20001", "cyrVtaPluAlm2.rpt", "CAFE AMERICANO", "PASTEL CHOCOLATE", "20001")>
+    <InlineData("frmIar_CuaVtaPos", "txtPos", "02", "cyrCuaInsPos.rpt", "CAFE GRANO", "HARINA", "02 CAJA TERRAZA")>
+    <InlineData("frmIar_CuaVtaLoc", "txtLoc", "1", "cyrCuaInsLoc.rpt", "HARINA", "CAFE GRANO", "001 SUCURSAL CENTRO")>
+    <InlineData("frmIar_CuaVtaAlm", "txtAlm", "002", "cyrCuaInsAlm.rpt", "CAFE GRANO", "HARINA", "002 ALMACEN TERRAZA")>
+    <InlineData("frmIar_CuaVtaIns", "txtPlu", "100001", "cyrCuaInsIns.rpt", "HARINA", "CAFE GRANO", "100001")>
+    <InlineData("frmIar_ConsultarAjustes", "txtPos", "", "cyrAju.rpt", "PASTEL CHOCOLATE", "", "001 SUCURSAL CENTRO")>
+    <InlineData("frmIar_ConsultarAltoMov", "txtPlu", "10001", "cyrAltoMov.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "10001 PASTEL CHOCOLATE")>
+    <InlineData("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "ALIMENTOS", "", "POR LOCALIZACION")>
+    <InlineData("frmIar_CalcAnvAlmTip", "", "", "cyrVtaAlmTip.rpt", "BEBIDAS", "", "POR ALMACEN")>
+    <InlineData("frmIar_CalcAnvTip", "", "", "cyrVtaAlmTip3.rpt", "ALIMENTOS", "", "POR CLASIFICACION")>
+    <InlineData("frmIar_ConAnaAju", "", "", "cyrCyd.rpt", "PASTEL CHOCOLATE", "", "ANALISIS DE AJUSTES")>
+    Public Sub Reporte_con_filtro(ByVal strForma As String, ByVal strCaja As String, ByVal strValor As String, ByVal strClase As String,
+                                  ByVal strQueda As String, ByVal strFuera As String, ByVal strLinea As String)
+        Abrir(strForma)
+        If strCaja <> "" Then CType(Miembro(frmPantalla, strCaja), Control).Text = strValor
+        Esperar()
+        Dim strTexto As String = Imprimir()
+        Assert.NotNull(strTexto)
+        Assert.StartsWith(strClase, strTexto)
+        Assert.Contains(strQueda, strTexto)
+        If strFuera <> "" Then Assert.DoesNotContain(strFuera, strTexto)
+        Assert.Contains("Filtro=", strTexto)
+        Assert.Contains(strLinea, strTexto.Substring(strTexto.IndexOf("Filtro=")).Split(CChar(vbCr))(0))
+        Assert.Empty(Mensajes)
+    End Sub
+
+    ''' <summary>
+    ''' The analyses by day, year and the leaks read OpeAnv: two days of two kinds; the day screens
+    ''' are cut to the first day, and the report carries the period and the branch line.
+    ''' </summary>
+    <Theory>
+    <InlineData("frmIar_CalcAnvDiaTot", "cyrAnvDiaTot.rpt", "VENTA TOTAL")>
+    <InlineData("frmIar_CalcAnvDiaLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")>
+    <InlineData("frmIar_CalcAnvDiaAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")>
+    <InlineData("frmIar_CalcAnvDiaTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")>
+    <InlineData("frmIar_CalcAnvAnuTot", "cyrAnvDiaTot.rpt", "ANUAL")>
+    <InlineData("frmIar_CalcAnvAnuLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")>
+    <InlineData("frmIar_CalcAnvAnuAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")>
+    <InlineData("frmIar_CalcAnvAnuTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")>
+    <InlineData("frmIar_CalcFugAnuTot", "cyrFugAnuTot.rpt", "FUGAS ANUALES")>
+    <InlineData("frmIar_CalcFugAnuTip", "cyrFugAnuTot.rpt", "ANUAL")>
+    Public Sub Analisis_del_periodo(ByVal strForma As String, ByVal strClase As String, ByVal strQueda As String)
+        Abrir(strForma)
+        Dim dtpFin As DateTimePicker = CType(Miembro(frmPantalla, "dtpFechaFin"), DateTimePicker)
+        If dtpFin IsNot Nothing Then dtpFin.Value = datDia1
+        Esperar()
+        Dim strTexto As String = Imprimir()
+        Assert.NotNull(strTexto)
+        Assert.StartsWith(strClase, strTexto)
+        Assert.Contains(strQueda, strTexto)
+        Assert.Contains("001 SUCURSAL CENTRO", strTexto)
+        If dtpFin IsNot Nothing Then
+            Assert.Contains("FecVta=Del " & datDia1.ToShortDateString & " al " & datDia1.ToShortDateString, strTexto)
+            Assert.DoesNotContain(datDia2.ToShortDateString & " ", strTexto.Substring(strTexto.IndexOf(vbCrLf & "aFec")))
+        End If
+        Assert.Empty(Mensajes)
+    End Sub
+
+    ''' <summary>With no sale installed (no POS-B file, position 137 off) the screen says so.</summary>
+    <Fact>
+    Public Sub Sin_venta_instalada_avisa()
+        modVecCom = StrDup(250, "0")
+        Abrir("frmIar_CalcAnvDiaTot")
+        Assert.Contains(Mensajes, Function(m) m.Contains("No existe ninguna Venta instalada."))
+    End Sub
+
+End Class
