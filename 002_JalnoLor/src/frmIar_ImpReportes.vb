@@ -50,10 +50,13 @@ Public Class frmIar_ImpReportes
             Case 15 : rptReporte = New cyrLocalizaciones : strFiltro = modStrFiltro
             Case 16 : rptReporte = New cyrAju
             Case 21, 23 : rptReporte = New cyrAnvDiaTot
+            Case 22, 28 : rptReporte = New cyrAnvDiaTotPer
             Case 24, 26 : rptReporte = New cyrAnvDiaLoc
             Case 25, 29 : rptReporte = New cyrVtaAlmTip
             Case 27 : rptReporte = New cyrAltoMov
             Case 30 : rptReporte = New cyrVtaAlmTip2
+            Case 31 : rptReporte = New cyrAju
+            Case 34 : rptReporte = New cyrSeguridad
             Case 37 : rptReporte = New cyrFugAnuTot
             Case 38 : rptReporte = New cyrFugAnuTot2
             Case 39 : rptReporte = New cyrConCtoJus
