@@ -45,8 +45,9 @@ Public Class ReportesTests
         Next
     End Sub
 
-    ''' <summary>Two sales of each kind: terminal 01 / location 1 / warehouse 001 / food, and
-    ''' terminal 02 / location 2 / warehouse 002 / drinks.</summary>
+    ''' <summary>Two of everything: terminal 01 / location 1 / warehouse 001 / food (type 0) and
+    ''' terminal 02 / location 2 / warehouse 002 / drinks (type 1), sold, quantified and analysed
+    ''' on two days, with the inventory the leak screens read.</summary>
     Private Shared Sub Sembrar()
         For Each strTabla As String In {"OpeVta", "OpePlu", "OpeAlm", "OpePos", "OpeLoc", "OpeRec", "OpeTip", "OpeIar", "OpeAnv",
                                          "OpeRot", "OpeCua", "OpeIns", "OpeAju", "OpeVnc", "OpeJus", "OpeCli", "OpeSuc", "OpeCyd", "OpeIfi", "OpeCif"}
