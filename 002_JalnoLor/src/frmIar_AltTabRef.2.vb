@@ -8,11 +8,20 @@ Namespace JalnoLor
 Partial Public Class frmIar_AltTabRef
     Inherits System.Windows.Forms.Form
 #Region " Windows Form Designer generated code "
+
+    Public Sub New()
+        MyBase.New()
+
+        'El Diseñador de Windows Forms requiere esta llamada.
+        InitializeComponent()
+
+    End Sub
+
 #End Region
 
-    Dim davPos As DataView
-    Dim davPlus As DataView
-    Dim davIar As DataView
+    Dim davPos As New DataView
+    Dim davPlus As New DataView
+    Dim davIar As New DataView
 
     ''' <summary>
     ''' The expected total modTotReg is the position count times the count of five-length plus, for
@@ -113,6 +122,79 @@ Partial Public Class frmIar_AltTabRef
             Else
                 txtPlu.Focus()
             End If
+        End If
+    End Sub
+
+    Private Sub mnuConPos_Click(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles mnuConPos.Click
+        Dim frm As New frmIar_ConsultarTerminalesPos
+        frm.ShowDialog()
+        If modClavePos = "" Then
+            txtPos.Focus()
+        Else
+            txtPos.Text = modClavePos
+            txtPlu.Focus()
+        End If
+    End Sub
+
+    Private Sub mnuAltPos_Click(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles mnuAltPos.Click
+        Dim frm As New frmIar_AltaTerminalesPos
+        frm.ShowDialog()
+        ' La alta deja en modClavePos la última terminal grabada o consultada.
+        If modClavePos = "" Then
+            txtPos.Focus()
+        Else
+            txtPos.Text = modClavePos
+            txtPlu.Focus()
+        End If
+    End Sub
+
+    Private Sub mnuConRegFal_Click(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles mnuConRegFal.Click
+        ' Plus de la terminal que aún no están en la tabla de referencia.
+        Dim frm As New frmIar_ConsultarPlusRec
+        frm.strPosFal = txtPos.Text.Trim
+        frm.ShowDialog()
+        If modClavePlu = "" Then
+            txtPlu.Focus()
+        Else
+            txtPlu.Text = modClavePlu
+            Proceso_plu()
+        End If
+    End Sub
+
+    Private Sub mnuPlu_Click(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles mnuPlu.Click
+        Dim frm As New frmIar_ConsultaPlus
+        frm.ShowDialog()
+        If modClavePlu = "" Then
+            txtPlu.Focus()
+        Else
+            txtPlu.Text = modClavePlu
+            Proceso_plu()
+        End If
+    End Sub
+
+    Private Sub mnuAlm_Click(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles mnuAlm.Click
+        Dim frm As New frmIar_ConsultaAlmacen
+        frm.ShowDialog()
+        If modClaveAlm = "" Then
+            txtAlm.Focus()
+        Else
+            txtAlm.Text = modClaveAlm
+        End If
+    End Sub
+
+    Private Sub mnuAltAlm_Click(ByVal sender As System.Object, _
+        ByVal e As System.EventArgs) Handles mnuAltAlm.Click
+        Dim frm As New frmIar_AltaAlmacen
+        frm.ShowDialog()
+        If modClaveAlm = "" Then
+            txtAlm.Focus()
+        Else
+            txtAlm.Text = modClaveAlm
         End If
     End Sub
 

@@ -2,6 +2,33 @@ Namespace JalnoLor
 Partial Class frmIar_AltTabRef
     Inherits System.Windows.Forms.Form
 
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents ErrorProv As System.Windows.Forms.ErrorProvider
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents imlToolBar As System.Windows.Forms.ImageList
+    Friend WithEvents cmnuPos As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuConPos As System.Windows.Forms.MenuItem
+    Friend WithEvents cmnuPlu As System.Windows.Forms.ContextMenu
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents grdCdx As System.Windows.Forms.DataGrid
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents lblPos As System.Windows.Forms.Label
+    Friend WithEvents lblPlu As System.Windows.Forms.Label
+    Friend WithEvents lblAlm As System.Windows.Forms.Label
     Friend WithEvents mnuPlu As System.Windows.Forms.MenuItem
     Friend WithEvents cmnuAlm As System.Windows.Forms.ContextMenu
     Friend WithEvents mnuAlm As System.Windows.Forms.MenuItem

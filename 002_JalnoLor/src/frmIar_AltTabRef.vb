@@ -9,36 +9,74 @@ Partial Public Class frmIar_AltTabRef
     Friend WithEvents txtAlm As System.Windows.Forms.TextBox
 
 #Region " Declaraciones "
-    Dim cnnBDOpe As SqlConnection
-    Dim cnnBDOpeLoc As SqlConnection
-    Dim dapPos As SqlDataAdapter
-    Dim dapLoc As SqlDataAdapter
-    Dim cmdLoc As SqlCommand
+    Dim cnnBDOpe As New SqlConnection
+    Dim cnnBDOpeLoc As New SqlConnection
+    Dim dapPos As New SqlDataAdapter
+    Dim dapLoc As New SqlDataAdapter
+    Dim cmdLoc As New SqlCommand
     Dim darLoc As SqlDataReader
     Dim strLoc As String
     Dim strPlus As String
     Dim strIar As String
-    Dim davCdx As DataView
-    Dim dapOpe As SqlDataAdapter
+    Dim davCdx As New DataView
+    Dim dapOpe As New SqlDataAdapter
     Dim darOpe As SqlDataReader
-    Dim cmdOpe As SqlCommand
+    Dim cmdOpe As New SqlCommand
     Dim strOpe As String
     Dim strDatos As String
     Dim Respuesta
     Dim strCvePlu As String
     Dim intI As Integer
-    Dim strPluToCsv, strLinea, strNumPlu, strNomPlu As String
+    Dim strPluToCsv As String = "PLUtoCSV.csv"
+    Dim strLinea, strNumPlu, strNomPlu As String
     Dim strNcoPlu As String
     Dim decPr1Plu, decPr2Plu, decPr3Plu As Decimal
     Dim intReg, intMax As Integer
     Dim strFiltro As String
     Dim strTip As String
-    Dim strVacio As String
-    Dim strClavePrm As String
+    Dim strVacio As String = ""
+    Dim strClavePrm As String = "0001"
     Dim strNumSuc As String
     Dim strNomSuc As String
     Dim strPrm As String
     Dim datFecVta As DateTime
+    Dim claExhibeLogo As New claseExhibeLogo
+    Dim cnnBDOpeCdx As New SqlConnection
+    Dim dapCdx As New SqlDataAdapter
+    Dim dasCdx As New DataSet
+    Dim strCdx As String
+    Dim cnnBDOpePos As New SqlConnection
+    Dim dasPos As New DataSet
+    Dim cnnBDOpePlus As New SqlConnection
+    Dim dapPlus As New SqlDataAdapter
+    Dim dasPlus As New DataSet
+    Dim cnnBDOpeIar As New SqlConnection
+    Dim dapIar As New SqlDataAdapter
+    Dim dasIar As New DataSet
+    Dim cnnBDOpeRec As New SqlConnection
+    Dim dapRec As New SqlDataAdapter
+    Dim dasRec As New DataSet
+    Dim cmdRec As New SqlCommand
+    Dim darRec As SqlDataReader
+    Dim davRec As New DataView
+    Dim strRec As String
+    Dim strClaveRec As String
+    Dim intRec As Integer
+    Dim bolExisteRec As Boolean
+    Dim cnnBDPdv As New SqlConnection
+    Dim cmdDatos As New SqlCommand
+    Dim cmdBus As New SqlCommand
+    Dim darBus As SqlDataReader
+    Dim strBus As String
+    Dim bolExistePos As Boolean
+    Dim bolExistePlu As Boolean
+    Dim bolExisteAlm As Boolean
+    Dim strSta As String
+    Dim strMod As String
+    Dim strPathPos As String = Mid(CurDir(), 1, 2) & "\Pos"
+    Dim strFue As String
+    Dim strDes As String
+    Dim proLoc As New Process
 #End Region
 
     Private Sub Crear_Catalogo_Plus_Completo()
@@ -466,6 +504,607 @@ Partial Public Class frmIar_AltTabRef
 
         Cursor.Current = Cursors.Default
     End Sub
+
+    Private Sub frmIar_AltTabRef_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        claExhibeLogo.clase_ExhibeLogo()
+        PicLogo.Image = claExhibeLogo.clase_imgLogo
+        modClavePos = ""
+        modClavePlu = ""
+        modClaveAlm = ""
+        strNumSuc = ""
+        strNomSuc = ""
+        datFecVta = Today
+
+        Leer_LocAsignada()
+        ' Solo con la posición 89 de modVecFac en "1" se elige localización y se lee la sucursal.
+        If Mid(modVecFac, 89, 1) = "1" Then
+            btnLoc.Enabled = True
+            Leer_Suc()
+        Else
+            btnLoc.Enabled = False
+        End If
+        lblUltNum.Text = strNumSuc
+        lblUltNom.Text = strNomSuc
+        lblUltfec.Text = datFecVta.ToShortDateString
+
+        Exhibe_Cdx()
+        Proceso_cancelar()
+
+        Dim cls_ResizeForm As New claseResizeForm
+        cls_ResizeForm.ResizeForm(Me, mWidht, mHeight)
+        mGrd = grdCdx
+        cls_ResizeForm.ResizeGrid()
+        CenterToScreen()
+    End Sub
+
+    Private Sub txtPos_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPos.TextChanged
+        If Len(txtPos.Text) = txtPos.MaxLength Then
+            Leer_Pos()
+            If bolExistePos Then
+                ErrorProv.SetError(txtPos, "")
+                txtPlu.Focus()
+            Else
+                ErrorProv.SetError(txtPos, "No existe terminal pos")
+                txtPos.Focus()
+            End If
+        End If
+        Procesa_grid()
+    End Sub
+
+    Private Sub txtPos_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPos.KeyDown
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
+            If Len(txtPos.Text) <> 0 Then
+                txtPos.Text = StrDup(2 - Len(txtPos.Text), "0") & txtPos.Text
+            Else
+                txtPos.Focus()
+            End If
+        End If
+    End Sub
+
+    Private Sub txtPlu_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPlu.TextChanged
+        Procesa_grid()
+    End Sub
+
+    Private Sub txtPlu_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPlu.KeyDown
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
+            Proceso_plu()
+        End If
+    End Sub
+
+    Private Sub txtAlm_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAlm.TextChanged
+        If Len(txtAlm.Text) = txtAlm.MaxLength Then
+            Leer_Alm()
+            If bolExisteAlm Then
+                ErrorProv.SetError(txtAlm, "")
+            Else
+                ErrorProv.SetError(txtAlm, "No existe el almacen")
+            End If
+            txtAlm.Focus()
+        End If
+        Procesa_grid()
+    End Sub
+
+    Private Sub txtAlm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtAlm.KeyDown
+        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
+            If Len(txtAlm.Text) <> 0 Then
+                txtAlm.Text = StrDup(3 - Len(txtAlm.Text), "0") & txtAlm.Text
+            Else
+                txtAlm.Focus()
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' El doble clic sube el registro a los campos para cambiarlo o borrarlo.
+    ''' </summary>
+    Private Sub grdCdx_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdCdx.DoubleClick
+        If grdCdx.CurrentRowIndex <> -1 Then
+            txtPos.Text = davCdx.Item(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
+            txtPlu.Text = davCdx.Item(grdCdx.CurrentRowIndex)("aPlu").ToString.Trim
+            txtAlm.Text = davCdx.Item(grdCdx.CurrentRowIndex)("aAlm").ToString.Trim
+            chkSta.Checked = (davCdx.Item(grdCdx.CurrentRowIndex)("aSta").ToString.Trim = "1")
+            Proceso_plu()
+        End If
+    End Sub
+
+    Private Sub Proceso_plu()
+        Leer_Plu()
+        If bolExistePlu Then
+            ErrorProv.SetError(txtPlu, "")
+            txtAlm.Focus()
+        Else
+            ErrorProv.SetError(txtPlu, "No existe plu")
+            txtPlu.Focus()
+        End If
+    End Sub
+
+    Private Sub Proceso_cancelar()
+        txtPos.Text = ""
+        lblPos.Text = ""
+        txtPlu.Text = ""
+        lblPlu.Text = ""
+        txtAlm.Text = ""
+        lblAlm.Text = ""
+        chkSta.Checked = False
+        ErrorProv.SetError(txtPos, "")
+        ErrorProv.SetError(txtPlu, "")
+        ErrorProv.SetError(txtAlm, "")
+        txtPos.Focus()
+    End Sub
+
+    Private Sub Proceso_borrar()
+        Respuesta = MessageBox.Show("Desea borrar el registro?", "Aviso!", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+        If Respuesta = MsgBoxResult.Yes Then
+            strDatos = strIar
+            Actualiza_datos()
+            Beep()
+        End If
+    End Sub
+
+    Private Sub Procesa_grid()
+        strFiltro = ""
+        If Mid(modVecFac, 89, 1) = "1" Then
+            strFiltro = "(aNumSuc = " & PreparaStr(lblNumLoc.Text) & ")"
+        End If
+        If txtPos.Text <> "" Then
+            strFiltro = strFiltro & IIf(strFiltro = "", "", " AND ") & "(aPos = " & PreparaStr(txtPos.Text) & ")"
+        End If
+        If txtPlu.Text <> "" Then
+            strFiltro = strFiltro & IIf(strFiltro = "", "", " AND ") & "(aPlu LIKE " & PreparaStr(txtPlu.Text & "*") & ")"
+        End If
+        If txtAlm.Text <> "" Then
+            strFiltro = strFiltro & IIf(strFiltro = "", "", " AND ") & "(aAlm LIKE " & PreparaStr(txtAlm.Text & "*") & ")"
+        End If
+        davCdx.RowFilter = strFiltro
+        lblTot.Text = davCdx.Count.ToString
+    End Sub
+
+    Private Sub Exhibe_Cdx()
+        Try
+            dasCdx.Clear()
+            cnnBDOpeCdx.ConnectionString = modstrcnnBDOpe
+            cnnBDOpeCdx.Open()
+            ' Exhibe en forma Pos-Plu
+            strCdx = "SELECT * FROM vwIar ORDER BY aPos, aPlu"
+            dapCdx.SelectCommand = New SqlCommand(strCdx, cnnBDOpeCdx)
+            dasCdx = New DataSet
+            ' "tabCdx" es el MappingName de DataGridTableStyle1.
+            dapCdx.Fill(dasCdx, "tabCdx")
+            davCdx = dasCdx.Tables("tabCdx").DefaultView
+            grdCdx.DataSource = davCdx
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dapCdx.Dispose()
+            dasCdx.Dispose()
+            cnnBDOpeCdx.Close()
+            cnnBDOpeCdx.Dispose()
+        End Try
+        Procesa_grid()
+    End Sub
+
+    ''' <summary>
+    ''' Corre strBus con @Cve = strClave; si halla el registro pone en lblDes su columna strCol.
+    ''' </summary>
+    Private Function Leer_Clave(ByVal strClave As String, ByVal lblDes As Label, ByVal strCol As String) As Boolean
+        Leer_Clave = False
+        Try
+            cnnBDOpeIar.ConnectionString = modstrcnnBDOpe
+            cnnBDOpeIar.Open()
+            cmdBus = New SqlCommand(strBus, cnnBDOpeIar)
+            cmdBus.Parameters.AddWithValue("@Cve", strClave.Trim)
+            darBus = cmdBus.ExecuteReader()
+            If darBus.Read() Then
+                Try : lblDes.Text = darBus(strCol).ToString.Trim : Catch exc As Exception : End Try
+                Leer_Clave = True
+            End If
+            darBus.Close()
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString)
+        Finally
+            cmdBus.Dispose()
+            cnnBDOpeIar.Close()
+            cnnBDOpeIar.Dispose()
+        End Try
+    End Function
+
+    Private Sub Leer_Pos()
+        strBus = "SELECT * FROM OpePos WHERE OpePos_Cve = @Cve"
+        bolExistePos = Leer_Clave(txtPos.Text, lblPos, "OpePos_Des")
+    End Sub
+
+    Private Sub Leer_Plu()
+        strBus = "SELECT * FROM vwPlu WHERE aPlu = @Cve"
+        bolExistePlu = Leer_Clave(txtPlu.Text, lblPlu, "aNom")
+    End Sub
+
+    Private Sub Leer_Alm()
+        strBus = "SELECT * FROM OpeAlm WHERE OpeAlm_Clave = @Cve"
+        bolExisteAlm = Leer_Clave(txtAlm.Text, lblAlm, "OpeAlm_Desc")
+    End Sub
+
+    ''' <summary>
+    ''' Graba los plus que dejó Cargar_plus en davPlus (super, categoría o subcategoría).
+    ''' </summary>
+    Private Sub Grabar_Plus()
+        For intI = 0 To davPlus.Count - 1
+            strCvePlu = davPlus.Item(intI)("aPlu").ToString.Trim
+            Grabar_plu()
+            If Not bolExisteAlm Then Exit For
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Graba strCvePlu con el almacén de txtAlm para la terminal txtPos, o para todas las
+    ''' terminales con chkTodPos. Una clave ya registrada se reemplaza (cambio).
+    ''' </summary>
+    Private Sub Grabar_plu()
+        Leer_Alm()
+        If Not bolExisteAlm Then
+            Beep()
+            MessageBox.Show("No existe el almacen " & txtAlm.Text, "Status", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        If chkSta.Checked Then
+            strSta = "1"
+        Else
+            strSta = "0"
+        End If
+        If chkTodPos.Checked Then
+            Cargar_Pos()
+        End If
+        Try
+            cnnBDOpe.ConnectionString = modstrcnnBDOpe
+            cnnBDOpe.Open()
+            If chkTodPos.Checked Then
+                For Each drPos As DataRowView In davPos
+                    Grabar_Iar(drPos("aCve").ToString.Trim)
+                Next
+            Else
+                Grabar_Iar(txtPos.Text.Trim)
+            End If
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            cnnBDOpe.Close()
+            cnnBDOpe.Dispose()
+        End Try
+    End Sub
+
+    Private Sub Grabar_Iar(ByVal strPos As String)
+        Dim strCve As String = strPos & strCvePlu
+        If Mid(modVecFac, 89, 1) = "1" Then
+            strDatos = "DELETE FROM OpeIar WHERE OpeIar_Cve = @Cve AND OpeIar_NumSuc = @NumSuc"
+        Else
+            strDatos = "DELETE FROM OpeIar WHERE OpeIar_Cve = @Cve"
+        End If
+        Actualiza_datos2(New SqlParameter("@Cve", strCve), New SqlParameter("@NumSuc", lblNumLoc.Text))
+        ' Sup, Cat y Sub son los primeros 1, 2 y 3 caracteres del plu.
+        strDatos = "INSERT INTO OpeIar (OpeIar_Cve, OpeIar_Pos, OpeIar_Plu, OpeIar_Alm, OpeIar_Sup, OpeIar_Cat, OpeIar_Sub, OpeIar_Sta, OpeIar_NumSuc) " & _
+                   "VALUES (@Cve, @Pos, @Plu, @Alm, @Sup, @Cat, @Sub, @Sta, @NumSuc)"
+        Actualiza_datos2(New SqlParameter("@Cve", strCve), New SqlParameter("@Pos", strPos), _
+                         New SqlParameter("@Plu", strCvePlu), New SqlParameter("@Alm", txtAlm.Text.Trim), _
+                         New SqlParameter("@Sup", Mid(strCvePlu, 1, 1)), New SqlParameter("@Cat", Mid(strCvePlu, 1, 2)), _
+                         New SqlParameter("@Sub", Mid(strCvePlu, 1, 3)), New SqlParameter("@Sta", strSta), _
+                         New SqlParameter("@NumSuc", lblNumLoc.Text))
+    End Sub
+
+    Private Sub Cargar_Pos()
+        Try
+            dasPos.Clear()
+            cnnBDOpePos.ConnectionString = modstrcnnBDOpe
+            cnnBDOpePos.Open()
+            dapPos.SelectCommand = New SqlCommand("SELECT * FROM vwPos ", cnnBDOpePos)
+            dasPos = New DataSet
+            dapPos.Fill(dasPos, "tabPos")
+            davPos = dasPos.Tables("tabPos").DefaultView
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dapPos.Dispose()
+            dasPos.Dispose()
+            cnnBDOpePos.Close()
+            cnnBDOpePos.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Carga en davPlus lo que pide strPlus.
+    ''' </summary>
+    Private Sub Cargar_plus()
+        Try
+            dasPlus.Clear()
+            cnnBDOpePlus.ConnectionString = modstrcnnBDOpe
+            cnnBDOpePlus.Open()
+            dapPlus.SelectCommand = New SqlCommand(strPlus, cnnBDOpePlus)
+            dasPlus = New DataSet
+            dapPlus.Fill(dasPlus, "tabPlus")
+            davPlus = dasPlus.Tables("tabPlus").DefaultView
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dapPlus.Dispose()
+            dasPlus.Dispose()
+            cnnBDOpePlus.Close()
+            cnnBDOpePlus.Dispose()
+        End Try
+    End Sub
+
+    Private Sub Cargar_TabRef()
+        Try
+            dasIar.Clear()
+            cnnBDOpeIar.ConnectionString = modstrcnnBDOpe
+            cnnBDOpeIar.Open()
+            strIar = "SELECT * FROM vwIar "
+            dapIar.SelectCommand = New SqlCommand(strIar, cnnBDOpeIar)
+            dasIar = New DataSet
+            dapIar.Fill(dasIar, "tabIar")
+            davIar = dasIar.Tables("tabIar").DefaultView
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dapIar.Dispose()
+            dasIar.Dispose()
+            cnnBDOpeIar.Close()
+            cnnBDOpeIar.Dispose()
+        End Try
+    End Sub
+
+    Private Sub Carga_Recetas()
+        Try
+            cnnBDOpeRec.ConnectionString = modstrcnnBDOpe
+            cnnBDOpeRec.Open()
+            strRec = "SELECT * FROM vwRec "
+            dapRec.SelectCommand = New SqlCommand(strRec, cnnBDOpeRec)
+            dasRec = New DataSet
+            dapRec.Fill(dasRec, "tabIns")
+            davRec = dasRec.Tables("tabIns").DefaultView
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString)
+        Finally
+            dapRec.Dispose()
+            dasRec.Dispose()
+            cnnBDOpeRec.Close()
+            cnnBDOpeRec.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Cuenta los plus de cinco caracteres (no 9) que tienen receta: la clave de la receta es el
+    ''' plu con un 5 adelante (01234 da 501234). Informa cuántos quedan sin receta.
+    ''' </summary>
+    Private Sub Verifica_Plus()
+        strPlus = "SELECT * FROM vwPlu WHERE aLen = " & PreparaStr(5)
+        Cargar_plus()
+        intRec = 0
+        cnnBDOpeRec.ConnectionString = modstrcnnBDOpe
+        cnnBDOpeRec.Open()
+        For intI = 0 To davPlus.Count - 1
+            strClaveRec = davPlus.Item(intI)("aPlu").ToString.Trim
+            If Not Mid(strClaveRec, 1, 1) = "9" AndAlso Len(strClaveRec) = 5 Then
+                strClaveRec = "5" & strClaveRec
+                Leer_Rec()
+                If bolExisteRec Then
+                    intRec = intRec + 1
+                End If
+            End If
+        Next intI
+        cnnBDOpeRec.Close()
+        cnnBDOpeRec.Dispose()
+        modPlus = davPlus.Count - intRec
+        MessageBox.Show("Plus sin receta: " & modPlus.ToString, "Verificar plus", MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    Private Sub Leer_Rec()
+        Try
+            bolExisteRec = False
+            strRec = "SELECT * FROM OpeRec WHERE OpeRec_Cve = @OpeRec_Cve"
+            cmdRec = New SqlCommand(strRec, cnnBDOpeRec)
+            cmdRec.Parameters.AddWithValue("@OpeRec_Cve", strClaveRec.Trim)
+            darRec = cmdRec.ExecuteReader
+            bolExisteRec = darRec.HasRows
+            darRec.Close()
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString)
+        Finally
+            cmdRec.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Devuelve "" si se conecta a BDPdv; si no, el mensaje del error.
+    ''' </summary>
+    Public Function PruebaConexion_BDPdv(Optional ByVal UserName As String = "", _
+     Optional ByVal Password As String = "", Optional ByVal DataSource As String = "") _
+     As String
+        Try
+            cnnBDPdv.ConnectionString = modstrcnnBDPdv
+            cnnBDPdv.Open()
+            Return ""
+        Catch ex As Exception
+            MessageBox.Show(ex.Message.ToString, "BDPdv", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return ex.Message
+        Finally
+            cnnBDPdv.Close()
+            cnnBDPdv.Dispose()
+        End Try
+    End Function
+
+    Private Sub Borrar_Catalogo_plus()
+        strDatos = "DELETE FROM OpePlu"
+        Actualiza_datos()
+        strDatos = "DELETE FROM OpePlu2"
+        Actualiza_datos()
+    End Sub
+
+    ''' <summary>
+    ''' El programa del punto de venta exporta su catálogo de plus a \Pos\PLUtoCSV.csv, que se
+    ''' copia a la carpeta de la interfase.
+    ''' </summary>
+    Private Sub Crear_AscB()
+        ChDir(mstrPathIar)
+        Try
+            proLoc = New Process
+            proLoc.StartInfo.FileName = "SNC_Export.exe"
+            proLoc.StartInfo.Arguments = " XXX XXX -S POSB_CSV"
+            proLoc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            proLoc.Start()
+            proLoc.WaitForExit()
+            proLoc.Close()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+        Try
+            strFue = strPathPos & "\" & strPluToCsv
+            strDes = mstrPathIar & "\" & strPluToCsv
+            FileCopy(strFue, strDes)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Columnas fijas del archivo: plu 1-5, nombre corto 7-18, nombre 20-43, precios en centavos
+    ''' 45-51, 53-59 y 82-88. La primera línea es el encabezado.
+    ''' </summary>
+    Private Sub Crear_Catalogo_plus()
+        Calcular_registrosAscB()
+        PBar1.Maximum = intMax
+        PBar1.Value = 0
+        PBar1.Step = 1
+        PBar1.Visible = True
+        Try
+            cnnBDOpe.ConnectionString = modstrcnnBDOpe
+            cnnBDOpe.Open()
+            FileOpen(3, mstrPathIar & "\" & strPluToCsv, OpenMode.Input)
+            intI = 0
+            Do While Not EOF(3)
+                strLinea = LineInput(3)
+                intI = intI + 1
+                PBar1.PerformStep()
+                If intI > 1 Then
+                    strNumPlu = Mid(strLinea, 1, 5)
+                    strNomPlu = EliminaComillas(Mid(strLinea, 20, 24).Trim)
+                    strNcoPlu = EliminaComillas(Mid(strLinea, 7, 12).Trim)
+                    decPr1Plu = CDec(Val(Mid(strLinea, 45, 7))) / 100
+                    decPr2Plu = CDec(Val(Mid(strLinea, 53, 7))) / 100
+                    decPr3Plu = CDec(Val(Mid(strLinea, 82, 7))) / 100
+                    If Val(strNumPlu) > 0 AndAlso Mid(strNumPlu, 2, 1) <> "0" AndAlso Mid(strNumPlu, 3, 1) <> "0" _
+                       AndAlso Mid(strNcoPlu, 1, 1) <> "*" AndAlso Mid(strNcoPlu, 1, 1) <> "&" AndAlso strNomPlu.Trim <> "NULL" Then
+                        ' El tipo es el carácter de modVecSup en la posición del primer dígito.
+                        Try
+                            strTip = Mid(modVecSup, Val(Mid(strNumPlu, 1, 1)), 1)
+                        Catch ex As Exception
+                            strTip = "1"
+                        End Try
+                        Alta_OpePlu()
+                    End If
+                End If
+            Loop
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            PBar1.Visible = False
+            FileClose(3)
+            cnnBDOpe.Close()
+            cnnBDOpe.Dispose()
+        End Try
+        Crear_Catalogo_Plus_Completo()
+    End Sub
+
+    ''' <summary>
+    ''' Catálogo de plus de la vista vwPlu de BDPdv: todos a OpePlu2; a OpePlu solo los de cinco
+    ''' caracteres que no empiezan con 888, 889, 89 ni 9 y con aMod "0".
+    ''' </summary>
+    Private Sub Crear_Catalogo_plusPdv()
+        Try
+            cnnBDPdv.ConnectionString = modstrcnnBDPdv
+            cnnBDPdv.Open()
+            dapPlus.SelectCommand = New SqlCommand("SELECT * FROM vwPlu ORDER BY aCve", cnnBDPdv)
+            dasPlus = New DataSet
+            dapPlus.Fill(dasPlus, "tabPlu")
+            davPlus = dasPlus.Tables("tabPlu").DefaultView
+        Catch ex As Exception
+            MessageBox.Show(ex.Message.ToString)
+        Finally
+            dapPlus.Dispose()
+            cnnBDPdv.Close()
+            cnnBDPdv.Dispose()
+        End Try
+        cnnBDOpe.ConnectionString = modstrcnnBDOpe
+        cnnBDOpe.Open()
+        For intI = 0 To davPlus.Count - 1
+            strNumPlu = davPlus.Item(intI)("aCve").ToString.Trim
+            strNomPlu = EliminaComillas(Mid(davPlus.Item(intI)("aNomL").ToString.Trim, 1, 24))
+            strNcoPlu = EliminaComillas(Mid(davPlus.Item(intI)("aNomC").ToString.Trim, 1, 12))
+            decPr1Plu = Val(davPlus.Item(intI)("aPre1").ToString)
+            decPr2Plu = Val(davPlus.Item(intI)("aPre2").ToString)
+            decPr3Plu = Val(davPlus.Item(intI)("aPre3").ToString)
+            strMod = davPlus.Item(intI)("aMod").ToString.Trim
+            If strNumPlu <> "" Then
+                Alta_OpePlu2()
+            End If
+            If Len(strNumPlu) = 5 AndAlso Mid(strNumPlu, 1, 3) <> "888" AndAlso Mid(strNumPlu, 1, 3) <> "889" _
+               AndAlso Mid(strNumPlu, 1, 2) <> "89" AndAlso Mid(strNumPlu, 1, 1) <> "9" AndAlso strMod = "0" Then
+                Try
+                    strTip = Mid(modVecSup, Val(Mid(strNumPlu, 1, 1)), 1)
+                Catch ex As Exception
+                    strTip = "1"
+                End Try
+                Alta_OpePlu()
+            End If
+        Next intI
+        cnnBDOpe.Close()
+        cnnBDOpe.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Ejecuta strDatos en su propia conexión; muestra el error y no lo propaga.
+    ''' </summary>
+    Private Sub Actualiza_datos()
+        Try
+            cnnBDOpe.ConnectionString = modstrcnnBDOpe
+            cnnBDOpe.Open()
+            cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
+            cmdDatos.ExecuteNonQuery()
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            cmdDatos.Dispose()
+            cnnBDOpe.Close()
+            cnnBDOpe.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ejecuta strDatos con sus parámetros en cnnBDOpe, que el llamador dejó abierta.
+    ''' </summary>
+    Private Sub Actualiza_datos2(ByVal ParamArray parDatos() As SqlParameter)
+        Try
+            cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
+            cmdDatos.Parameters.AddRange(parDatos)
+            cmdDatos.ExecuteNonQuery()
+        Catch exc As Exception
+            MessageBox.Show(exc.Message)
+        Finally
+            cmdDatos.Dispose()
+        End Try
+    End Sub
+
+    Private Function PreparaStr(ByVal strValor As String) As String
+        If strValor.Trim = "" Then
+            Return "NULL"
+        End If
+        strValor = Replace(strValor, "'", "''")
+        Return "'" & strValor.Trim & "'"
+    End Function
+
+    Private Function EliminaComillas(ByVal strValor As String) As String
+        ' Un valor en blanco regresa el texto "NULL".
+        If strValor.Trim = "" Then
+            Return "NULL"
+        End If
+        Return Replace(strValor, "'", "").Trim
+    End Function
 
 End Class
 End Namespace
