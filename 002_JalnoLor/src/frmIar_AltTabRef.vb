@@ -73,7 +73,7 @@ Partial Public Class frmIar_AltTabRef
     Dim bolExisteAlm As Boolean
     Dim strSta As String
     Dim strMod As String
-    Dim strPathPos As String = Mid(CurDir(), 1, 2) & "\Pos"
+    Dim strPathPos As String = Mid(CurDir(), 1, 2) & "\POS"
     Dim strFue As String
     Dim strDes As String
     Dim proLoc As New Process

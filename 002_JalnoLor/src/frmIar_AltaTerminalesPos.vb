@@ -15,7 +15,6 @@ Public Class frmIar_AltaTerminalesPos
     Dim strDesPos As String
     Dim strDatos As String
     Dim cmdDatos As New SqlCommand
-    Dim frmConPos As New frmIar_ConsultarTerminalesPos
     Dim bolExistePos As Boolean
     Dim Respuesta
     Dim MsgErr(10) As String
@@ -102,6 +101,7 @@ Public Class frmIar_AltaTerminalesPos
     End Sub
 
     Private Sub mnuConPos_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuConPos.Click
+        Dim frmConPos As New frmIar_ConsultarTerminalesPos
         frmConPos.ShowDialog()
         If modClavePos = "" Then
             txtCve.Focus()
