@@ -8,30 +8,24 @@ Imports System.Reflection
 ''' </summary>
 Public Class TablaReferenciaTests
 
-    Private WithEvents tmrDialogo As New Timer With {.Interval = 150}
-    Private accDialogo As Action(Of Form)
-    Private strDialogo As String
-
-    ''' <summary>Runs accAccion on the first open form named strForma (a dialog shown with ShowDialog).</summary>
-    Private Sub AlAbrir(ByVal strForma As String, ByVal accAccion As Action(Of Form))
-        strDialogo = strForma
-        accDialogo = accAccion
-        tmrDialogo.Start()
-    End Sub
-
-    Private Sub tmrDialogo_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrDialogo.Tick
-        For Each frm As Form In Application.OpenForms
-            If frm.GetType().Name = strDialogo AndAlso frm.Visible Then
-                ' Acts one tick after the dialog is seen, once its Load has ended.
-                If frm.Tag Is Nothing Then
-                    frm.Tag = "visto"
-                Else
-                    tmrDialogo.Stop()
-                    accDialogo(frm)
-                End If
-                Exit For
-            End If
-        Next
+    ''' <summary>
+    ''' Runs accAccion on the form named strForma (a dialog shown with ShowDialog) one tick after it is
+    ''' seen, once its Load has ended. Each call has its own timer, so dialogs can be nested.
+    ''' </summary>
+    Private Shared Sub AlAbrir(ByVal strForma As String, ByVal accAccion As Action(Of Form))
+        Dim tmr As New Timer With {.Interval = 150}
+        Dim bolVisto As Boolean = False
+        AddHandler tmr.Tick, Sub()
+                                 Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = strForma AndAlso f.Visible)
+                                 If frm Is Nothing Then Return
+                                 If Not bolVisto Then
+                                     bolVisto = True
+                                     Return
+                                 End If
+                                 tmr.Dispose()
+                                 accAccion(frm)
+                             End Sub
+        tmr.Start()
     End Sub
 
     ''' <summary>In a lookup: makes the row whose strColumna is strClave current and clicks Insertar.</summary>
@@ -124,6 +118,13 @@ Public Class TablaReferenciaTests
             AlAbrir("frmIar_ConsultaAlmacen", Sub(f) Elegir(f, "aCve", "901"))
             frm.mnuAlm.PerformClick()
             Assert.Equal("901", frm.txtAlm.Text)
+            AlAbrir("frmIar_AltaAlmacen", Sub(f)
+                                              AlAbrir("frmIar_ConsultaAlmacen", Sub(g) Elegir(g, "aCve", "902"))
+                                              CType(f, frmIar_AltaAlmacen).mnuConAlm.PerformClick()
+                                              f.Close()
+                                          End Sub)
+            frm.mnuAltAlm.PerformClick()
+            Assert.Equal("902", frm.txtAlm.Text)
             AlAbrir("frmIar_ConsultarTerminalesPos", Sub(f) Elegir(f, "aCve", "97"))
             frm.txtPos.Text = ""
             frm.mnuConPos.PerformClick()
