@@ -13,6 +13,54 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region " Windows Form Designer generated code "
 
+    Public Sub New()
+        MyBase.New()
+
+        'El Diseñador de Windows Forms requiere esta llamada.
+        InitializeComponent()
+
+        ' Objetos que usa el Load antes de cualquier validación
+        claValUtiKeyDoc = New claseValidaUtiKeyDoc
+        InstServSierra = New dllInstServSierra.claInstServSierra
+        ActualizaSsDat = New dllActualizaSsDat.claActSsDat
+        ActualizaSskey = New dllActualizaSsKey.claActSsKey
+        ActualizaBDope = New dllActualizaBDOpe.claActBDOpe
+        FuncCls = New EncDecMD5
+        claLeerSSkey = New claseLeerSSkey
+        claLeerLicmacAdr = New claseLeerLicMacAdr
+        claLicMacAdr = New claseMacAdr
+        claLicMacAdrVista = New claseMacAdrVista
+        claLic = New claseLicenciamiento
+        claVersionAut = New claseVersionAutorizada
+        claValFormatoFecha = New claseValidarFormatoFecha
+        claManUsu = New claseManualUsuario
+        InstalaLicencia = New claseInstalaLicencia
+        frmAcceso = New frmIar_Acceso
+        frmAnoOperacion = New frmIar_AnoOperacion
+        frmAuditar = New frmIar_MsgAuditando
+        frmMsgConecSql = New frmIar_MsgConecSql
+
+        cnnBDAut = New SqlConnection
+        cnnBDSEG = New SqlConnection
+        cnnBDOpe = New SqlConnection
+        cnnBDPdv = New SqlConnection
+        cnnBDCnt = New SqlConnection
+        cnnBDMes = New SqlConnection
+        dapMes = New SqlDataAdapter
+        dapOpe = New SqlDataAdapter
+        dapEmp = New SqlDataAdapter
+    End Sub
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
 #End Region
 
 End Class
