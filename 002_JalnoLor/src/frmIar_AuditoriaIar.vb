@@ -79,7 +79,7 @@ Public Class frmIar_AuditoriaIar
         End Try
     End Sub
     '
-    Private Sub Auditar()
+    Friend Sub Auditar()
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         'Inicializar

@@ -49,6 +49,10 @@ Partial Public Class frmIar_MenuPrincipal
         dapMes = New SqlDataAdapter
         dapOpe = New SqlDataAdapter
         dapEmp = New SqlDataAdapter
+
+        ' Opciones del menú (Autoriza_Opciones, posiciones 1 a 44) y la que permite elegir el año
+        intMaxOpc = 44
+        intAA = 45
     End Sub
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.
