@@ -1,0 +1,164 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' S1-S3, M2, M6, M7 and the menu items of frmIar_MenuPrincipal. The start runs on this machine's
+''' install: program files (env programfiles) with the utilities that claseValidaUtiKeyDoc asks
+''' for, SierraDocs on the working folder's drive, and no ss.dat and no licence.
+''' </summary>
+Public Class InicioTests
+    Implements IDisposable
+
+    Private Const strBDOpe As String = "BDOpe_" & Entorno.strLicencia & "_" & Entorno.strAno
+    Private ReadOnly strUnidad As String = Mid(CurDir(), 1, 2)
+    Private ReadOnly strPF As String = Path.Combine(Path.GetTempPath(), "jalnolor-pf")
+    Private ReadOnly strDirAct As String = CurDir()
+    Private lstAbiertas As New List(Of String)
+    Private WithEvents tmrPantallas As New Timer With {.Interval = 150}
+    Private accPantalla As Action(Of Form)
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("programfiles", strPF)
+        For Each strArchivo As String In {"Utilerias Sierra/Utilerias de Base de Datos SQL/SieIbd.exe", "Utilerias SIERRA/Autorizar Licencia/SieKey.exe"}
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(strPF, strArchivo)))
+            File.WriteAllText(Path.Combine(strPF, strArchivo), "")
+        Next
+        For Each strCarpeta As String In {"SierraDocs/Imag", "SierraDocs/Pdv", "SierraDocs/Pdf", "NortevaDocs"}
+            Directory.CreateDirectory(strUnidad & "/" & strCarpeta)
+        Next
+        ' The code's own switch for several copies: the SQL stand-in is a mono process too.
+        File.WriteAllText(strUnidad & "/NortevaDocs/norteva.txt", "")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        tmrPantallas.Stop()
+        ChDir(strDirAct)
+        mMet = 0
+        Directory.Delete(strPF, True)
+        Directory.Delete(strUnidad & "/SierraDocs", True)
+        Directory.Delete(strUnidad & "/NortevaDocs", True)
+    End Sub
+
+    ''' <summary>Each screen the menu opens (not a message box) is recorded and handed to accPantalla.</summary>
+    Private Sub tmrPantallas_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrPantallas.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If frm.Visible AndAlso frm.GetType().Namespace = "JalnoLor" AndAlso Not TypeOf frm Is JalnoLor.frmIar_MenuPrincipal Then
+                lstAbiertas.Add(frm.GetType().Name)
+                accPantalla(frm)
+            End If
+        Next
+    End Sub
+
+    Private Function Arrancar() As frmIar_MenuPrincipal
+        modAccesoAutorizado = False
+        Entorno.Mensajes.Clear()
+        Entorno.ResponderMensajes()
+        Dim frm As New frmIar_MenuPrincipal
+        frm.Show()
+        Entorno.Esperar(1500)
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub S1_sin_ss_dat_avisa_y_cierra_la_sesion()
+        Dim frm As frmIar_MenuPrincipal = Arrancar()
+        Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("No localizó el archivo ss.dat"))
+        Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("cerrar la sesión"))
+        Assert.False(frm.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub S2_desatendido_sin_ss_dat_lo_escribe_en_la_bitacora()
+        File.WriteAllText(strUnidad & "/NortevaDocs/mMet.txt", "1")
+        Dim frm As frmIar_MenuPrincipal = Arrancar()
+        Assert.Empty(Entorno.Mensajes)
+        Assert.Contains("No localizó el archivo ss.dat", File.ReadAllText(strUnidad & "/SierraDocs/Pdv/Bitacora_Iar.log"))
+        Assert.False(frm.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub S3_al_salir_registra_la_salida_en_seguridad()
+        Entorno.Preparar()
+        Entorno.Ejecutar(strBDOpe, "DELETE FROM IarSeguridad")
+        Entorno.ResponderMensajes(DialogResult.Yes)
+        Dim frm As New frmIar_MenuPrincipal
+        GetType(frmIar_MenuPrincipal).GetMethod("frmIar_MenuPrincipal_Closed", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+        Dim datSeg As DataTable = Entorno.Leer(strBDOpe, "SELECT * FROM IarSeguridad")
+        Assert.Equal(1, datSeg.Rows.Count)
+        Assert.Equal("S", CStr(datSeg.Rows(0)("IarSeguridad_Tipo")).Trim)
+        Assert.Equal("Salida  -  CS:Si", CStr(datSeg.Rows(0)("IarSeguridad_Actividad")).Trim)
+    End Sub
+
+    <Fact>
+    Public Sub M2_definir_periodo_graba_el_mes()
+        Entorno.Preparar()
+        Entorno.ResponderMensajes()
+        Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_Per = '01' WHERE OpePrm_Cve = '0001'")
+        accPantalla = Sub(frmPer)
+                          Dim frmManPer As frmIar_ManPer = frmPer
+                          frmManPer.cmbMes.SelectedIndex = 4
+                          frmManPer.GuardarToolStripButton.PerformClick()
+                      End Sub
+        tmrPantallas.Start()
+        Dim frm As New frmIar_MenuPrincipal
+        frm.DefinirPeriodoToolStripMenuItem.PerformClick()
+        Assert.Equal(New List(Of String) From {"frmIar_ManPer"}, lstAbiertas)
+        Assert.Equal("5", CStr(Entorno.Leer(strBDOpe, "SELECT OpePrm_Per FROM OpePrm WHERE OpePrm_Cve = '0001'").Rows(0)(0)).Trim)
+        Assert.Equal("Mayo", frm.lblNomMes.Text)
+    End Sub
+
+    <Fact>
+    Public Sub M6_acerca_de()
+        Entorno.Preparar()
+        Entorno.ResponderMensajes()
+        Dim frm As New frmIar_MenuPrincipal
+        frm.ACercaDeToolStripMenuItem.PerformClick()
+        Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("Sistema Interfase Pdv") And m.Contains(Entorno.strLicencia))
+    End Sub
+
+    <Fact>
+    Public Sub M7_manual_del_usuario_se_baja_del_servidor_de_documentos()
+        Dim strSitio As String = Path.Combine(Path.GetTempPath(), "jalnolor-docs")
+        Directory.CreateDirectory(strSitio & "/SierraDocs/Manuales")
+        File.WriteAllText(strSitio & "/SierraDocs/Manuales/ManualIar.pdf", "%PDF manual")
+        Dim intPuerto As Integer = New Random().Next(20000, 30000)
+        Dim proSitio As Process = Process.Start(New ProcessStartInfo("python3", "-m http.server " & intPuerto & " --bind 127.0.0.1 --directory " & strSitio) With {.UseShellExecute = False})
+        Try
+            Threading.Thread.Sleep(1500)
+            Entorno.Preparar()
+            mSvr = "127.0.0.1:" & intPuerto
+            mPathUrl = "http://" & mSvr
+            Entorno.ResponderMensajes(DialogResult.Yes)
+            Dim frm As New frmIar_MenuPrincipal
+            frm.ManualDeoperaciónToolStripMenuItem.PerformClick()
+            Assert.Equal("%PDF manual", File.ReadAllText(modPathPdf & "/ManualIar.pdf"))
+            Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("Documento instalado"))
+        Finally
+            proSitio.Kill()
+            Directory.Delete(strSitio, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Cada_opcion_del_menu_abre_su_pantalla()
+        Entorno.Preparar()
+        Entorno.ResponderMensajes()
+        accPantalla = Sub(frmAbierta) frmAbierta.Close()
+        tmrPantallas.Start()
+        Dim frm As New frmIar_MenuPrincipal
+        Dim lstOpciones As New Dictionary(Of ToolStripMenuItem, String) From {
+            {frm.AltaTerminalesPosToolStripMenuItem, "frmIar_AltaTerminalesPos"}, {frm.AltaAlmacenesToolStripMenuItem, "frmIar_AltaAlmacen"},
+            {frm.AltaLocalizacionesToolStripMenuItem, "frmIar_AltaLoc"}, {frm.AltaConceptosToolStripMenuItem, "frmIar_AltConcCtoJus"},
+            {frm.AltaTablaDeReferenciaToolStripMenuItem, "frmIar_AltTabRef"}, {frm.AltaInstalarentaToolStripMenuItem, "frmIar_AltInsVtaPdv"},
+            {frm.InstalarVentaToolStripMenuItem, "frmIar_AltInsVtaPdv"}, {frm.AltaRegistrarToolStripMenuItem, "frmIar_AltRegCdx"},
+            {frm.RepTerminalesPosToolStripMenuItem1, "frmIar_ConsultarTerminalesPos"}, {frm.RepAlmacenesToolStripMenuItem1, "frmIar_ConsultaAlmacen"},
+            {frm.RepLocalizacionesToolStripMenuItem1, "frmIar_ConsultarLocs"}, {frm.DefinirPeriodoToolStripMenuItem, "frmIar_ManPer"},
+            {frm.PeríodoToolStripMenuItem1, "frmIar_ManPer"}}
+        For Each kvOpcion In lstOpciones
+            lstAbiertas.Clear()
+            kvOpcion.Key.PerformClick()
+            Assert.Equal(kvOpcion.Value, lstAbiertas.FirstOrDefault())
+        Next
+    End Sub
+
+End Class
