@@ -154,11 +154,18 @@ Public Class InicioTests
             {frm.RepTerminalesPosToolStripMenuItem1, "frmIar_ConsultarTerminalesPos"}, {frm.RepAlmacenesToolStripMenuItem1, "frmIar_ConsultaAlmacen"},
             {frm.RepLocalizacionesToolStripMenuItem1, "frmIar_ConsultarLocs"}, {frm.DefinirPeriodoToolStripMenuItem, "frmIar_ManPer"},
             {frm.PeríodoToolStripMenuItem1, "frmIar_ManPer"}}
+        Dim lstEsperadas As New List(Of String), lstVistas As New List(Of String)
         For Each kvOpcion In lstOpciones
             lstAbiertas.Clear()
-            kvOpcion.Key.PerformClick()
-            Assert.Equal(kvOpcion.Value, lstAbiertas.FirstOrDefault())
+            Try
+                kvOpcion.Key.PerformClick()
+            Catch ex As Exception
+                lstAbiertas.Insert(0, ex.GetType().Name & " " & ex.StackTrace)
+            End Try
+            lstEsperadas.Add(kvOpcion.Key.Name & ": " & kvOpcion.Value)
+            lstVistas.Add(kvOpcion.Key.Name & ": " & lstAbiertas.FirstOrDefault())
         Next
+        Assert.Equal(lstEsperadas, lstVistas)
     End Sub
 
 End Class

@@ -80,9 +80,9 @@ Public Class claseManualUsuario
         strFue = mPathUrl & modPathMan & modManualSis
         strDes = strDoc
         Try
-            ' Shows a progress dialog, waits 500 ms to connect and overwrites strDes. Cancelling
-            ' throws into the catch.
-            My.Computer.Network.DownloadFile(strFue, strDes, mPswUsr, mPswDoc, True, 500, True, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
+            ' Waits 500 ms to connect and overwrites strDes; any failure throws into the catch. No
+            ' progress dialog: Mono's runtime has none (it throws).
+            My.Computer.Network.DownloadFile(strFue, strDes, mPswUsr, mPswDoc, False, 500, True, Microsoft.VisualBasic.FileIO.UICancelOption.ThrowException)
             If Dir(strDes, FileAttribute.Normal) = "" Then
                 MessageBox.Show("No localizó el documento solicitado..." & Chr(13) & "El documento no está disponible, o" & Chr(13) & "No se estableció comunicación con el Servidor Sierra.", "Status", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
