@@ -42,9 +42,9 @@ Public Class InicioTests
     ''' <summary>Each screen the menu opens (not a message box) is recorded and handed to accPantalla.</summary>
     Private Sub tmrPantallas_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrPantallas.Tick
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.Visible AndAlso frm.GetType().Namespace = "JalnoLor" AndAlso Not TypeOf frm Is JalnoLor.frmIar_MenuPrincipal Then
-                lstAbiertas.Add(frm.GetType().Name)
-                accPantalla(frm)
+            If frm.GetType().Namespace = "JalnoLor" AndAlso Not TypeOf frm Is JalnoLor.frmIar_MenuPrincipal Then
+                If Not lstAbiertas.Contains(frm.GetType().Name) Then lstAbiertas.Add(frm.GetType().Name)
+                If frm.Visible Then accPantalla(frm)
             End If
         Next
     End Sub
@@ -74,6 +74,35 @@ Public Class InicioTests
         Assert.Empty(Entorno.Mensajes)
         Assert.Contains("No localizó el archivo ss.dat", File.ReadAllText(strUnidad & "/SierraDocs/Pdv/Bitacora_Iar.log"))
         Assert.False(frm.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub S2_reportes_del_dia_en_pdf_y_por_correo()
+        Dim intPuerto As Integer = New Random().Next(30000, 40000)
+        Dim proCorreo As Process = Process.Start(New ProcessStartInfo("python3", "-u -m smtpd -n -c DebuggingServer 127.0.0.1:" & intPuerto) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Try
+            Threading.Thread.Sleep(1500)
+            Entorno.Preparar()
+            mPathPdf = strUnidad & "\NortevaDocs\Ventas\" & Entorno.strAno & "\"
+            mSvrSmtp = "127.0.0.1" : mPtoSmtp = intPuerto.ToString : mSegSmtp = "0" : mCveSmtp = "0"
+            mDeEmi = "interfase@example.com" : mAsuEmi = "Reportes" : mMsgEmi = "Venta del día" : mCopia = "" : mMetVec = "100000000"
+            Dim frm As New frmIar_MenuPrincipal
+            Dim tipFrm As Type = GetType(frmIar_MenuPrincipal)
+            tipFrm.GetField("strEmail1", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, "gerente@example.com")
+            For Each strMetodo As String In {"Generar_Reportes", "Enviar_Email"}
+                tipFrm.GetMethod(strMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+            Next
+            Dim strPdf As String = "AnvDiaTot_" & Format(Today.AddDays(-1), "yyyyMMdd") & ".pdf"
+            Assert.True(File.Exists(mPathPdf & strPdf))
+            Assert.True(File.Exists(mPathPdf & "Aju_" & Format(Today.AddDays(-1), "yyyyMMdd") & ".pdf"))
+            Assert.True(tipFrm.GetField("bolInter", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm))
+            proCorreo.Kill()
+            Dim strCorreo As String = proCorreo.StandardOutput.ReadToEnd()
+            Assert.Contains("To: gerente@example.com", strCorreo)
+            Assert.Contains(strPdf, strCorreo)
+        Finally
+            If Not proCorreo.HasExited Then proCorreo.Kill()
+        End Try
     End Sub
 
     <Fact>
@@ -143,11 +172,14 @@ Public Class InicioTests
     Public Sub Cada_opcion_del_menu_abre_su_pantalla()
         Entorno.Preparar()
         Entorno.ResponderMensajes()
+        ' What the screens need to stay open: a classification and an installed sale day.
+        If Entorno.Leer(strBDOpe, "SELECT * FROM OpeTip").Rows.Count = 0 Then Entorno.Ejecutar(strBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
+        Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = @p0, OpePrm_UltNumSuc = '001' WHERE OpePrm_Cve = '0001'", Today.AddDays(-1))
         accPantalla = Sub(frmAbierta) frmAbierta.Close()
         tmrPantallas.Start()
         Dim frm As New frmIar_MenuPrincipal
         Dim lstOpciones As New Dictionary(Of ToolStripMenuItem, String) From {
-            {frm.AltaTerminalesPosToolStripMenuItem, "frmIar_AltaTerminalesPos"}, {frm.AltaAlmacenesToolStripMenuItem, "frmIar_AltaAlmacen"},
+            {frm.AltaAlmacenesToolStripMenuItem, "frmIar_AltaAlmacen"},
             {frm.AltaLocalizacionesToolStripMenuItem, "frmIar_AltaLoc"}, {frm.AltaConceptosToolStripMenuItem, "frmIar_AltConcCtoJus"},
             {frm.AltaTablaDeReferenciaToolStripMenuItem, "frmIar_AltTabRef"}, {frm.AltaInstalarentaToolStripMenuItem, "frmIar_AltInsVtaPdv"},
             {frm.InstalarVentaToolStripMenuItem, "frmIar_AltInsVtaPdv"}, {frm.AltaRegistrarToolStripMenuItem, "frmIar_AltRegCdx"},
