@@ -10,14 +10,15 @@ Public Class InicioTests
     Implements IDisposable
 
     Private Const strBDOpe As String = "BDOpe_" & Entorno.strLicencia & "_" & Entorno.strAno
-    Private ReadOnly strUnidad As String = Mid(CurDir(), 1, 2)
+    Private ReadOnly strCarpeta As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly strUnidad As String = Mid(strCarpeta, 1, 2)
     Private ReadOnly strPF As String = Path.Combine(Path.GetTempPath(), "jalnolor-pf")
-    Private ReadOnly strDirAct As String = CurDir()
-    Private lstAbiertas As New List(Of String)
+    Private lstAbiertas As New List(Of String), lstPrevias As New List(Of Form)
     Private WithEvents tmrPantallas As New Timer With {.Interval = 150}
     Private accPantalla As Action(Of Form)
 
     Public Sub New()
+        ChDir(strCarpeta)
         Environment.SetEnvironmentVariable("programfiles", strPF)
         For Each strArchivo As String In {"Utilerias Sierra/Utilerias de Base de Datos SQL/SieIbd.exe", "Utilerias SIERRA/Autorizar Licencia/SieKey.exe"}
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(strPF, strArchivo)))
@@ -32,7 +33,7 @@ Public Class InicioTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         tmrPantallas.Stop()
-        ChDir(strDirAct)
+        ChDir(strCarpeta)
         mMet = 0
         Directory.Delete(strPF, True)
         Directory.Delete(strUnidad & "/SierraDocs", True)
@@ -42,7 +43,7 @@ Public Class InicioTests
     ''' <summary>Each screen the menu opens (not a message box) is recorded and handed to accPantalla.</summary>
     Private Sub tmrPantallas_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrPantallas.Tick
         For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If frm.GetType().Namespace = "JalnoLor" AndAlso Not TypeOf frm Is JalnoLor.frmIar_MenuPrincipal Then
+            If frm.GetType().Namespace = "JalnoLor" AndAlso Not TypeOf frm Is JalnoLor.frmIar_MenuPrincipal AndAlso Not lstPrevias.Contains(frm) Then
                 If Not lstAbiertas.Contains(frm.GetType().Name) Then lstAbiertas.Add(frm.GetType().Name)
                 If frm.Visible Then accPantalla(frm)
             End If
@@ -128,6 +129,7 @@ Public Class InicioTests
                           frmManPer.cmbMes.SelectedIndex = 4
                           frmManPer.GuardarToolStripButton.PerformClick()
                       End Sub
+        lstPrevias = Application.OpenForms.Cast(Of Form)().ToList()
         tmrPantallas.Start()
         Dim frm As New frmIar_MenuPrincipal
         frm.DefinirPeriodoToolStripMenuItem.PerformClick()
@@ -163,6 +165,7 @@ Public Class InicioTests
             Assert.Equal("%PDF manual", File.ReadAllText(modPathPdf & "/ManualIar.pdf"))
             Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("Documento instalado"))
         Finally
+            mSvr = "mainhost.example"
             proSitio.Kill()
             Directory.Delete(strSitio, True)
         End Try
@@ -189,6 +192,7 @@ Public Class InicioTests
         Dim lstEsperadas As New List(Of String), lstVistas As New List(Of String)
         For Each kvOpcion In lstOpciones
             lstAbiertas.Clear()
+            lstPrevias = Application.OpenForms.Cast(Of Form)().ToList()
             Try
                 kvOpcion.Key.PerformClick()
             Catch ex As Exception
