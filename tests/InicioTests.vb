@@ -182,7 +182,7 @@ Public Class InicioTests
         tmrPantallas.Start()
         Dim frm As New frmIar_MenuPrincipal
         Dim lstOpciones As New Dictionary(Of ToolStripMenuItem, String) From {
-            {frm.AltaAlmacenesToolStripMenuItem, "frmIar_AltaAlmacen"},
+            {frm.AltaTerminalesPosToolStripMenuItem, "frmIar_AltaTerminalesPos"}, {frm.AltaAlmacenesToolStripMenuItem, "frmIar_AltaAlmacen"},
             {frm.AltaLocalizacionesToolStripMenuItem, "frmIar_AltaLoc"}, {frm.AltaConceptosToolStripMenuItem, "frmIar_AltConcCtoJus"},
             {frm.AltaTablaDeReferenciaToolStripMenuItem, "frmIar_AltTabRef"}, {frm.AltaInstalarentaToolStripMenuItem, "frmIar_AltInsVtaPdv"},
             {frm.InstalarVentaToolStripMenuItem, "frmIar_AltInsVtaPdv"}, {frm.AltaRegistrarToolStripMenuItem, "frmIar_AltRegCdx"},
