@@ -26,8 +26,12 @@ Public Module Entorno
         Return "Data Source=" & modSvrSql & ";User ID=sa;Password=" & modPswSql & ";Initial Catalog=" & strBD & ";POOLING=FALSE"
     End Function
 
-    ''' <summary>Sets Module1 as the main form's Load leaves it behind the licence.</summary>
+    ''' <summary>
+    ''' Sets Module1 as the main form's Load leaves it behind the licence, and goes back to the
+    ''' tests' working folder, which the screens change with ChDir.
+    ''' </summary>
     Public Sub Preparar()
+        ChDir(AppDomain.CurrentDomain.BaseDirectory)
         modSvrSql = Environment.GetEnvironmentVariable("JALNOLOR_SQL")
         If String.IsNullOrEmpty(modSvrSql) Then modSvrSql = "127.0.0.1,14330"
         modNomSvrSql = modSvrSql
