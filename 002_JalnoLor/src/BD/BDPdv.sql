@@ -17,3 +17,7 @@ CREATE VIEW vwCta AS SELECT PdvCta_Con AS aCon, PdvCta_Cta AS aCta, PdvCta_Sub A
 GO
 CREATE VIEW vwPlu AS SELECT PdvPlu_Cve AS aCve, PdvPlu_NomL AS aNomL, PdvPlu_NomC AS aNomC, PdvPlu_Pre1 AS aPre1, PdvPlu_Pre2 AS aPre2, PdvPlu_Pre3 AS aPre3, PdvPlu_Mod AS aMod, PdvPlu_Vec AS aVec, PdvPlu_Tab AS aTab, PdvPlu_TabIva AS aTabIva FROM PdvPlu
 GO
+CREATE TABLE PdvPrm (PdvPrm_LicCnt char(6), PdvPrm_SvrCnt char(40), PdvPrm_LicCxp char(6), PdvPrm_SvrCxp char(40), PdvPrm_Vec char(250), PdvPrm_LicOpe char(6), PdvPrm_SvrOpe char(40))
+GO
+CREATE TABLE PdvEmp (PdvEmp_Cve char(3) NOT NULL PRIMARY KEY, PdvEmp_Nom char(80), PdvEmp_Vec char(200), PdvEmp_Email char(80))
+GO
