@@ -18,7 +18,7 @@ CREATE TABLE CntCdx (CntCdx_Clave char(12), CntCdx_Cta char(19), CntCdx_Nom char
 GO
 CREATE VIEW vwCatCec AS SELECT CntCec_Clave AS aCve, CntCec_Nombre AS aNom FROM CntCec
 GO
-CREATE VIEW vwCatCtaM123 AS SELECT CntCat_Clave AS aCta, CntCat_Nombre AS aNom FROM CntCat WHERE LEN(CntCat_Clave) <= 4
+CREATE VIEW vwCatCtaM123 AS SELECT CntCat_Clave AS aCta, CntCat_Nombre AS aNom, LEFT(CntCat_Clave, 1) AS aRub FROM CntCat WHERE LEN(CntCat_Clave) <= 4
 GO
 CREATE VIEW vwCatMon AS SELECT CntCatMon_Cve AS aCve, CntCatMon_Des AS aDes FROM CntCatMon
 GO

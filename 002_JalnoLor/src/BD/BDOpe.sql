@@ -120,7 +120,7 @@ CREATE VIEW vwAnv AS SELECT TOP (100) PERCENT OpeAnv.OpeAnv_Fec AS aFec, OpeAnv.
 GO
 CREATE VIEW vwVtaAlm AS SELECT aAlm, aDal, aPlu, aDpl, SUM(aCan) AS aCan, SUM(aImp) AS aImp, SUM(aCto) AS aCto, SUM(aDif) AS aDif, SUM(aPor) AS aPor, aTip, aDti, SUM(aAju) AS aAju, SUM(aIva) AS aIva, SUM(aNet) AS aNet, SUM(aCob) AS aCob, SUM(aCaj) AS aCaj, 0.0000 AS aCtoUni, 0.00 AS aDscNet FROM vwVta GROUP BY aPlu, aDpl, aAlm, aDal, aTip, aDti
 GO
-CREATE VIEW vwVtaLoc AS SELECT aLoc, aDlo, aPlu, aDpl, SUM(aCan) AS aCan, SUM(aImp) AS aImp, SUM(aCto) AS aCto, SUM(aDif) AS aDif, SUM(aPor) AS aPor, aTip, aDti, SUM(aAju) AS aAju, SUM(aIva) AS aIva, SUM(aNet) AS aNet, SUM(aCob) AS aCob, SUM(aCaj) AS aCaj, 0.0000 AS aCtoUni, 0.00 AS aDscNet FROM vwVta GROUP BY aPlu, aDpl, aLoc, aDlo, aTip, aDti
+CREATE VIEW vwVtaLoc AS SELECT aLoc, aDlo, aAlm, aPlu, aDpl, SUM(aCan) AS aCan, SUM(aImp) AS aImp, SUM(aCto) AS aCto, SUM(aDif) AS aDif, SUM(aPor) AS aPor, aTip, aDti, SUM(aAju) AS aAju, SUM(aIva) AS aIva, SUM(aNet) AS aNet, SUM(aCob) AS aCob, SUM(aCaj) AS aCaj, 0.0000 AS aCtoUni, 0.00 AS aDscNet FROM vwVta GROUP BY aPlu, aDpl, aLoc, aDlo, aAlm, aTip, aDti
 GO
 CREATE VIEW vwVtaPlu AS SELECT aPlu, aDpl, SUM(aCan) AS aCan, SUM(aImp) AS aImp, SUM(aCto) AS aCto, SUM(aDif) AS aDif, SUM(aPor) AS aPor, aTip, aDti, SUM(aAju) AS aAju, SUM(aIva) AS aIva, SUM(aNet) AS aNet, SUM(aCob) AS aCob, SUM(aCaj) AS aCaj, 0.0000 AS aCtoUni, 0.00 AS aDscNet FROM vwVta GROUP BY aPlu, aDpl, aTip, aDti
 GO
@@ -156,9 +156,9 @@ CREATE VIEW vwCuaInsAlm AS SELECT aAlm, aDal, aIns, aDin, aUni, aTip, aFco, aUco
 GO
 CREATE VIEW vwCuaInsIns AS SELECT aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aIns, aDin, aUni, aTip
 GO
-CREATE VIEW vwCuaInsLoc AS SELECT aLoc, aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aLoc, aIns, aDin, aUni, aTip
+CREATE VIEW vwCuaInsLoc AS SELECT aLoc, aAlm, aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aLoc, aAlm, aIns, aDin, aUni, aTip
 GO
-CREATE VIEW vwCuaInsPos AS SELECT aPos, aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aPos, aIns, aDin, aUni, aTip
+CREATE VIEW vwCuaInsPos AS SELECT aPos, aLoc, aAlm, aIns, aDin, aUni, aTip, SUM(aCan) AS aCan, SUM(aImp) AS aImp FROM vwCua GROUP BY aPos, aLoc, aAlm, aIns, aDin, aUni, aTip
 GO
 CREATE VIEW vwRot AS SELECT OpeRot_Fec AS aFec, OpeRot_Tip AS aTip, OpeRot_Plu AS aPlu, OpeRot_Mnu AS aMnu, OpeRot_Por AS aPor, OpeRot_Per AS aPer FROM OpeRot
 GO
