@@ -980,6 +980,7 @@ Partial Class frmIar_MenuPrincipal
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
+        Me.Menu = Me.MainMenu1
         Me.Name = "frmIar_MenuPrincipal"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Interfase Pdv - Menú Principal"

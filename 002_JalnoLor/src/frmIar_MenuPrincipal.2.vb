@@ -57,6 +57,8 @@ Partial Public Class frmIar_MenuPrincipal
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Mono asigna MainMenu1 a la ventana después del Load; si el Load cerró la forma, ya no hay ventana
+        Me.Menu = Nothing
         If disposing Then
             If Not (components Is Nothing) Then
                 components.Dispose()
