@@ -61,48 +61,65 @@ Public Class InicioTests
     End Function
 
     <Fact>
-    Public Sub S1_sin_ss_dat_avisa_y_cierra_la_sesion()
+    Public Sub S1_S2_sin_ss_dat_avisa_o_lo_escribe_en_la_bitacora_y_cierra()
         Dim frm As frmIar_MenuPrincipal = Arrancar()
         Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("No localizó el archivo ss.dat"))
         Assert.Contains(Entorno.Mensajes, Function(m) m.Contains("cerrar la sesión"))
         Assert.False(frm.Visible)
-    End Sub
 
-    <Fact>
-    Public Sub S2_desatendido_sin_ss_dat_lo_escribe_en_la_bitacora()
+        ' Unattended (NortevaDocs\mMet.txt): the same check writes to the error log and asks nothing.
         File.WriteAllText(strUnidad & "/NortevaDocs/mMet.txt", "1")
-        Dim frm As frmIar_MenuPrincipal = Arrancar()
+        frm = Arrancar()
         Assert.Empty(Entorno.Mensajes)
         Assert.Contains("No localizó el archivo ss.dat", File.ReadAllText(strUnidad & "/SierraDocs/Pdv/Bitacora_Iar.log"))
         Assert.False(frm.Visible)
     End Sub
 
+    ''' <summary>
+    ''' Behind the licence the unattended Load reads the POS tasks and companies (BDPdv), makes the
+    ''' day's reports and mails each company its scheduled ones. Load reaches this only past the
+    ''' licence, so the test calls its members in Load's order; the day's import is
+    ''' frmIar_AltInsVtaPdv's own job (InstalarVentaTests).
+    ''' </summary>
     <Fact>
     Public Sub S2_reportes_del_dia_en_pdf_y_por_correo()
         Dim intPuerto As Integer = New Random().Next(30000, 40000)
         Dim proCorreo As Process = Process.Start(New ProcessStartInfo("python3", "-u -m smtpd -n -c DebuggingServer 127.0.0.1:" & intPuerto) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Entorno.Preparar()
+        Entorno.CrearBase("BDPdv", "BDPdv.sql")
         Try
             Threading.Thread.Sleep(1500)
-            Entorno.Preparar()
+            mMet = 1
             mPathPdf = strUnidad & "\NortevaDocs\Ventas\" & Entorno.strAno & "\"
-            mSvrSmtp = "127.0.0.1" : mPtoSmtp = intPuerto.ToString : mSegSmtp = "0" : mCveSmtp = "0"
-            mDeEmi = "interfase@example.com" : mAsuEmi = "Reportes" : mMsgEmi = "Venta del día" : mCopia = "" : mMetVec = "100000000"
+            ' Tasks 46 (scheduled mail) and 148 (reports); the company asks for report 1 (vector 181).
+            Entorno.Ejecutar("BDPdv", "INSERT INTO PdvPrm (PdvPrm_Vec) VALUES (@p0)", StrDup(45, "0") & "1" & StrDup(101, "0") & "1" & StrDup(102, "0"))
+            Entorno.Ejecutar("BDPdv", "INSERT INTO PdvEmp (PdvEmp_Cve, PdvEmp_Vec, PdvEmp_Email) VALUES ('001', @p0, 'gerente@example.com')", StrDup(180, "0") & "1" & StrDup(19, "0"))
+            Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_SvrSmtp = '127.0.0.1', OpePrm_PtoSmtp = @p0, OpePrm_SegSmtp = '0', OpePrm_CveSmtp = '0', OpePrm_DeEmi = 'interfase@example.com', OpePrm_FecVta = @p1 WHERE OpePrm_Cve = '0001'", intPuerto.ToString, Today.AddDays(-1))
             Dim frm As New frmIar_MenuPrincipal
             Dim tipFrm As Type = GetType(frmIar_MenuPrincipal)
-            tipFrm.GetField("strEmail1", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, "gerente@example.com")
-            For Each strMetodo As String In {"Generar_Reportes", "Enviar_Email"}
+            Dim Campo = Function(strCampo As String) tipFrm.GetField(strCampo, BindingFlags.NonPublic Or BindingFlags.Instance)
+            For Each strMetodo As String In {"Leer_Parametros", "Leer_VectorPdv", "Generar_Reportes", "Exhibe_Emp"}
+                tipFrm.GetMethod(strMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+            Next
+            ' What Load's loop takes from each company of davEmp before it mails.
+            Dim davEmp As DataView = Campo("davEmp").GetValue(frm)
+            Campo("strEmail1").SetValue(frm, davEmp(0)("aEmail").ToString.Trim)
+            mMetVec = Mid(davEmp(0)("aVec"), 181, 9)
+            For Each strMetodo As String In {"Leer_FechaVenta", "Enviar_Email"}
                 tipFrm.GetMethod(strMetodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
             Next
             Dim strPdf As String = "AnvDiaTot_" & Format(Today.AddDays(-1), "yyyyMMdd") & ".pdf"
             Assert.True(File.Exists(mPathPdf & strPdf))
             Assert.True(File.Exists(mPathPdf & "Aju_" & Format(Today.AddDays(-1), "yyyyMMdd") & ".pdf"))
-            Assert.True(tipFrm.GetField("bolInter", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm))
+            Assert.True(Campo("bolInter").GetValue(frm))
             proCorreo.Kill()
             Dim strCorreo As String = proCorreo.StandardOutput.ReadToEnd()
             Assert.Contains("To: gerente@example.com", strCorreo)
             Assert.Contains(strPdf, strCorreo)
+            Assert.DoesNotContain("Aju_", strCorreo)
         Finally
             If Not proCorreo.HasExited Then proCorreo.Kill()
+            Entorno.BorrarBase("BDPdv")
         End Try
     End Sub
 

@@ -19,6 +19,7 @@ Public Class ValidarFormatoFechaTests
             Return claValida.bolAutorizaFecha
         Finally
             Thread.CurrentThread.CurrentCulture = culOriginal
+            mMet = 0
         End Try
     End Function
 

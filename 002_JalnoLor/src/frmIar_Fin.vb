@@ -5,11 +5,5 @@ Namespace JalnoLor
 Public Class frmIar_Fin
     Inherits System.Windows.Forms.Form
 
-    Public Sub New()
-        MyBase.New()
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
-        Me.Text = "Sistema Interfase Pdv - Fin"
-    End Sub
-
 End Class
 End Namespace

@@ -44,7 +44,6 @@ Partial Public Class frmIar_MenuPrincipal
         cnnBDSEG = New SqlConnection
         cnnBDOpe = New SqlConnection
         cnnBDPdv = New SqlConnection
-        cnnBDCnt = New SqlConnection
         cnnBDMes = New SqlConnection
         dapMes = New SqlDataAdapter
         dapOpe = New SqlDataAdapter

@@ -4,6 +4,13 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region " Altas "
 
+    Private Sub AltaTerminalesPosToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AltaTerminalesPosToolStripMenuItem.Click
+        Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+        Dim frmIar_AltaTerminalesPos As New frmIar_AltaTerminalesPos
+        frmIar_AltaTerminalesPos.ShowDialog()
+        Cursor.Current = System.Windows.Forms.Cursors.Default
+    End Sub
+
     Private Sub AltaAlmacenesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AltaAlmacenesToolStripMenuItem.Click
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim frmIar_AltaAlmacen As New frmIar_AltaAlmacen
