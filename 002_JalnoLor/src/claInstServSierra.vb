@@ -1,7 +1,6 @@
 Namespace dllInstServSierra
 ''' <summary>
-''' La clase del servicio Sierra con el nombre con que la declara el menú principal:
-''' es claseInstServSierra.
+''' The Sierra service class under the name the main form declares: it is claseInstServSierra.
 ''' </summary>
 Public Class claInstServSierra
     Inherits JalnoLor.claseInstServSierra

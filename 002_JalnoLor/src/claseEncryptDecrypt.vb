@@ -1,8 +1,8 @@
 Namespace JalnoLor
 ''' <summary>
-''' Stand-in del cifrado del fabricante (EncDecMD5 lo llama con "&lt;SYSTEM_KEY&gt;"). Ese cifrado
-''' no se tiene aquí: no cifra ni descifra nada, siempre rechaza, y EncDecMD5 devuelve "".
-''' Así ningún ss.dat, licencia o llave se puede leer ni escribir.
+''' Stand-in for the maker's cipher (EncDecMD5 calls it with "&lt;SYSTEM_KEY&gt;"). That cipher is
+''' not available here: it neither encrypts nor decrypts, always refuses, and EncDecMD5 returns "".
+''' So no ss.dat, licence or key can be read or written.
 ''' </summary>
 Public Class claseEncryptDecrypt
 

@@ -2,8 +2,8 @@ Imports System.Data.SqlClient
 
 Namespace JalnoLor
 ''' <summary>
-''' Acceso del usuario: busca su clave en SegUsuarios de BDSeg y compara la contraseña. Deja
-''' modPassword en verdadero (-1) o falso (0) y, si entra, la clave y el nombre del usuario.
+''' User login: looks the key up in SegUsuarios of BDSeg and compares the password. Leaves
+''' modPassword True (-1) or False (0) and, on success, the user's key and name.
 ''' </summary>
 Public Class frmIar_Acceso
     Inherits System.Windows.Forms.Form

@@ -1,6 +1,6 @@
 Namespace JalnoLor
 ''' <summary>
-''' Al salir del menú principal pregunta si se cierra la sesión del usuario: mCerSes = 1 (sí) o 0.
+''' On leaving the main form, asks whether to close the user's session: mCerSes = 1 (yes) or 0.
 ''' </summary>
 Public Class frmIar_CerrarSesion
     Inherits System.Windows.Forms.Form

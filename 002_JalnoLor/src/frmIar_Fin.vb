@@ -1,6 +1,6 @@
 Namespace JalnoLor
 ''' <summary>
-''' Pantalla de salida del sistema. El menú principal la declara (frmfin) y no la abre.
+''' The system's exit screen. The main form declares it (frmfin) and does not open it.
 ''' </summary>
 Public Class frmIar_Fin
     Inherits System.Windows.Forms.Form

@@ -9,7 +9,7 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Modo de operación y bitácora"
     ''' <summary>
-    ''' mMet 1 (desatendido) cuando la primera línea de NortevaDocs\mMet.txt es 1; si no, 0.
+    ''' mMet 1 (unattended) when the first line of NortevaDocs\mMet.txt is 1; otherwise 0.
     ''' </summary>
     Private Sub Leer_mMet()
         strPathDocs = Mid(CurDir(), 1, 2) & "\NortevaDocs"
@@ -32,7 +32,7 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Licencia"
     ''' <summary>
-    ''' Lee las claves del archivo ss.dat de las utilerías de base de datos.
+    ''' Reads the passwords and the validity date from ss.dat in the database utilities folder.
     ''' </summary>
     Private Sub Leer_SsDat()
         strDirUti = modPathDirUti & "\"
@@ -65,7 +65,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Status de la licencia en BDAut (cnnBDAut ya abierta): mSta "0" inactiva.
+    ''' Licence status in BDAut (cnnBDAut already open): mSta "0" is inactive.
     ''' </summary>
     Private Sub Leer_StatusActivo()
         cmdLic = New SqlCommand("SELECT * FROM AutLicencias WHERE AutLicencias_Cve = @Cve", cnnBDAut)
@@ -78,7 +78,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Registra en BDAut el uso de la licencia en esta pc (una vez por día).
+    ''' Records in BDAut that the licence was used on this pc (once a day).
     ''' </summary>
     Private Sub Verificar_Uso()
         cmdLic = New SqlCommand("SELECT COUNT(*) FROM AutUso WHERE AutUso_Cve = @Cve AND AutUso_Fec = @Fec", cnnBDAut)
@@ -94,7 +94,7 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Conexiones"
     ''' <summary>
-    ''' Servidor SQL de la licencia (WinLic\LicSvr.key) y la base de seguridad.
+    ''' SQL server of the licence (WinLic\LicSvr.key) and the security database.
     ''' </summary>
     Private Sub Define_conexion()
         claLic.Leer_servidor()
@@ -115,8 +115,8 @@ Partial Public Class frmIar_MenuPrincipal
     End Function
 
     ''' <summary>
-    ''' "" si la base abre; si no, el error (avisado o en bitácora). Marca la posición intCnx de
-    ''' mVecCnx. BDPdv sólo se avisa en modo desatendido (el Load lo registra).
+    ''' "" when the database opens, else the error, shown or logged (BDPdv is not: Load logs it).
+    ''' Marks position intCnx of mVecCnx.
     ''' </summary>
     Private Function Probar_Conexion(ByVal strCnn As String, ByVal strBD As String, ByVal intCnx As Integer) As String
         Dim cnnPrueba As New SqlConnection
@@ -162,8 +162,8 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Usuario"
     ''' <summary>
-    ''' Sesión abierta hoy: SierraDocs\User.dat guarda la clave, el nombre y la fecha del usuario
-    ''' (intUsr 1). El cierre de sesión lo borra.
+    ''' Session opened today: SierraDocs\User.dat holds the user's key, name and date (intUsr 1).
+    ''' Closing the session deletes it.
     ''' </summary>
     Private Sub Verifica_Usr()
         intUsr = 0
@@ -199,8 +199,8 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Parámetros"
     ''' <summary>
-    ''' Parámetros de operación (OpePrm "0001"): vector de opciones, período y correo; y las
-    ''' carpetas de la interfase.
+    ''' Operation parameters (OpePrm "0001"): options vector, period and mail; and the interface
+    ''' folders.
     ''' </summary>
     Private Sub Leer_Parametros()
         strPathOrder = mstrPathIar
@@ -240,7 +240,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Localización asignada a esta interfase (OpePrm_Suc / OpePrm_NomSuc).
+    ''' Location assigned to this interface (OpePrm_Suc / OpePrm_NomSuc).
     ''' </summary>
     Private Sub Leer_LocAsignada()
         modNumLoc = "000"
@@ -263,7 +263,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Un campo del registro de parámetros del punto de venta (PdvPrm de BDPdv); "" si no hay.
+    ''' One field of the point of sale parameters (PdvPrm in BDPdv); "" when there is none.
     ''' </summary>
     Private Function Leer_CampoPdv(ByVal strCampo As String) As String
         Leer_CampoPdv = ""
@@ -281,7 +281,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Function
 
     ''' <summary>
-    ''' Licencia y servidor de contabilidad y de cuentas por pagar del punto de venta.
+    ''' Licence and server of the accounting and payables databases of the point of sale.
     ''' </summary>
     Private Sub Leer_Instancias()
         strLicCnt = Leer_CampoPdv("PdvPrm_LicCnt")
@@ -291,14 +291,14 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Vector de tareas del punto de venta (46: correo programado, 148: generar reportes).
+    ''' Point of sale tasks vector (46: scheduled mail, 148: make the reports).
     ''' </summary>
     Private Sub Leer_VectorPdv()
         strVecPdv = Leer_CampoPdv("PdvPrm_Vec")
     End Sub
 
     ''' <summary>
-    ''' Licencia y servidor de la base de operaciones que alimenta el punto de venta.
+    ''' Licence and server of the operations database the point of sale feeds.
     ''' </summary>
     Private Sub Leer_PrmPdv()
         strLicOpe = Leer_CampoPdv("PdvPrm_LicOpe")
@@ -308,7 +308,7 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Carpetas, auditoría y versión"
     ''' <summary>
-    ''' Carpeta de los reportes PDF de ventas del año.
+    ''' Folder of the year's sales PDF reports.
     ''' </summary>
     Private Sub Crear_carpeta()
         strCarpReport = Mid(CurDir(), 1, 2) & "\NortevaDocs\Ventas\" & modAno
@@ -322,8 +322,8 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' La auditoría de la interfase (frmIar_AuditoriaIar): picAud queda visible si hay plus sin
-    ''' receta o faltan registros en la tabla de referencia.
+    ''' The interface audit (frmIar_AuditoriaIar): picAud stays visible when plus lack a recipe or
+    ''' the reference table lacks rows.
     ''' </summary>
     Private Sub Auditar()
         Dim frmAuditoria As New frmIar_AuditoriaIar
@@ -351,7 +351,7 @@ Partial Public Class frmIar_MenuPrincipal
 
 #Region "Reportes y correo del proceso desatendido"
     ''' <summary>
-    ''' Reportes de la venta de ayer en PDF, en mPathPdf: AnvDiaTot_aaaammdd.pdf y Aju_aaaammdd.pdf.
+    ''' Yesterday's sale reports as PDF in mPathPdf: AnvDiaTot_yyyymmdd.pdf and Aju_yyyymmdd.pdf.
     ''' </summary>
     Private Sub Generar_Reportes()
         strFecVta = Format(Today.AddDays(-1), "yyyyMMdd")
@@ -383,7 +383,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Empresas a las que se envían los reportes programados (PdvEmp de BDPdv).
+    ''' Companies that receive the scheduled reports (PdvEmp in BDPdv).
     ''' </summary>
     Private Sub Exhibe_Emp()
         Try
@@ -403,7 +403,7 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Fecha de la última venta instalada (OpePrm_FecVta): la de los reportes a enviar.
+    ''' Date of the last installed sale (OpePrm_FecVta): that of the reports to send.
     ''' </summary>
     Private Sub Leer_FechaVenta()
         Try
@@ -420,8 +420,8 @@ Partial Public Class frmIar_MenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Envía a strEmail1 los reportes programados de la fecha de venta: la posición 1 de mMetVec
-    ''' adjunta AnvDiaTot y la 2 Aju. bolInter queda True si el servidor SMTP lo recibió.
+    ''' Mails strEmail1 the scheduled reports of the sale date: position 1 of mMetVec attaches
+    ''' AnvDiaTot and position 2 Aju. bolInter is True once the SMTP server took it.
     ''' </summary>
     Private Sub Enviar_Email()
         Dim strReportes() As String = {"AnvDiaTot", "Aju"}

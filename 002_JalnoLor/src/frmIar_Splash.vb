@@ -1,6 +1,6 @@
 Namespace JalnoLor
 ''' <summary>
-''' Presentación del sistema. El menú principal la declara (frmSplash) y no la abre.
+''' The system's splash screen. The main form declares it (frmSplash) and does not open it.
 ''' </summary>
 Public Class frmIar_Splash
     Inherits System.Windows.Forms.Form
