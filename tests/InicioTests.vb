@@ -93,7 +93,7 @@ Public Class InicioTests
             mPathPdf = strUnidad & "\NortevaDocs\Ventas\" & Entorno.strAno & "\"
             ' Tasks 46 (scheduled mail) and 148 (reports); the company asks for report 1 (vector 181).
             Entorno.Ejecutar("BDPdv", "INSERT INTO PdvPrm (PdvPrm_Vec) VALUES (@p0)", StrDup(45, "0") & "1" & StrDup(101, "0") & "1" & StrDup(102, "0"))
-            Entorno.Ejecutar("BDPdv", "INSERT INTO PdvEmp (PdvEmp_Cve, PdvEmp_Vec, PdvEmp_Email) VALUES ('001', @p0, 'gerente@example.com')", StrDup(180, "0") & "1" & StrDup(19, "0"))
+            Entorno.Ejecutar("BDPdv", "INSERT INTO PdvEmp (PdvEmp_Cve, PdvEmp_Vec, PdvEmp_Ema) VALUES ('001', @p0, 'gerente@example.com')", StrDup(180, "0") & "1" & StrDup(19, "0"))
             Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_SvrSmtp = '127.0.0.1', OpePrm_PtoSmtp = @p0, OpePrm_SegSmtp = '0', OpePrm_CveSmtp = '0', OpePrm_DeEmi = 'interfase@example.com', OpePrm_FecVta = @p1 WHERE OpePrm_Cve = '0001'", intPuerto.ToString, Today.AddDays(-1))
             Dim frm As New frmIar_MenuPrincipal
             Dim tipFrm As Type = GetType(frmIar_MenuPrincipal)

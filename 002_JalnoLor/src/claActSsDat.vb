@@ -1,5 +1,3 @@
-Imports System.IO
-
 Namespace dllActualizaSsDat
 ''' <summary>
 ''' Written from its caller (the main form's Load, before Leer_SsDat): brings ss.dat from the

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Namespace dllActualizaSsKey
 ''' <summary>
 ''' Written from its caller (the main form's Load): brings the licence key authorized for this PC

@@ -389,7 +389,7 @@ Partial Public Class frmIar_MenuPrincipal
         Try
             cnnBDPdv.ConnectionString = modstrcnnBDPdv
             cnnBDPdv.Open()
-            dapEmp.SelectCommand = New SqlCommand("SELECT PdvEmp_Cve AS aCve, PdvEmp_Vec AS aVec, PdvEmp_Email AS aEmail FROM PdvEmp", cnnBDPdv)
+            dapEmp.SelectCommand = New SqlCommand("SELECT PdvEmp_Cve AS aCve, PdvEmp_Vec AS aVec, PdvEmp_Ema AS aEmail FROM PdvEmp", cnnBDPdv)
             dasEmp = New DataSet
             dapEmp.Fill(dasEmp, "tabEmp")
             davEmp = dasEmp.Tables("tabEmp").DefaultView

@@ -19,5 +19,5 @@ CREATE VIEW vwPlu AS SELECT PdvPlu_Cve AS aCve, PdvPlu_NomL AS aNomL, PdvPlu_Nom
 GO
 CREATE TABLE PdvPrm (PdvPrm_LicCnt char(6), PdvPrm_SvrCnt char(40), PdvPrm_LicCxp char(6), PdvPrm_SvrCxp char(40), PdvPrm_Vec char(250), PdvPrm_LicOpe char(6), PdvPrm_SvrOpe char(40))
 GO
-CREATE TABLE PdvEmp (PdvEmp_Cve char(3) NOT NULL PRIMARY KEY, PdvEmp_Nom char(80), PdvEmp_Vec char(200), PdvEmp_Email char(80))
+CREATE TABLE PdvEmp (PdvEmp_Cve char(3) NOT NULL PRIMARY KEY, PdvEmp_Vec char(200), PdvEmp_Ema char(80))
 GO
