@@ -131,6 +131,7 @@ Public Class InicioTests
         Dim frm As New frmIar_MenuPrincipal
         GetType(frmIar_MenuPrincipal).GetMethod("frmIar_MenuPrincipal_Closed", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
         Dim datSeg As DataTable = Entorno.Leer(strBDOpe, "SELECT * FROM IarSeguridad")
+        Entorno.Ejecutar(strBDOpe, "DELETE FROM IarSeguridad")
         Assert.Equal(1, datSeg.Rows.Count)
         Assert.Equal("S", CStr(datSeg.Rows(0)("IarSeguridad_Tipo")).Trim)
         Assert.Equal("Salida  -  CS:Si", CStr(datSeg.Rows(0)("IarSeguridad_Actividad")).Trim)
@@ -193,7 +194,8 @@ Public Class InicioTests
         Entorno.Preparar()
         Entorno.ResponderMensajes()
         ' What the screens need to stay open: a classification and an installed sale day.
-        If Entorno.Leer(strBDOpe, "SELECT * FROM OpeTip").Rows.Count = 0 Then Entorno.Ejecutar(strBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
+        Dim bolTip As Boolean = Entorno.Leer(strBDOpe, "SELECT * FROM OpeTip").Rows.Count = 0
+        If bolTip Then Entorno.Ejecutar(strBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
         Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = @p0, OpePrm_UltNumSuc = '001' WHERE OpePrm_Cve = '0001'", Today.AddDays(-1))
         accPantalla = Sub(frmAbierta) frmAbierta.Close()
         tmrPantallas.Start()
@@ -218,6 +220,7 @@ Public Class InicioTests
             lstEsperadas.Add(kvOpcion.Key.Name & ": " & kvOpcion.Value)
             lstVistas.Add(kvOpcion.Key.Name & ": " & lstAbiertas.FirstOrDefault())
         Next
+        If bolTip Then Entorno.Ejecutar(strBDOpe, "DELETE FROM OpeTip WHERE OpeTip_Cve = '0'")
         Assert.Equal(lstEsperadas, lstVistas)
     End Sub
 
