@@ -17,15 +17,11 @@ Public Class frmIar_ConsultarInsumos
 
     End Sub
 
-    Dim claExhibeLogo As New claseExhibeLogo
     Dim cnnBDOpe As New SqlClient.SqlConnection
     Dim dapIns As New SqlClient.SqlDataAdapter
     Dim dasIns As New DataSet
-    Dim cmdIns As New SqlClient.SqlCommand
     Dim strIns As String
     Dim davIns As New DataView
-    Dim datIns As New DataTable
-    Dim claRegSeg As New claseRegistraSeguridad
     Dim strFiltro As String
     Dim strFilNombre As String
 
@@ -36,7 +32,6 @@ Public Class frmIar_ConsultarInsumos
         Exhibe_grid()
         Tool_tips()
 
-        modStrSort = ""
         txtNombre.Focus()
         If modStaRep = 1 Then
             tsInsertar.Enabled = False
@@ -97,7 +92,6 @@ Public Class frmIar_ConsultarInsumos
             strFiltro = strFilNombre
         End If
         davIns.RowFilter = strFiltro
-        modStrFiltro = strFiltro
     End Sub
 
     ''' <summary>
@@ -139,7 +133,6 @@ Public Class frmIar_ConsultarInsumos
             ' The table name "grdIns" must match DataGridTableStyle1.MappingName, or the styled
             ' columns are not applied.
             dapIns.Fill(dasIns, "grdIns")
-            datIns = dasIns.Tables("grdIns")
             If Not dasIns Is Nothing Then
                 davIns = New DataView
                 davIns = dasIns.Tables("grdIns").DefaultView

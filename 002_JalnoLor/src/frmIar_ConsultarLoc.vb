@@ -17,15 +17,11 @@ Public Class frmIar_ConsultarLoc
 
     End Sub
 
-    Dim claExhibeLogo As New claseExhibeLogo
     Dim cnnBDOpe As New SqlClient.SqlConnection
     Dim dapSuc As New SqlClient.SqlDataAdapter
     Dim dasSuc As New DataSet
-    Dim cmdSuc As New SqlClient.SqlCommand
     Dim strSuc As String
     Dim davSuc As New DataView
-    Dim datSuc As New DataTable
-    Dim claRegSeg As New claseRegistraSeguridad
     Dim strFiltro As String
     Dim strFilNombre As String
 
@@ -36,7 +32,6 @@ Public Class frmIar_ConsultarLoc
         Exhibe_grid()
         Tool_tips()
 
-        modStrSort = ""
         txtNombre.Focus()
         If modStaRep = 1 Then
             tsInsertar.Enabled = False
@@ -97,7 +92,6 @@ Public Class frmIar_ConsultarLoc
             strFiltro = strFilNombre
         End If
         davSuc.RowFilter = strFiltro
-        modStrFiltro = strFiltro
     End Sub
 
     ''' <summary>
@@ -140,7 +134,6 @@ Public Class frmIar_ConsultarLoc
             ' The table name "grdSuc" must match DataGridTableStyle1.MappingName, or the styled
             ' columns are not applied.
             dapSuc.Fill(dasSuc, "grdSuc")
-            datSuc = dasSuc.Tables("grdSuc")
             If Not dasSuc Is Nothing Then
                 davSuc = New DataView
                 davSuc = dasSuc.Tables("grdSuc").DefaultView

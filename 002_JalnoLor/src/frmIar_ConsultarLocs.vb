@@ -17,15 +17,11 @@ Public Class frmIar_ConsultarLocs
 
     End Sub
 
-    Dim claExhibeLogo As New claseExhibeLogo
     Dim cnnBDOpe As New SqlClient.SqlConnection
     Dim dapLoc As New SqlClient.SqlDataAdapter
     Dim dasLoc As New DataSet
-    Dim cmdLoc As New SqlClient.SqlCommand
     Dim strLoc As String
     Dim davLoc As New DataView
-    Dim datLoc As New DataTable
-    Dim claRegSeg As New claseRegistraSeguridad
     Dim strFiltro As String
     Dim strFilNombre As String
 
@@ -36,7 +32,6 @@ Public Class frmIar_ConsultarLocs
         Exhibe_grid()
         Tool_tips()
 
-        modStrSort = ""
         txtNombre.Focus()
         If modStaRep = 1 Then
             tsInsertar.Enabled = False
@@ -139,7 +134,6 @@ Public Class frmIar_ConsultarLocs
             ' The table name "grdLoc" must match DataGridTableStyle1.MappingName, or the styled
             ' columns are not applied.
             dapLoc.Fill(dasLoc, "grdLoc")
-            datLoc = dasLoc.Tables("grdLoc")
             If Not dasLoc Is Nothing Then
                 davLoc = New DataView
                 davLoc = dasLoc.Tables("grdLoc").DefaultView

@@ -17,15 +17,11 @@ Public Class frmIar_ConsultarTerminalesPos
 
     End Sub
 
-    Dim claExhibeLogo As New claseExhibeLogo
     Dim cnnBDOpe As New SqlClient.SqlConnection
     Dim dapPos As New SqlClient.SqlDataAdapter
     Dim dasPos As New DataSet
-    Dim cmdPos As New SqlClient.SqlCommand
     Dim strPos As String
     Dim davPos As New DataView
-    Dim datPos As New DataTable
-    Dim claRegSeg As New claseRegistraSeguridad
     Dim strFiltro As String
     Dim strFilNombre As String
 
@@ -36,7 +32,6 @@ Public Class frmIar_ConsultarTerminalesPos
         Exhibe_grid()
         Tool_tips()
 
-        modStrSort = ""
         txtNombre.Focus()
         If modStaRep = 1 Then
             tsInsertar.Enabled = False
@@ -139,7 +134,6 @@ Public Class frmIar_ConsultarTerminalesPos
             ' The table name "grdPos" must match DataGridTableStyle1.MappingName, or the styled
             ' columns are not applied.
             dapPos.Fill(dasPos, "grdPos")
-            datPos = dasPos.Tables("grdPos")
             If Not dasPos Is Nothing Then
                 davPos = New DataView
                 davPos = dasPos.Tables("grdPos").DefaultView
