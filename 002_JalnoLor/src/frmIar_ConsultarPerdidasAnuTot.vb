@@ -47,14 +47,6 @@ Public Class frmIar_ConsultarPerdidasAnuTot
         End If
         Procesa_grid()
 
-        ' mMet 1 prints straight away and closes.
-        Select Case mMet
-            Case 0
-            Case 1
-                Imprimir_reporte()
-                Me.Close()
-        End Select
-
         Dim clase_resizeBoton = New claseResizeForm
         clase_resizeBoton.ResizeForm(Me, mWidht, mHeight)
         mGrd = grdCdx
@@ -261,7 +253,6 @@ Public Class frmIar_ConsultarPerdidasAnuTot
         End If
 
         Dim frm = New frmIar_ImpReportes()
-        If mMet = 1 Then frm.WindowState = FormWindowState.Minimized
         frm.ShowDialog()
 
         strTipo = "R"

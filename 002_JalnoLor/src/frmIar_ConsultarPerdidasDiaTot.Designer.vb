@@ -5,7 +5,6 @@ Partial Class frmIar_ConsultarPerdidasDiaTot
     'Requerido por el Diseñador de Windows Forms
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents ErrorProv As System.Windows.Forms.ErrorProvider
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents grdCdx As System.Windows.Forms.DataGrid
@@ -49,7 +48,6 @@ Partial Class frmIar_ConsultarPerdidasDiaTot
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Me.ErrorProv = New System.Windows.Forms.ErrorProvider(Me.components)
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.grdCdx = New System.Windows.Forms.DataGrid
@@ -82,7 +80,6 @@ Partial Class frmIar_ConsultarPerdidasDiaTot
         Me.NuevoToolStripButton = New System.Windows.Forms.ToolStripButton
         Me.ImprimirToolStripButton1 = New System.Windows.Forms.ToolStripButton
         Me.PicLogo = New System.Windows.Forms.PictureBox
-        CType(Me.ErrorProv, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBox2.SuspendLayout()
         CType(Me.grdCdx, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.fraFec.SuspendLayout()
@@ -91,10 +88,6 @@ Partial Class frmIar_ConsultarPerdidasDiaTot
         Me.ToolStrip1.SuspendLayout()
         CType(Me.PicLogo, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
-        '
-        'ErrorProv
-        '
-        Me.ErrorProv.ContainerControl = Me
         '
         'GroupBox2
         '
@@ -391,7 +384,6 @@ Partial Class frmIar_ConsultarPerdidasDiaTot
         Me.Name = "frmIar_ConsultarPerdidasDiaTot"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Sistema interfase Pdv - Consultar Pérdidas por Día"
-        CType(Me.ErrorProv, System.ComponentModel.ISupportInitialize).EndInit()
         Me.GroupBox2.ResumeLayout(False)
         CType(Me.grdCdx, System.ComponentModel.ISupportInitialize).EndInit()
         Me.fraFec.ResumeLayout(False)

@@ -54,14 +54,6 @@ Public Class frmIar_ConsultarPerdidasDiaTot
         End If
         Procesa_grid()
 
-        ' mMet 1 prints straight away and closes.
-        Select Case mMet
-            Case 0
-            Case 1
-                Imprimir_reporte()
-                Me.Close()
-        End Select
-
         Dim clase_resizeBoton = New claseResizeForm
         clase_resizeBoton.ResizeForm(Me, mWidht, mHeight)
         mGrd = grdCdx
@@ -299,7 +291,6 @@ Public Class frmIar_ConsultarPerdidasDiaTot
         End If
 
         Dim frm = New frmIar_ImpReportes()
-        If mMet = 1 Then frm.WindowState = FormWindowState.Minimized
         frm.ShowDialog()
 
         strTipo = "R"
