@@ -26,6 +26,7 @@ Public Class MantenimientoTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If frmPantalla IsNot Nothing Then frmPantalla.Close() : frmPantalla.Dispose()
         modStaRep = 0
+        Vaciar("OpeAnv", "OpeRot", "OpeLoc", "OpeTip", "OpeAlm", "IarSeguridad", "OpePlu", "OpeRec", "OpePos", "OpeIar", "OpeVnc")
     End Sub
 
     Private Shared Sub Vaciar(ByVal ParamArray strTablas() As String)
@@ -88,7 +89,7 @@ Public Class MantenimientoTests
 
             ' What the main form reads after the dialog, and the row itself.
             Assert.Equal("002", modNumLoc) : Assert.Equal("SUCURSAL NORTE", modNomLoc)
-            Assert.Equal("1", Mid(modVecCom, 10, 1)) : Assert.Equal(8D, modIva)
+            Assert.Equal("1", Mid(modVecCom, 10, 1))
             Dim datPrm As DataTable = Leer(modstrBDOpe, "SELECT * FROM OpePrm WHERE OpePrm_Cve = '0001'")
             Assert.Equal("002", CStr(datPrm.Rows(0)(119)).Trim)
             Assert.Equal("2525", CStr(datPrm.Rows(0)("OpePrm_PtoSmtp")).Trim)

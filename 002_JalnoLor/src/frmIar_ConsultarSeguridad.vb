@@ -17,7 +17,6 @@ Public Class frmIar_ConsultarSeguridad
     Dim datFecha1 As Date
     Dim datFecha2 As Date
     Dim strFiltro As String
-    Dim bolCargando As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -72,11 +71,9 @@ Public Class frmIar_ConsultarSeguridad
             cnnBDOpe.Dispose()
         End Try
 
-        bolCargando = True
         txtUsu.Text = ""
         cmbTip.SelectedIndex = 0
         Limite_Fechas()
-        bolCargando = False
         Procesa_grid()
 
     End Sub
@@ -119,7 +116,7 @@ Public Class frmIar_ConsultarSeguridad
     End Sub
 
     Private Sub Filtros_Changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpFecha1.ValueChanged, dtpFecha2.ValueChanged, txtUsu.TextChanged, cmbTip.SelectedIndexChanged
-        If Not bolCargando Then Procesa_grid()
+        Procesa_grid()
     End Sub
 
     ''' <summary>

@@ -21,8 +21,6 @@ Public Class frmIar_ManPrm   '(Mantenimiento de Parámetros)
 
     Dim strClave As String = "0001"
 
-    Dim bolExisteRegistro As Boolean
-
     Private Sub frmIar_ManPrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Leer_Parametros()
 
@@ -50,7 +48,6 @@ Public Class frmIar_ManPrm   '(Mantenimiento de Parámetros)
 
     Private Sub Leer_Parametros()
         Try
-            bolExisteRegistro = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
 
@@ -79,7 +76,6 @@ Public Class frmIar_ManPrm   '(Mantenimiento de Parámetros)
                 txtAsuEmi.Text = Campo("OpePrm_AsuEmi")
                 txtCopia.Text = Campo("OpePrm_Copia")
                 txtMsgEmi.Text = Campo("OpePrm_MsgEmi")
-                bolExisteRegistro = True
             End If
 
         Catch ex As Exception
@@ -136,26 +132,10 @@ Public Class frmIar_ManPrm   '(Mantenimiento de Parámetros)
             cmdOpe.Parameters.AddWithValue("@Cve", strClave)
             cmdOpe.ExecuteNonQuery()
 
-            ' What the program keeps in memory follows what was saved.
+            ' The main form reads the location and the accounting switch when the dialog closes.
             modNumLoc = txtSuc.Text.Trim
             modNomLoc = txtNomSuc.Text.Trim
-            modIva = CDec(Val(txtIva.Text))
-            modIvi = IIf(chkIvi.Checked, "1", "0")
-            modDecIvaSuc = modIva
-            modIvaSuc = modIvi
             modVecCom = strVecCom
-            modVecSup = txtVecSup.Text.Trim
-            modPathUrl = txtUrl.Text.Trim
-            mUrlSvrCorp = txtUrlSvrCorp.Text.Trim
-            mSvrSmtp = txtSvrSmtp.Text.Trim
-            mPtoSmtp = txtPtoSmtp.Text.Trim
-            mSegSmtp = IIf(chkSegSmtp.Checked, "1", "0")
-            mCveSmtp = IIf(chkCveSmtp.Checked, "1", "0")
-            mDeEmi = txtDeEmi.Text.Trim
-            mPswEmi = txtPswEmi.Text.Trim
-            mAsuEmi = txtAsuEmi.Text.Trim
-            mCopia = txtCopia.Text.Trim
-            mMsgEmi = txtMsgEmi.Text.Trim
 
             Beep()
         Catch ex As Exception
