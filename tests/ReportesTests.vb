@@ -17,7 +17,10 @@ Public Class ReportesTests
     Private ReadOnly colVistos As New HashSet(Of Form)
     Private frmPantalla As Form
     Private ReadOnly strTrfIar As String = Mid(CurDir(), 1, 2) & "/TrfIar"
+    Private ReadOnly bolTrfIar As Boolean = Not Directory.Exists(strTrfIar)
     Private ReadOnly lstCreados As New List(Of String)
+    Private Shared ReadOnly strTablas() As String = {"OpeVta", "OpePlu", "OpeAlm", "OpePos", "OpeLoc", "OpeRec", "OpeTip", "OpeIar", "OpeAnv",
+                                                     "OpeRot", "OpeCua", "OpeIns", "OpeAju", "OpeVnc", "OpeJus", "OpeCli", "OpeSuc", "OpeCyd", "OpeIfi", "OpeCif"}
 
     Public Sub New()
         Preparar()
@@ -40,17 +43,20 @@ Public Class ReportesTests
         If frmPantalla IsNot Nothing Then frmPantalla.Close() : frmPantalla.Dispose()
         modStaRep = 0
         Ejecutar(modstrBDOpe, "UPDATE OpePrm SET OpePrm_Suc = '000', OpePrm_NomSuc = NULL")
+        For Each strTabla As String In strTablas
+            Ejecutar(modstrBDOpe, "DELETE FROM " & strTabla)
+        Next
         For Each strArchivo As String In lstCreados
             File.Delete(Path.Combine(strTrfIar, strArchivo))
         Next
+        If bolTrfIar Then Directory.Delete(strTrfIar, True)
     End Sub
 
     ''' <summary>Two of everything: terminal 01 / location 1 / warehouse 001 / food (type 0) and
     ''' terminal 02 / location 2 / warehouse 002 / drinks (type 1), sold, quantified and analysed
     ''' on two days, with the inventory the leak screens read.</summary>
     Private Shared Sub Sembrar()
-        For Each strTabla As String In {"OpeVta", "OpePlu", "OpeAlm", "OpePos", "OpeLoc", "OpeRec", "OpeTip", "OpeIar", "OpeAnv",
-                                         "OpeRot", "OpeCua", "OpeIns", "OpeAju", "OpeVnc", "OpeJus", "OpeCli", "OpeSuc", "OpeCyd", "OpeIfi", "OpeCif"}
+        For Each strTabla As String In strTablas
             Ejecutar(modstrBDOpe, "DELETE FROM " & strTabla)
         Next
         Dim O As String = modstrBDOpe
@@ -87,6 +93,7 @@ Public Class ReportesTests
 
     ''' <summary>Opens the screen as its menu item does: modStaRep 1, then the form.</summary>
     Private Function Abrir(ByVal strForma As String) As Form
+        If frmPantalla IsNot Nothing Then frmPantalla.Close() : frmPantalla.Dispose()
         modStaRep = 1
         frmPantalla = CType(Activator.CreateInstance(GetType(frmIar_ImpReportes).Assembly.GetType("JalnoLor." & strForma)), Form)
         frmPantalla.Show()
@@ -119,30 +126,11 @@ Public Class ReportesTests
     End Sub
 
     ''' <summary>
-    ''' One case a menu job: the screen shows both sales, the filter box keeps one, and the printed
-    ''' report holds the kept row and the filter line, not the other row.
+    ''' A screen shows both sales, the filter box keeps one, and the printed report holds the kept
+    ''' row and the filter line, not the other row.
     ''' </summary>
-    <Theory>
-    <InlineData("frmIar_ConsultaAlmacen", "txtNombre", "BARRA", "cyrAlmacen.rpt", "ALMACEN BARRA", "ALMACEN TERRAZA", "BARRA")>
-    <InlineData("frmIar_ConsultarTerminalesPos", "txtNombre", "TERRAZA", "cyrTerminalesPos.rpt", "CAJA TERRAZA", "CAJA BARRA", "TERRAZA")>
-    <InlineData("frmIar_ConsultarLocs", "txtNombre", "BARRA", "cyrLocalizaciones.rpt", "BARRA", "TERRAZA", "BARRA")>
-    <InlineData("frmIar_ConsultarConCtoJus", "txtNombre", "MERMA", "cyrConCtoJus.rpt", "MERMA DE COCINA", "CORTESIA GERENCIA", "001 SUCURSAL CENTRO")>
-    <InlineData("frmIar_CalcVtaPos", "txtPos", "01", "cyrVtaPluPos.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "01 CAJA BARRA")>
-    <InlineData("frmIar_CalcVtaLoc", "txtLoc", "2", "cyrVtaPluPos2.rpt", "CAFE AMERICANO", "PASTEL CHOCOLATE", "2 TERRAZA")>
-    <InlineData("frmIar_CalcVtaAlm", "txtAlm", "001", "cyrVtaPluAlm.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "001 ALMACEN BARRA")>
-    <InlineData("frmIar_CalcVtaPlu", "txtPlu", "20001", "cyrVtaPluAlm2.rpt", "CAFE AMERICANO", "PASTEL CHOCOLATE", "20001")>
-    <InlineData("frmIar_CuaVtaPos", "txtPos", "02", "cyrCuaInsPos.rpt", "CAFE GRANO", "HARINA", "02 CAJA TERRAZA")>
-    <InlineData("frmIar_CuaVtaLoc", "txtLoc", "1", "cyrCuaInsLoc.rpt", "HARINA", "CAFE GRANO", "001 SUCURSAL CENTRO")>
-    <InlineData("frmIar_CuaVtaAlm", "txtAlm", "002", "cyrCuaInsAlm.rpt", "CAFE GRANO", "HARINA", "002 ALMACEN TERRAZA")>
-    <InlineData("frmIar_CuaVtaIns", "txtPlu", "100001", "cyrCuaInsIns.rpt", "HARINA", "CAFE GRANO", "100001")>
-    <InlineData("frmIar_ConsultarAjustes", "txtPos", "", "cyrAju.rpt", "PASTEL CHOCOLATE", "", "001 SUCURSAL CENTRO")>
-    <InlineData("frmIar_ConsultarAltoMov", "txtPlu", "10001", "cyrAltoMov.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "10001 PASTEL CHOCOLATE")>
-    <InlineData("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "ALIMENTOS", "", "POR LOCALIZACION")>
-    <InlineData("frmIar_CalcAnvAlmTip", "", "", "cyrVtaAlmTip.rpt", "BEBIDAS", "", "POR ALMACEN")>
-    <InlineData("frmIar_CalcAnvTip", "", "", "cyrVtaAlmTip3.rpt", "ALIMENTOS", "", "POR CLASIFICACION")>
-    <InlineData("frmIar_ConAnaAju", "", "", "cyrCyd.rpt", "PASTEL CHOCOLATE", "", "ANALISIS DE AJUSTES")>
-    Public Sub Reporte_con_filtro(ByVal strForma As String, ByVal strCaja As String, ByVal strValor As String, ByVal strClase As String,
-                                  ByVal strQueda As String, ByVal strFuera As String, ByVal strLinea As String)
+    Private Sub Reporte_con_filtro(ByVal strForma As String, ByVal strCaja As String, ByVal strValor As String, ByVal strClase As String,
+                                   ByVal strQueda As String, ByVal strFuera As String, ByVal strLinea As String)
         Abrir(strForma)
         If strCaja <> "" Then CType(Miembro(frmPantalla, strCaja), Control).Text = strValor
         Esperar()
@@ -160,18 +148,7 @@ Public Class ReportesTests
     ''' The analyses by day, year and the leaks read OpeAnv: two days of two kinds; the day screens
     ''' are cut to the first day, and the report carries the period and the branch line.
     ''' </summary>
-    <Theory>
-    <InlineData("frmIar_CalcAnvDiaTot", "cyrAnvDiaTot.rpt", "VENTA TOTAL")>
-    <InlineData("frmIar_CalcAnvDiaLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")>
-    <InlineData("frmIar_CalcAnvDiaAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")>
-    <InlineData("frmIar_CalcAnvDiaTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")>
-    <InlineData("frmIar_CalcAnvAnuTot", "cyrAnvDiaTot.rpt", "ANUAL")>
-    <InlineData("frmIar_CalcAnvAnuLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")>
-    <InlineData("frmIar_CalcAnvAnuAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")>
-    <InlineData("frmIar_CalcAnvAnuTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")>
-    <InlineData("frmIar_CalcFugAnuTot", "cyrFugAnuTot.rpt", "FUGAS ANUALES")>
-    <InlineData("frmIar_CalcFugAnuTip", "cyrFugAnuTot.rpt", "ANUAL")>
-    Public Sub Analisis_del_periodo(ByVal strForma As String, ByVal strClase As String, ByVal strQueda As String)
+    Private Sub Analisis_del_periodo(ByVal strForma As String, ByVal strClase As String, ByVal strQueda As String)
         Abrir(strForma)
         Dim dtpFin As DateTimePicker = CType(Miembro(frmPantalla, "dtpFechaFin"), DateTimePicker)
         If dtpFin IsNot Nothing Then dtpFin.Value = datDia1
@@ -186,6 +163,66 @@ Public Class ReportesTests
             Assert.DoesNotContain(datDia2.ToShortDateString & " ", strTexto.Substring(strTexto.IndexOf(vbCrLf & "aFec")))
         End If
         Assert.Empty(Mensajes)
+    End Sub
+
+    <Fact>
+    Public Sub R1_Interfase_Pdv()
+        Reporte_con_filtro("frmIar_ConsultaAlmacen", "txtNombre", "BARRA", "cyrAlmacen.rpt", "ALMACEN BARRA", "ALMACEN TERRAZA", "BARRA")
+        Reporte_con_filtro("frmIar_ConsultarTerminalesPos", "txtNombre", "TERRAZA", "cyrTerminalesPos.rpt", "CAJA TERRAZA", "CAJA BARRA", "TERRAZA")
+        Reporte_con_filtro("frmIar_ConsultarLocs", "txtNombre", "BARRA", "cyrLocalizaciones.rpt", "BARRA", "TERRAZA", "BARRA")
+        Reporte_con_filtro("frmIar_ConsultarConCtoJus", "txtNombre", "MERMA", "cyrConCtoJus.rpt", "MERMA DE COCINA", "CORTESIA GERENCIA", "001 SUCURSAL CENTRO")
+    End Sub
+
+    <Fact>
+    Public Sub R2_Venta_de_plus()
+        Reporte_con_filtro("frmIar_CalcVtaPos", "txtPos", "01", "cyrVtaPluPos.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "01 CAJA BARRA")
+        Reporte_con_filtro("frmIar_CalcVtaLoc", "txtLoc", "2", "cyrVtaPluPos2.rpt", "CAFE AMERICANO", "PASTEL CHOCOLATE", "2 TERRAZA")
+        Reporte_con_filtro("frmIar_CalcVtaAlm", "txtAlm", "001", "cyrVtaPluAlm.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "001 ALMACEN BARRA")
+        Reporte_con_filtro("frmIar_CalcVtaPlu", "txtPlu", "20001", "cyrVtaPluAlm2.rpt", "CAFE AMERICANO", "PASTEL CHOCOLATE", "20001")
+    End Sub
+
+    <Fact>
+    Public Sub R3_Insumos_cuantificados()
+        Reporte_con_filtro("frmIar_CuaVtaPos", "txtPos", "02", "cyrCuaInsPos.rpt", "CAFE GRANO", "HARINA", "02 CAJA TERRAZA")
+        Reporte_con_filtro("frmIar_CuaVtaLoc", "txtLoc", "1", "cyrCuaInsLoc.rpt", "HARINA", "CAFE GRANO", "001 SUCURSAL CENTRO")
+        Reporte_con_filtro("frmIar_CuaVtaAlm", "txtAlm", "002", "cyrCuaInsAlm.rpt", "CAFE GRANO", "HARINA", "002 ALMACEN TERRAZA")
+        Reporte_con_filtro("frmIar_CuaVtaIns", "txtPlu", "100001", "cyrCuaInsIns.rpt", "HARINA", "CAFE GRANO", "100001")
+    End Sub
+
+    <Fact>
+    Public Sub R4_Analisis_de_la_venta()
+        Reporte_con_filtro("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "ALIMENTOS", "", "POR LOCALIZACION")
+        Reporte_con_filtro("frmIar_CalcAnvAlmTip", "", "", "cyrVtaAlmTip.rpt", "BEBIDAS", "", "POR ALMACEN")
+        Reporte_con_filtro("frmIar_CalcAnvTip", "", "", "cyrVtaAlmTip3.rpt", "ALIMENTOS", "", "POR CLASIFICACION")
+    End Sub
+
+    <Fact>
+    Public Sub R5_Analisis_por_dia()
+        Analisis_del_periodo("frmIar_CalcAnvDiaTot", "cyrAnvDiaTot.rpt", "VENTA TOTAL")
+        Analisis_del_periodo("frmIar_CalcAnvDiaLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")
+        Analisis_del_periodo("frmIar_CalcAnvDiaAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")
+        Analisis_del_periodo("frmIar_CalcAnvDiaTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")
+    End Sub
+
+    <Fact>
+    Public Sub R6_Analisis_anual()
+        Analisis_del_periodo("frmIar_CalcAnvAnuTot", "cyrAnvDiaTot.rpt", "ANUAL")
+        Analisis_del_periodo("frmIar_CalcAnvAnuLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")
+        Analisis_del_periodo("frmIar_CalcAnvAnuAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")
+        Analisis_del_periodo("frmIar_CalcAnvAnuTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")
+    End Sub
+
+    <Fact>
+    Public Sub R7_Cortesias_ajustes_y_alto_movimiento()
+        Reporte_con_filtro("frmIar_ConsultarAjustes", "", "", "cyrAju.rpt", "PASTEL CHOCOLATE", "", "001 SUCURSAL CENTRO")
+        Reporte_con_filtro("frmIar_ConAnaAju", "", "", "cyrCyd.rpt", "PASTEL CHOCOLATE", "", "ANALISIS DE AJUSTES")
+        Reporte_con_filtro("frmIar_ConsultarAltoMov", "txtPlu", "10001", "cyrAltoMov.rpt", "PASTEL CHOCOLATE", "CAFE AMERICANO", "10001 PASTEL CHOCOLATE")
+    End Sub
+
+    <Fact>
+    Public Sub R8_Fugas_y_mermas()
+        Analisis_del_periodo("frmIar_CalcFugAnuTot", "cyrFugAnuTot.rpt", "FUGAS ANUALES")
+        Analisis_del_periodo("frmIar_CalcFugAnuTip", "cyrFugAnuTot.rpt", "ANUAL")
     End Sub
 
     ''' <summary>With no sale installed (no POS-B file, position 137 off) the screen says so.</summary>
