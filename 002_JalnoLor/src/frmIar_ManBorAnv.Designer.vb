@@ -21,7 +21,6 @@ Partial Class frmIar_ManBorAnv
     'Se puede modificar usando el Diseñador de Windows Forms.  
     'No lo modifique con el editor de código.
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents lblMensaje2 As System.Windows.Forms.Label
     Friend WithEvents lblFinProceso As System.Windows.Forms.Label
     Friend WithEvents pBar1 As System.Windows.Forms.ProgressBar
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
@@ -37,7 +36,6 @@ Partial Class frmIar_ManBorAnv
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.lblMensaje2 = New System.Windows.Forms.Label
         Me.lblFinProceso = New System.Windows.Forms.Label
         Me.pBar1 = New System.Windows.Forms.ProgressBar
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
@@ -57,7 +55,6 @@ Partial Class frmIar_ManBorAnv
         '
         'GroupBox1
         '
-        Me.GroupBox1.Controls.Add(Me.lblMensaje2)
         Me.GroupBox1.Controls.Add(Me.lblFinProceso)
         Me.GroupBox1.Controls.Add(Me.pBar1)
         Me.GroupBox1.Location = New System.Drawing.Point(4, 58)
@@ -65,14 +62,6 @@ Partial Class frmIar_ManBorAnv
         Me.GroupBox1.Size = New System.Drawing.Size(392, 72)
         Me.GroupBox1.TabIndex = 126
         Me.GroupBox1.TabStop = False
-        '
-        'lblMensaje2
-        '
-        Me.lblMensaje2.ForeColor = System.Drawing.Color.Blue
-        Me.lblMensaje2.Location = New System.Drawing.Point(120, 48)
-        Me.lblMensaje2.Name = "lblMensaje2"
-        Me.lblMensaje2.Size = New System.Drawing.Size(48, 16)
-        Me.lblMensaje2.TabIndex = 4
         '
         'lblFinProceso
         '
