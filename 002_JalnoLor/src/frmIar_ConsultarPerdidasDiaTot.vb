@@ -26,7 +26,7 @@ Public Class frmIar_ConsultarPerdidasDiaTot
     Dim strFiltro, strFilFecha, strFilSuc As String
     Dim intJ As Integer
     Dim decNet, decCto, decPer, decPor, decPpe As Decimal
-    Dim decTotNet, decTotCto, decTotPer, decTotPpe As Decimal
+    Dim decTotNet, decTotPer, decTotPpe As Decimal
 
     Public Sub New()
         MyBase.New()
@@ -143,11 +143,9 @@ Public Class frmIar_ConsultarPerdidasDiaTot
     ''' </summary>
     Private Sub Exhibe_totales()
         decTotNet = 0
-        decTotCto = 0
         decTotPer = 0
         For Each drvCdx As DataRowView In davCdx
             decTotNet = decTotNet + drvCdx("aNet")
-            decTotCto = decTotCto + drvCdx("aCto")
             decTotPer = decTotPer + drvCdx("aPer")
         Next
         If decTotNet = 0 Then
