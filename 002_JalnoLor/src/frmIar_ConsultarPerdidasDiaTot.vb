@@ -26,7 +26,7 @@ Public Class frmIar_ConsultarPerdidasDiaTot
     Dim strFiltro, strFilFecha, strFilSuc As String
     Dim intJ As Integer
     Dim decNet, decCto, decPer, decPor, decPpe As Decimal
-    Dim decTotNet, decTotCto, decTotPer, decTotPpe As Decimal
+    Dim decTotNet, decTotPer, decTotPpe As Decimal
 
     Public Sub New()
         MyBase.New()
@@ -53,14 +53,6 @@ Public Class frmIar_ConsultarPerdidasDiaTot
             txtSuc.Text = ""
         End If
         Procesa_grid()
-
-        ' mMet 1 prints straight away and closes.
-        Select Case mMet
-            Case 0
-            Case 1
-                Imprimir_reporte()
-                Me.Close()
-        End Select
 
         Dim clase_resizeBoton = New claseResizeForm
         clase_resizeBoton.ResizeForm(Me, mWidht, mHeight)
@@ -151,11 +143,9 @@ Public Class frmIar_ConsultarPerdidasDiaTot
     ''' </summary>
     Private Sub Exhibe_totales()
         decTotNet = 0
-        decTotCto = 0
         decTotPer = 0
         For Each drvCdx As DataRowView In davCdx
             decTotNet = decTotNet + drvCdx("aNet")
-            decTotCto = decTotCto + drvCdx("aCto")
             decTotPer = decTotPer + drvCdx("aPer")
         Next
         If decTotNet = 0 Then
@@ -299,7 +289,6 @@ Public Class frmIar_ConsultarPerdidasDiaTot
         End If
 
         Dim frm = New frmIar_ImpReportes()
-        If mMet = 1 Then frm.WindowState = FormWindowState.Minimized
         frm.ShowDialog()
 
         strTipo = "R"
