@@ -17,7 +17,4 @@ Public Class clase_TextBoxDecimal
         MyBase.OnKeyPress(e)
     End Sub
 End Class
-
-Friend Module TextBoxDecimal
-End Module
 End Namespace

@@ -12,10 +12,4 @@ Public Class clase_TextBoxEntero
         MyBase.OnKeyPress(e)
     End Sub
 End Class
-
-Friend Module TextBoxEntero
-End Module
-
-Friend Module TextBoxEnteroControl
-End Module
 End Namespace

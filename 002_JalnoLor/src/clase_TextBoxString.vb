@@ -33,10 +33,4 @@ Public Class clase_TextBoxString
         MyBase.OnKeyPress(e)
     End Sub
 End Class
-
-Friend Module TextBoxString
-End Module
-
-Friend Module TextBoxStringControl
-End Module
 End Namespace

@@ -10,7 +10,4 @@ Public Class clase_TextBoxStringNup
         bolNup = True
     End Sub
 End Class
-
-Friend Module TextBoxStringNup
-End Module
 End Namespace

@@ -1,6 +1,6 @@
 ' Stand-in for the Crystal Reports viewer control (CrystalDecisions.Windows.Forms.CrystalReportViewer).
 ' Crystal Reports is a report renderer that can't be had here: the viewer shows the report given in
-' ReportSource (a report, or a cached report that makes one) as the text ReportDocument.ExportToDisk writes.
+' ReportSource as the text ReportDocument.ExportToDisk writes.
 Namespace CrystalDecisions.Windows.Forms
 
 Public Class CrystalReportViewer
@@ -24,18 +24,9 @@ Public Class CrystalReportViewer
         End Get
         Set(ByVal value As Object)
             objFuente = value
-            RefreshReport()
+            txtReporte.Text = CType(value, CrystalDecisions.CrystalReports.Engine.ReportDocument).Texto_Reporte()
         End Set
     End Property
-
-    Public Sub RefreshReport()
-        Dim rptDoc As CrystalDecisions.CrystalReports.Engine.ReportDocument = TryCast(objFuente, CrystalDecisions.CrystalReports.Engine.ReportDocument)
-
-        If rptDoc Is Nothing AndAlso TypeOf objFuente Is CrystalDecisions.ReportSource.ICachedReport Then
-            rptDoc = CType(objFuente, CrystalDecisions.ReportSource.ICachedReport).CreateReport()
-        End If
-        txtReporte.Text = If(rptDoc Is Nothing, "", rptDoc.Texto_Reporte())
-    End Sub
 End Class
 
 End Namespace

@@ -1,6 +1,6 @@
 ' Stand-in for the Crystal Reports engine (CrystalDecisions.CrystalReports.Engine). Crystal Reports is a
 ' report renderer that can't be had here, so this holds only the members the program's report classes
-' (cyr*.vb) call. A report keeps the data source and the parameter and formula values it is given;
+' (cyr*.vb) call. A report keeps the data source and the parameter values it is given;
 ' ExportToDisk writes them out as plain text (whatever the format asked for) so that a report can be read.
 Namespace CrystalDecisions.CrystalReports.Engine
 
@@ -27,7 +27,7 @@ Public Class ReportDocument
         End Get
     End Property
 
-    ' Takes a DataSet, DataTable or DataView.
+    ' Takes a DataSet or a DataView (a DataView with no table holds no rows).
     Public Sub SetDataSource(ByVal dataSet As Object)
         objDatos = dataSet
     End Sub
@@ -40,7 +40,7 @@ Public Class ReportDocument
         System.IO.File.WriteAllText(fileName, Texto_Reporte(), System.Text.Encoding.UTF8)
     End Sub
 
-    ' The report as text: its name, each parameter and formula as name=value, then each table's
+    ' The report as text: its name, each parameter as name=value, then each table's
     ' column names and rows, tab-separated; Windows line ends.
     Friend Function Texto_Reporte() As String
         Dim sbTexto As New System.Text.StringBuilder
@@ -50,17 +50,12 @@ Public Class ReportDocument
         For Each prmCampo As ParameterFieldDefinition In datDef.ParameterFields.lstCampos
             sbTexto.AppendLine(prmCampo.Name & "=" & Convert.ToString(prmCampo.Valor))
         Next
-        For Each fmlCampo As FormulaFieldDefinition In datDef.FormulaFields.lstCampos
-            sbTexto.AppendLine(fmlCampo.Name & "=" & fmlCampo.Text)
-        Next
 
         If TypeOf objDatos Is DataSet Then
             For Each tabDatos As DataTable In CType(objDatos, DataSet).Tables
                 lstVistas.Add(New DataView(tabDatos))
             Next
-        ElseIf TypeOf objDatos Is DataTable Then
-            lstVistas.Add(New DataView(CType(objDatos, DataTable)))
-        ElseIf TypeOf objDatos Is DataView Then
+        ElseIf TypeOf objDatos Is DataView AndAlso CType(objDatos, DataView).Table IsNot Nothing Then
             lstVistas.Add(CType(objDatos, DataView))
         End If
 
@@ -115,17 +110,10 @@ End Class
 
 Public Class DataDefinition
     Private ReadOnly prmDef As New ParameterFieldDefinitions
-    Private ReadOnly fmlDef As New FormulaFieldDefinitions
 
     Public ReadOnly Property ParameterFields() As ParameterFieldDefinitions
         Get
             Return prmDef
-        End Get
-    End Property
-
-    Public ReadOnly Property FormulaFields() As FormulaFieldDefinitions
-        Get
-            Return fmlDef
         End Get
     End Property
 End Class
@@ -165,37 +153,6 @@ Public Class ParameterFieldDefinitions
                 lstCampos.Add(prmCampo)
             End If
             Return prmCampo
-        End Get
-    End Property
-End Class
-
-Public Class FormulaFieldDefinition
-    Private ReadOnly strNombre As String
-
-    Friend Sub New(ByVal strNom As String)
-        strNombre = strNom
-    End Sub
-
-    Public ReadOnly Property Name() As String
-        Get
-            Return strNombre
-        End Get
-    End Property
-
-    Public Property Text() As String
-End Class
-
-Public Class FormulaFieldDefinitions
-    Friend ReadOnly lstCampos As New List(Of FormulaFieldDefinition)
-
-    Default Public ReadOnly Property Item(ByVal fieldName As String) As FormulaFieldDefinition
-        Get
-            Dim fmlCampo As FormulaFieldDefinition = lstCampos.Find(Function(f) String.Equals(f.Name, fieldName, StringComparison.OrdinalIgnoreCase))
-            If fmlCampo Is Nothing Then
-                fmlCampo = New FormulaFieldDefinition(fieldName)
-                lstCampos.Add(fmlCampo)
-            End If
-            Return fmlCampo
         End Get
     End Property
 End Class

@@ -15,11 +15,7 @@ Public Class RequestContext
 End Class
 
 Public Enum ExportFormatType
-    NoFormat = 0
-    WordForWindows = 3
-    Excel = 4
     PortableDocFormat = 5
-    Text = 9
 End Enum
 
 End Namespace

@@ -9,8 +9,9 @@ Public Class ZipForge
     Public Property FileName() As String
     Public Property BaseDir() As String
 
+    ' The program opens the backup only to read it (FileMode.Open).
     Public Sub OpenArchive(ByVal fileMode As FileMode)
-        zipArchivo = ZipFile.Open(FileName, If(fileMode = IO.FileMode.Open, ZipArchiveMode.Read, ZipArchiveMode.Update))
+        zipArchivo = ZipFile.OpenRead(FileName)
     End Sub
 
     ' Extracts under BaseDir, with the entry's path, each entry whose file name matches the mask
