@@ -6,11 +6,25 @@ Imports System.Reflection
 ''' the R1 consult screens that list and print what they saved.
 ''' </summary>
 Public Class CatalogosTests
+    Implements IDisposable
 
     Public Sub New()
         Preparar()
         modVecFac = Nothing
         ResponderMensajes(DialogResult.Yes)
+        Dispose()
+    End Sub
+
+    ''' <summary>Removes the rows the tests make, before and after each.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each strBorrar As String In {"OpeAlm WHERE OpeAlm_Clave IN ('091', '092', '097')", "OpeSuc WHERE OpeSuc_Cve IN ('095', '096')",
+                                         "OpeTip WHERE OpeTip_Cve = '0'", "OpeJus WHERE OpeJus_Cve = '00042'", "OpeCli WHERE OpeCli_Cve IN ('00042', '00043')",
+                                         "OpeIar WHERE OpeIar_Cve = '9799901'", "OpePos WHERE OpePos_Cve = '97'", "OpePlu WHERE OpePlu_Plu = '99901'"}
+            Ejecutar(modstrBDOpe, "DELETE FROM " & strBorrar)
+        Next
+        For Each strBorrar As String In {"CntCat WHERE CntCat_Clave LIKE '1199%'", "CntCec WHERE CntCec_Clave = '012'", "CntCatSat WHERE CntCatSat_Cve = '101.01'"}
+            Ejecutar(modstrBDCnt, "DELETE FROM " & strBorrar)
+        Next
     End Sub
 
     ''' <summary>Clicks a button of an old-style ToolBar, which has no PerformClick.</summary>
@@ -51,8 +65,6 @@ Public Class CatalogosTests
 
     <Fact>
     Public Sub A2_Almacenes()
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeAlm WHERE OpeAlm_Clave IN ('091', '092')")
-        Ejecutar(modstrBDCnt, "DELETE FROM CntCat WHERE CntCat_Clave LIKE '1199%'")
         For Each strCta As String In {"1199", "1199 0001", "1199 0001 0001"}
             Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre) VALUES (@p0, @p1)", strCta, "CUENTA " & strCta)
         Next
@@ -115,14 +127,10 @@ Public Class CatalogosTests
         Assert.DoesNotContain(Mensajes, Function(s) s.Contains("cuenta"))
         Assert.True(IsDBNull(Almacen("092").Rows(0)("OpeAlm_Cta")))
         frm.Close()
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeAlm WHERE OpeAlm_Clave = '092'")
     End Sub
 
     <Fact>
     Public Sub A2_Cuenta_contable_con_centros_de_costo()
-        Ejecutar(modstrBDCnt, "DELETE FROM CntCat WHERE CntCat_Clave LIKE '1199%'")
-        Ejecutar(modstrBDCnt, "DELETE FROM CntCec WHERE CntCec_Clave = '012'")
-        Ejecutar(modstrBDCnt, "DELETE FROM CntCatSat WHERE CntCatSat_Cve = '101.01'")
         Ejecutar(modstrBDCnt, "INSERT INTO CntCec VALUES ('012', 'CENTRO DOCE')")
         Ejecutar(modstrBDCnt, "INSERT INTO CntCatSat VALUES ('101.01', '2', 'CAJA', '2')")
         For Each strCta As String In {"1199", "1199 0001"}
@@ -163,8 +171,7 @@ Public Class CatalogosTests
 
     <Fact>
     Public Sub A3_Localizaciones()
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeSuc WHERE OpeSuc_Cve IN ('095', '096')")
-        If Leer(modstrBDOpe, "SELECT * FROM OpeTip").Rows.Count = 0 Then Ejecutar(modstrBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
+        Ejecutar(modstrBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
         ' The branches the licence allows: as many as there are now, plus the one the test adds.
         modCnr = Leer(modstrBDOpe, "SELECT * FROM OpeSuc WHERE OpeSuc_Cve <> '000'").Rows.Count.ToString
         Dim frm As New frmIar_AltaLoc
@@ -210,8 +217,6 @@ Public Class CatalogosTests
 
     <Fact>
     Public Sub A4_Conceptos_de_costo_justificado()
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeJus WHERE OpeJus_Cve = '00042'")
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeCli WHERE OpeCli_Cve IN ('00042', '00043')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeCli (OpeCli_Cve, OpeCli_Nom) VALUES ('00042', 'COMIDA DEL PERSONAL')")
         Dim frm As New frmIar_AltConcCtoJus
         frm.Show()
@@ -255,10 +260,6 @@ Public Class CatalogosTests
 
     <Fact>
     Public Sub R1_Tabla_de_interfase()
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeIar WHERE OpeIar_Cve = '9799901'")
-        Ejecutar(modstrBDOpe, "DELETE FROM OpePos WHERE OpePos_Cve = '97'")
-        Ejecutar(modstrBDOpe, "DELETE FROM OpePlu WHERE OpePlu_Plu = '99901'")
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeAlm WHERE OpeAlm_Clave = '097'")
         Ejecutar(modstrBDOpe, "INSERT INTO OpePos VALUES ('97', 'TERMINAL DE PRUEBA')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpePlu (OpePlu_Plu, OpePlu_Nom) VALUES ('99901', 'PLU DE PRUEBA')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeAlm VALUES ('097', 'ALMACEN DE BARRA', NULL, NULL, '0')")

@@ -1,9 +1,9 @@
 Imports System.IO
 
 ''' <summary>
-''' A6 Instalar venta: frmIar_AltInsVtaPdv toma el respaldo del día del punto de venta
-''' (BKaaaammdd.zip con BDPdv\BDPdvaaaammdd_Data.mdf), lo adjunta por el sustituto de SQL Server y
-''' registra la venta en BDOpe. Cada prueba hace su propio respaldo con sus filas.
+''' A6 Instalar venta: frmIar_AltInsVtaPdv takes the point of sale's day backup (BKyyyymmdd.zip
+''' with BDPdv\BDPdvyyyymmdd_Data.mdf), attaches it through the SQL Server stand-in and writes the
+''' sale into BDOpe. Each test makes its own backup from its own rows.
 ''' </summary>
 Public Class InstalarVentaTests
     Implements IDisposable
@@ -11,49 +11,58 @@ Public Class InstalarVentaTests
     Private ReadOnly strUnidad As String = Mid(CurDir(), 1, 2)
     Private ReadOnly datDia As New Date(2026, 3, 10)
 
+    ' Catálogos de la operación: terminal 61, localización 6, almacén 601, tipo 1, la tabla de
+    ' referencia del plu 61111, su receta 561111 (0.25 del insumo 100001 con 10% de desperdicio);
+    ' sin valores, las filas que la venta de las pruebas deja.
+    Private Shared ReadOnly strFilas As String()() = {
+        New String() {"OpePos", "OpePos_Cve = '61'", "'61', 'CAJA 61'"},
+        New String() {"OpeLoc", "OpeLoc_Cve = '6'", "'6', 'LOCAL 6'"},
+        New String() {"OpeAlm", "OpeAlm_Clave = '601'", "'601', 'ALMACEN 601', '', '', '0'"},
+        New String() {"OpeTip", "OpeTip_Cve = '1'", "'1', 'ALIMENTOS', 0, '', ''"},
+        New String() {"OpeIar", "OpeIar_Cve = '6161111'", "'6161111', '61', '61111', '601', '6', '11', '111', '0', '000'"},
+        New String() {"OpeRec", "OpeRec_Cve = '561111'", "'561111', 'ENSALADA', 'PZA', '', '', '', '', '', '1', '', 0, 116, 30, 0"},
+        New String() {"OpeCdx", "OpeCdx_Cve = '561111'", Nothing},
+        New String() {"OpeIns", "OpeIns_Cve IN ('100001', '100002')", Nothing},
+        New String() {"OpePlu", "OpePlu_Plu = '61111'", Nothing},
+        New String() {"OpePlu2", "OpePlu2_Plu = '61111'", Nothing},
+        New String() {"OpeVta", "OpeVta_Cve = '6161111'", Nothing},
+        New String() {"OpeVpl", "OpeVpl_Plu = '61111'", Nothing},
+        New String() {"OpeCta", "OpeCta_Cta = 'C1'", Nothing},
+        New String() {"OpeCua", "OpeCua_Alm = '601'", Nothing},
+        New String() {"OpeAnv", "OpeAnv_Loc = '6'", Nothing},
+        New String() {"OpeRot", "OpeRot_Fec IN ('20260310', '20260202', '20260203', '" & Format(Today, "yyyyMMdd") & "')", Nothing},
+        New String() {"OpeDoc", "OpeDoc_Cve = 'PRUEBAA6'", Nothing}}
+
     Public Sub New()
         Entorno.Preparar()
         mInstLoc = modSvrSql
+        Dispose()
         For Each strCarpeta As String In {"/TrfIar", "/SierraBDBak/Pdv", "/SierraDocs/Pdv"}
             Directory.CreateDirectory(strUnidad & strCarpeta)
         Next
-        Dispose()
-        ' Catálogos de la operación: terminal 61, localización 6, almacén 601, tipo 1, la tabla de
-        ' referencia del plu 61111, su receta 561111 (0.25 del insumo 100001 con 10% de desperdicio).
-        For Each strFila As String() In {
-            New String() {"OpePos", "OpePos_Cve = '61'", "'61', 'CAJA 61'"},
-            New String() {"OpeLoc", "OpeLoc_Cve = '6'", "'6', 'LOCAL 6'"},
-            New String() {"OpeAlm", "OpeAlm_Clave = '601'", "'601', 'ALMACEN 601', '', '', '0'"},
-            New String() {"OpeTip", "OpeTip_Cve = '1'", "'1', 'ALIMENTOS', 0, '', ''"},
-            New String() {"OpeIar", "OpeIar_Cve = '6161111'", "'6161111', '61', '61111', '601', '6', '11', '111', '0', '000'"},
-            New String() {"OpeRec", "OpeRec_Cve = '561111'", "'561111', 'ENSALADA', 'PZA', '', '', '', '', '', '1', '', 0, 116, 30, 0"},
-            New String() {"OpeCdx", "OpeCdx_Cve = '561111'", "'561111', '100001', 0.25, 10"}}
-            Ejecutar(modstrBDOpe, "DELETE FROM " & strFila(0) & " WHERE " & strFila(1))
-            If strFila(0) = "OpeCdx" Then
-                Ejecutar(modstrBDOpe, "INSERT INTO OpeCdx (OpeCdx_Cve, OpeCdx_Ins, OpeCdx_Vol, OpeCdx_Pde) VALUES (" & strFila(2) & ")")
-            Else
-                Ejecutar(modstrBDOpe, "INSERT INTO " & strFila(0) & " VALUES (" & strFila(2) & ")")
-            End If
+        For Each strFila As String() In strFilas
+            If strFila(2) IsNot Nothing Then Ejecutar(modstrBDOpe, "INSERT INTO " & strFila(0) & " VALUES (" & strFila(2) & ")")
         Next
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeIns WHERE OpeIns_Cve IN ('100001', '100002')")
+        Ejecutar(modstrBDOpe, "INSERT INTO OpeCdx (OpeCdx_Cve, OpeCdx_Ins, OpeCdx_Vol, OpeCdx_Pde) VALUES ('561111', '100001', 0.25, 10)")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeIns (OpeIns_Cve, OpeIns_Des, OpeIns_Pan, OpeIns_Upc, OpeIns_Iva) VALUES ('100001', 'LECHUGA', 20, '', '0')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeIns (OpeIns_Cve, OpeIns_Des, OpeIns_Pan, OpeIns_Upc, OpeIns_Iva) VALUES ('100002', 'REFRESCO', 8, '750100000001', '1')")
     End Sub
 
-    ''' <summary>Quita lo que dejan las pruebas: respaldos, la base desempacada y los reportes.</summary>
+    ''' <summary>Removes what the tests leave: their folders (backups, unpacked database, reports) and rows.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each strArchivo As String In Directory.GetFiles(strUnidad & "/SierraBDBak/Pdv", "BK*.zip").Concat(Directory.GetFiles(strUnidad & "/TrfIar", "BK*.zip"))
-            File.Delete(strArchivo)
+        ChDir(AppDomain.CurrentDomain.BaseDirectory)
+        For Each strCarpeta As String In {"/TrfIar", "/SierraBDBak", "/SierraDocs"}
+            If Directory.Exists(strUnidad & strCarpeta) Then Directory.Delete(strUnidad & strCarpeta, True)
         Next
-        If Directory.Exists(strUnidad & "/TrfIar/BDPdv") Then Directory.Delete(strUnidad & "/TrfIar/BDPdv", True)
-        For Each strArchivo As String In {"/TrfIar/order1.que", "/SierraDocs/Ivas.txt", "/SierraDocs/VentasNoRegEnCdx.txt"}
-            File.Delete(strUnidad & strArchivo)
+        For Each strFila As String() In strFilas
+            Ejecutar(modstrBDOpe, "DELETE FROM " & strFila(0) & " WHERE " & strFila(1))
         Next
+        Ejecutar(modstrBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = NULL, OpePrm_UltNumSuc = NULL WHERE OpePrm_Cve = '0001'")
     End Sub
 
     ''' <summary>
-    ''' La base del día del punto de venta: un archivo (el .mdf es SQLite para el sustituto) con las
-    ''' tablas de BDPdv.sql y una venta de dos ensaladas en la cuenta C1.
+    ''' The point of sale's day database: one file (the .mdf is SQLite for the stand-in) with the
+    ''' tables of BDPdv.sql and a sale of two salads on account C1.
     ''' </summary>
     Private Function BasePdv(ByVal strArchivo As String) As String
         Directory.CreateDirectory(Path.GetDirectoryName(strArchivo))
@@ -72,7 +81,7 @@ Public Class InstalarVentaTests
         Return strArchivo
     End Function
 
-    ''' <summary>El respaldo BKaaaammdd.zip del día en la carpeta de respaldos del Pdv.</summary>
+    ''' <summary>The day's backup BKyyyymmdd.zip in the Pdv backup folder.</summary>
     Private Sub Respaldo(ByVal datFecha As Date)
         Dim strDia As String = Format(datFecha, "yyyyMMdd")
         Dim strTemporal As String = Path.Combine(Path.GetTempPath(), "bk" & strDia)
@@ -86,7 +95,7 @@ Public Class InstalarVentaTests
         Directory.Delete(strTemporal, True)
     End Sub
 
-    ''' <summary>La pantalla como la abre su opción del menú, en la fecha dada.</summary>
+    ''' <summary>The screen as its menu item opens it, on the given date.</summary>
     Private Function Pantalla(ByVal datFecha As Date) As frmIar_AltInsVtaPdv
         Dim frm As New frmIar_AltInsVtaPdv
         frm.Show()
@@ -102,7 +111,6 @@ Public Class InstalarVentaTests
     <Fact>
     Public Sub Instalar_registra_la_venta_del_dia_desde_su_respaldo()
         Respaldo(datDia)
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", Format(datDia, "yyyyMMdd"))
         ResponderMensajes()
         Dim frm As frmIar_AltInsVtaPdv = Pantalla(datDia)
         frm.InstalarToolStripButton.PerformClick()
@@ -167,12 +175,9 @@ Public Class InstalarVentaTests
         Dim datSinCardex As Date = New Date(2026, 2, 2), datConCardex As Date = New Date(2026, 2, 3)
         For Each datFecha As Date In {datSinCardex, datConCardex}
             Dim strFecha As String = Format(datFecha, "yyyyMMdd")
-            Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", strFecha)
-            Ejecutar(modstrBDOpe, "DELETE FROM OpeRot WHERE OpeRot_Fec = @p0", strFecha)
             Ejecutar(modstrBDOpe, "INSERT INTO OpeAnv VALUES (@p0, '6', '1', '601', 1, 1, 2, 200, 32, 0, 55, 0, 0, '000')", strFecha)
             Ejecutar(modstrBDOpe, "INSERT INTO OpeRot VALUES (@p0, '1', 1, 1, 100, 0)", strFecha)
         Next
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeDoc WHERE OpeDoc_Cve = 'PRUEBAA6'")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeDoc (OpeDoc_Cve, OpeDoc_Tip, OpeDoc_Fec) VALUES ('PRUEBAA6', 'V', @p0)", Format(datConCardex, "yyyyMMdd"))
         ResponderMensajes(DialogResult.Yes)
         Dim frm As frmIar_AltInsVtaPdv = Pantalla(datDia)
@@ -196,7 +201,6 @@ Public Class InstalarVentaTests
         Catch ex As Exception
         End Try
         Ejecutar("master", "EXEC sp_attach_db 'BDPdv', '" & strBase & "'")
-        Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", Format(Today, "yyyyMMdd"))
         Try
             ResponderMensajes()
             Dim frm As frmIar_AltInsVtaPdv = Pantalla(datDia)

@@ -15,10 +15,8 @@ Public Class RegistrarCardexTests
         modVecFac = StrDup(250, "0")
         mMesAud = StrDup(12, "0")
         modCveCli = "00001"
-        For Each strTabla As String In {"OpeMov", "OpeDoc", "OpeCua", "OpeIns", "OpeAlm", "OpeSuc", "OpeIva", "OpePrm"}
-            Entorno.Ejecutar(strBDOpe, "DELETE FROM " & strTabla)
-        Next
-        Entorno.Ejecutar(strBDOpe, "INSERT INTO OpePrm (OpePrm_Cve, OpePrm_FecVta, OpePrm_UltNumSuc) VALUES ('0001', @p0, @p1)",
+        Vaciar()
+        Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = @p0, OpePrm_UltNumSuc = @p1 WHERE OpePrm_Cve = '0001'",
                          datVenta, If(bolConVenta, "001", ""))
         Entorno.Ejecutar(strBDOpe, "INSERT INTO OpeSuc (OpeSuc_Cve, OpeSuc_Nom) VALUES ('001', 'SUCURSAL CENTRO')")
         Entorno.Ejecutar(strBDOpe, "INSERT INTO OpeIva (OpeIva_Clave, OpeIva_Por) VALUES ('1', 16)")
@@ -40,8 +38,17 @@ Public Class RegistrarCardexTests
         End If
     End Sub
 
-    ''' <summary>The screen makes the log folder SierraDocs\Pdv on the working folder's drive.</summary>
+    ''' <summary>The tables the day and its posting fill, emptied.</summary>
+    Private Shared Sub Vaciar()
+        For Each strTabla As String In {"OpeMov", "OpeDoc", "OpeCua", "OpeIns", "OpeAlm", "OpeSuc", "OpeIva"}
+            Entorno.Ejecutar(strBDOpe, "DELETE FROM " & strTabla)
+        Next
+    End Sub
+
+    ''' <summary>Removes the test's rows, the day it set and the log folder SierraDocs\Pdv that the screen makes.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        Vaciar()
+        Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = NULL, OpePrm_UltNumSuc = NULL WHERE OpePrm_Cve = '0001'")
         Dim strPath As String = Mid(CurDir(), 1, 2) & "\SierraDocs"
         If IO.Directory.Exists(strPath) Then IO.Directory.Delete(strPath, True)
     End Sub

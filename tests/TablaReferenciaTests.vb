@@ -112,6 +112,11 @@ Public Class TablaReferenciaTests
             Assert.Equal("CAJA PRUEBA", frm.lblPos.Text)
 
             ' Lookups hand their key back.
+            AlAbrir("frmIar_ConsultaPlus", Sub(f) Elegir(f, "aPlu", "12345"))
+            frm.mnuPlu.PerformClick()
+            Assert.Equal("12345", frm.txtPlu.Text)
+            frm.txtPlu.Text = ""
+            modClavePlu = ""
             AlAbrir("frmIar_ConsultarPlusRec", Sub(f) Elegir(f, "aPlu", "12345"))
             frm.mnuConRegFal.PerformClick()
             Assert.Equal("12345", frm.txtPlu.Text)

@@ -256,8 +256,8 @@ Partial Public Class frmIar_AltInsVtaPdv
             strFechaBk = dtpFecha.Value.Year & Format(dtpFecha.Value.Month, "00") & Format(dtpFecha.Value.Day, "00")
             strBKaaaammdd = "BK" & strFechaBk & ".zip"
             strFechag = Format(dtpFecha.Value.Date, "yyyyMMdd")
-            ' Order matters: old files are cleared, the day's backup is copied, then unpacked, and
-            ' only then validated.
+            ' Order matters: old files are cleared, the day's backup is copied, unpacked and
+            ' attached, and only then validated.
             Borrar_archivos()
             Copia_BKmmddaaaa()
             Descompacta_Bk()

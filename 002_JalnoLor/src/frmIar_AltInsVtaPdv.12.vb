@@ -7,9 +7,9 @@ Partial Public Class frmIar_AltInsVtaPdv
 
 #Region "Respaldo del día"
     ''' <summary>
-    ''' Deja en TrfIar el respaldo del día (strBKaaaammdd) desde la carpeta de respaldos del Pdv;
-    ''' si no está ahí, lo trae del servidor de la localización. Sin respaldo, bolExisteArch queda
-    ''' en False y bolErrTransf en True.
+    ''' Copies the day's backup (strBKaaaammdd) from the Pdv backup folder to TrfIar, fetching it
+    ''' first from the location's server when the folder lacks it. With no backup, bolExisteArch
+    ''' ends False and bolErrTransf True.
     ''' </summary>
     Private Sub Copia_BKmmddaaaa()
         ProcesoTraer_archivos()
@@ -523,8 +523,8 @@ Partial Public Class frmIar_AltInsVtaPdv
     End Sub
 
     ''' <summary>
-    ''' La venta de hoy se toma de la base del Pdv en línea (sin respaldo), por eso se permite la
-    ''' fecha de hoy; al quitarla vuelve el rango de fechas de siempre.
+    ''' Today's sale is read from the live Pdv database (no backup), so today's date is allowed;
+    ''' unchecked, the usual date range comes back.
     ''' </summary>
     Private Sub chkVtaHoy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkVtaHoy.CheckedChanged
         If chkVtaHoy.Checked Then

@@ -595,7 +595,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' El doble clic sube el registro a los campos para cambiarlo o borrarlo.
+    ''' A double click brings the row up into the fields, to change or delete it.
     ''' </summary>
     Private Sub grdCdx_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdCdx.DoubleClick
         If grdCdx.CurrentRowIndex <> -1 Then
@@ -684,7 +684,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Corre strBus con @Cve = strClave; si halla el registro pone en lblDes su columna strCol.
+    ''' Runs strBus with @Cve = strClave; when a row is found its column strCol goes to lblDes.
     ''' </summary>
     Private Function Leer_Clave(ByVal strClave As String, ByVal lblDes As Label, ByVal strCol As String) As Boolean
         Leer_Clave = False
@@ -724,7 +724,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Graba los plus que dejó Cargar_plus en davPlus (super, categoría o subcategoría).
+    ''' Saves the plus that Cargar_plus left in davPlus (a super, category or subcategory).
     ''' </summary>
     Private Sub Grabar_Plus()
         For intI = 0 To davPlus.Count - 1
@@ -735,8 +735,8 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Graba strCvePlu con el almacén de txtAlm para la terminal txtPos, o para todas las
-    ''' terminales con chkTodPos. Una clave ya registrada se reemplaza (cambio).
+    ''' Saves strCvePlu with the warehouse in txtAlm for terminal txtPos, or for every terminal
+    ''' with chkTodPos. A key already saved is replaced (a change).
     ''' </summary>
     Private Sub Grabar_plu()
         Leer_Alm()
@@ -809,7 +809,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Carga en davPlus lo que pide strPlus.
+    ''' Loads into davPlus the rows strPlus asks for.
     ''' </summary>
     Private Sub Cargar_plus()
         Try
@@ -870,8 +870,8 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Cuenta los plus de cinco caracteres (no 9) que tienen receta: la clave de la receta es el
-    ''' plu con un 5 adelante (01234 da 501234). Informa cuántos quedan sin receta.
+    ''' Counts the five-character plus (not 9) that have a recipe, whose key is the plu with a 5
+    ''' in front (01234 gives 501234), and reports how many have none.
     ''' </summary>
     Private Sub Verifica_Plus()
         strPlus = "SELECT * FROM vwPlu WHERE aLen = " & PreparaStr(5)
@@ -912,7 +912,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Devuelve "" si se conecta a BDPdv; si no, el mensaje del error.
+    ''' Returns "" when BDPdv connects, otherwise the error message.
     ''' </summary>
     Public Function PruebaConexion_BDPdv(Optional ByVal UserName As String = "", _
      Optional ByVal Password As String = "", Optional ByVal DataSource As String = "") _
@@ -938,8 +938,8 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' El programa del punto de venta exporta su catálogo de plus a \Pos\PLUtoCSV.csv, que se
-    ''' copia a la carpeta de la interfase.
+    ''' The point of sale's program exports its plu catalog to \Pos\PLUtoCSV.csv, which is copied
+    ''' to the interface folder.
     ''' </summary>
     Private Sub Crear_AscB()
         ChDir(mstrPathIar)
@@ -963,8 +963,8 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Columnas fijas del archivo: plu 1-5, nombre corto 7-18, nombre 20-43, precios en centavos
-    ''' 45-51, 53-59 y 82-88. La primera línea es el encabezado.
+    ''' Fixed columns of the file: plu 1-5, short name 7-18, name 20-43, prices in cents 45-51,
+    ''' 53-59 and 82-88. The first line is the header.
     ''' </summary>
     Private Sub Crear_Catalogo_plus()
         Calcular_registrosAscB()
@@ -1012,8 +1012,8 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Catálogo de plus de la vista vwPlu de BDPdv: todos a OpePlu2; a OpePlu solo los de cinco
-    ''' caracteres que no empiezan con 888, 889, 89 ni 9 y con aMod "0".
+    ''' Plu catalog from BDPdv's vwPlu: all go to OpePlu2; to OpePlu only those of five characters
+    ''' not starting with 888, 889, 89 or 9 and with aMod "0".
     ''' </summary>
     Private Sub Crear_Catalogo_plusPdv()
         Try
@@ -1058,7 +1058,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Ejecuta strDatos en su propia conexión; muestra el error y no lo propaga.
+    ''' Runs strDatos on its own connection; an error is shown, not passed on.
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
@@ -1076,7 +1076,7 @@ Partial Public Class frmIar_AltTabRef
     End Sub
 
     ''' <summary>
-    ''' Ejecuta strDatos con sus parámetros en cnnBDOpe, que el llamador dejó abierta.
+    ''' Runs strDatos with its parameters on cnnBDOpe, which the caller left open.
     ''' </summary>
     Private Sub Actualiza_datos2(ByVal ParamArray parDatos() As SqlParameter)
         Try

@@ -3,8 +3,8 @@ Option Explicit On
 Imports System.Data.SqlClient
 Namespace JalnoLor
 ''' <summary>
-''' Alta de terminales del punto de venta (OpePos: clave de dos dígitos y nombre), en la forma de
-''' frmIar_AltaAlmacen. La terminal grabada o consultada queda en modClavePos.
+''' Registers the point of sale's terminals (OpePos: a two-digit key and a name), in the form of
+''' frmIar_AltaAlmacen. The terminal saved or looked up is left in modClavePos.
 ''' </summary>
 Public Class frmIar_AltaTerminalesPos
     Private claExhibeLogo As New claseExhibeLogo
@@ -132,8 +132,8 @@ Public Class frmIar_AltaTerminalesPos
     End Sub
 
     ''' <summary>
-    ''' Llena el nombre desde OpePos y deja en bolExistePos si la terminal ya existe, lo que
-    ''' decide entre UPDATE e INSERT.
+    ''' Fills the name from OpePos and sets bolExistePos when the terminal exists, which decides
+    ''' between UPDATE and INSERT.
     ''' </summary>
     Private Sub Leer_Pos()
         strPos = "SELECT * FROM OpePos WHERE OpePos_Cve = @Cve"
@@ -188,8 +188,8 @@ Public Class frmIar_AltaTerminalesPos
     End Sub
 
     ''' <summary>
-    ''' Corre strPos con @Cve = txtCve; bolExistePos dice si regresó un registro y strDesPos
-    ''' guarda su segunda columna.
+    ''' Runs strPos with @Cve = txtCve; bolExistePos tells whether a row came back and strDesPos
+    ''' keeps its second column.
     ''' </summary>
     Private Sub Existe_Pos()
         Try
@@ -214,7 +214,7 @@ Public Class frmIar_AltaTerminalesPos
     End Sub
 
     ''' <summary>
-    ''' Ejecuta strDatos con sus parámetros en su propia conexión; muestra el error y no lo propaga.
+    ''' Runs strDatos with its parameters on its own connection; an error is shown, not passed on.
     ''' </summary>
     Private Sub Actualiza_datos(ByVal ParamArray parDatos() As SqlParameter)
         Try

@@ -344,7 +344,8 @@ Public Class frmIar_ConsultaPlus
         mSub = intSub
         mPlu = intPlu
 
-        If grdIns.CurrentRowIndex = -1 Then Exit Sub
+        ' Bajo Mono un grid vacío reporta la fila 0 y no -1; fijarla sin renglones falla.
+        If grdIns.CurrentRowIndex = -1 Or davIns.Count = 0 Then Exit Sub
         grdIns.CurrentRowIndex = 0
         grdIns.Select(grdIns.CurrentRowIndex)
     End Sub

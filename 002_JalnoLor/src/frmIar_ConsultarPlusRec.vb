@@ -3,9 +3,9 @@ Option Explicit On
 Imports System.Data.SqlClient
 Namespace JalnoLor
 ''' <summary>
-''' Consulta de plus de cinco caracteres sin receta (la receta de un plu es el plu con un 5
-''' adelante en OpeRec), o, con strPosFal, de los plus que faltan en la tabla de referencia de
-''' esa terminal. El plu elegido regresa en modClavePlu.
+''' Lookup of the five-character plus with no recipe (a plu's recipe is the plu with a 5 in front
+''' in OpeRec) or, with strPosFal, of the plus missing from that terminal's reference table. The
+''' plu picked comes back in modClavePlu.
 ''' </summary>
 Public Class frmIar_ConsultarPlusRec
 

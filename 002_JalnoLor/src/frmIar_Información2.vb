@@ -1,6 +1,6 @@
 Namespace JalnoLor
 ''' <summary>
-''' Ayuda de los procesos diarios de la interfase: Instalar venta y Registrar en cardex.
+''' Help on the interface's daily processes: Instalar venta and Registrar en cardex.
 ''' </summary>
 Public Class frmIar_Información2
     Inherits System.Windows.Forms.Form
