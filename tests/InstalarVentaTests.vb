@@ -111,6 +111,7 @@ Public Class InstalarVentaTests
     <Fact>
     Public Sub Instalar_registra_la_venta_del_dia_desde_su_respaldo()
         Respaldo(datDia)
+        Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", Format(datDia, "yyyyMMdd"))
         ResponderMensajes()
         Dim frm As frmIar_AltInsVtaPdv = Pantalla(datDia)
         frm.InstalarToolStripButton.PerformClick()
@@ -175,6 +176,8 @@ Public Class InstalarVentaTests
         Dim datSinCardex As Date = New Date(2026, 2, 2), datConCardex As Date = New Date(2026, 2, 3)
         For Each datFecha As Date In {datSinCardex, datConCardex}
             Dim strFecha As String = Format(datFecha, "yyyyMMdd")
+            Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", strFecha)
+            Ejecutar(modstrBDOpe, "DELETE FROM OpeRot WHERE OpeRot_Fec = @p0", strFecha)
             Ejecutar(modstrBDOpe, "INSERT INTO OpeAnv VALUES (@p0, '6', '1', '601', 1, 1, 2, 200, 32, 0, 55, 0, 0, '000')", strFecha)
             Ejecutar(modstrBDOpe, "INSERT INTO OpeRot VALUES (@p0, '1', 1, 1, 100, 0)", strFecha)
         Next
@@ -201,6 +204,7 @@ Public Class InstalarVentaTests
         Catch ex As Exception
         End Try
         Ejecutar("master", "EXEC sp_attach_db 'BDPdv', '" & strBase & "'")
+        Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", Format(Today, "yyyyMMdd"))
         Try
             ResponderMensajes()
             Dim frm As frmIar_AltInsVtaPdv = Pantalla(datDia)

@@ -551,24 +551,8 @@ Partial Public Class frmIar_AltTabRef
         Procesa_grid()
     End Sub
 
-    Private Sub txtPos_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPos.KeyDown
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
-            If Len(txtPos.Text) <> 0 Then
-                txtPos.Text = StrDup(2 - Len(txtPos.Text), "0") & txtPos.Text
-            Else
-                txtPos.Focus()
-            End If
-        End If
-    End Sub
-
     Private Sub txtPlu_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPlu.TextChanged
         Procesa_grid()
-    End Sub
-
-    Private Sub txtPlu_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPlu.KeyDown
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
-            Proceso_plu()
-        End If
     End Sub
 
     Private Sub txtAlm_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAlm.TextChanged
@@ -582,29 +566,6 @@ Partial Public Class frmIar_AltTabRef
             txtAlm.Focus()
         End If
         Procesa_grid()
-    End Sub
-
-    Private Sub txtAlm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtAlm.KeyDown
-        If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
-            If Len(txtAlm.Text) <> 0 Then
-                txtAlm.Text = StrDup(3 - Len(txtAlm.Text), "0") & txtAlm.Text
-            Else
-                txtAlm.Focus()
-            End If
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' A double click brings the row up into the fields, to change or delete it.
-    ''' </summary>
-    Private Sub grdCdx_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdCdx.DoubleClick
-        If grdCdx.CurrentRowIndex <> -1 Then
-            txtPos.Text = davCdx.Item(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
-            txtPlu.Text = davCdx.Item(grdCdx.CurrentRowIndex)("aPlu").ToString.Trim
-            txtAlm.Text = davCdx.Item(grdCdx.CurrentRowIndex)("aAlm").ToString.Trim
-            chkSta.Checked = (davCdx.Item(grdCdx.CurrentRowIndex)("aSta").ToString.Trim = "1")
-            Proceso_plu()
-        End If
     End Sub
 
     Private Sub Proceso_plu()
