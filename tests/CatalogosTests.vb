@@ -28,10 +28,6 @@ Public Class CatalogosTests
     End Sub
 
     ''' <summary>Clicks a button of an old-style ToolBar, which has no PerformClick.</summary>
-    Private Shared Sub Pulsar(ByVal tba As ToolBar, ByVal intBoton As Integer)
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tba, {New ToolBarButtonClickEventArgs(tba.Buttons(intBoton))})
-    End Sub
-
     Private Shared Sub Tecla(ByVal ctl As Control, ByVal k As Keys)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(k)})
     End Sub
@@ -74,20 +70,20 @@ Public Class CatalogosTests
 
         ' Alta: name required, then the ledger account must exist in BDCnt at its last level.
         frm.txtCve.Text = "091"
-        Pulsar(frm.tbaPrincipal, 8)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
         Assert.Equal("Este campo requiere información", frm.ErrorProv.GetError(frm.txtDesc))
         frm.txtDesc.Text = "ALMACEN DE PRUEBA"
-        Pulsar(frm.tbaPrincipal, 8)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
         frm.txtCc1.Text = "9999"
         Assert.Contains(Mensajes, Function(s) s.Contains("No existe la cuenta contable"))
         Assert.Contains(Mensajes, Function(s) s.Contains("No existe la cuenta de mayor 9999"))
         Assert.Equal(0, Almacen("091").Rows.Count)
         frm.txtCc1.Text = "1199"
         frm.txtCc2.Text = "0001"
-        Pulsar(frm.tbaPrincipal, 8)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
         Assert.Contains(Mensajes, Function(s) s.Contains("Solo se permiten cuentas contables de último nivel"))
         frm.txtCc3.Text = "0001"
-        Pulsar(frm.tbaPrincipal, 8)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
         Assert.Equal("1199 0001 0001", Almacen("091").Rows(0)("OpeAlm_Cta").ToString.Trim)
         Assert.Equal("CUENTA 1199 0001 0001", Almacen("091").Rows(0)("OpeAlm_Nom").ToString.Trim)
 
@@ -96,7 +92,7 @@ Public Class CatalogosTests
         Assert.Equal("ALMACEN DE PRUEBA", frm.txtDesc.Text)
         Assert.Equal("CUENTA 1199 0001 0001", frm.lblSub2.Text)
         frm.txtDesc.Text = "ALMACEN CAMBIADO"
-        Pulsar(frm.tbaPrincipal, 8)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
         Assert.Equal("ALMACEN CAMBIADO", Almacen("091").Rows(0)("OpeAlm_Desc").ToString.Trim)
 
         ' R1 Almacenes lists and prints it.
@@ -110,7 +106,7 @@ Public Class CatalogosTests
         modStaRep = 0
 
         frm.txtCve.Text = "091"
-        Pulsar(frm.tbaPrincipal, 12)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 12)
         Assert.Contains(Mensajes, Function(s) s.Contains("Desea borrar el registro?"))
         Assert.Equal(0, Almacen("091").Rows.Count)
         frm.Close()
@@ -123,7 +119,7 @@ Public Class CatalogosTests
         Assert.Contains("Inactivada", frm.lblMsgBD.Text)
         frm.txtCve.Text = "092"
         frm.txtDesc.Text = "SIN CUENTA"
-        Pulsar(frm.tbaPrincipal, 8)
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
         Assert.DoesNotContain(Mensajes, Function(s) s.Contains("cuenta"))
         Assert.True(IsDBNull(Almacen("092").Rows(0)("OpeAlm_Cta")))
         frm.Close()
@@ -283,7 +279,7 @@ Public Class CatalogosTests
         Dim frmAlm As New frmIar_AltaAlmacen
         frmAlm.Show()
         frmAlm.txtCve.Text = "097"
-        Pulsar(frmAlm.tbaPrincipal, 12)
+        Entorno.PulsarBoton(frmAlm.tbaPrincipal, 12)
         Assert.Contains(Mensajes, Function(s) s.Contains("asignada en la tabla de referencia"))
         Assert.Equal(1, Almacen("097").Rows.Count)
         frmAlm.Close()

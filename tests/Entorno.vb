@@ -125,6 +125,11 @@ Public Module Entorno
         Next
     End Sub
 
+    ''' <summary>Clicks button intBoton of a ToolBar, as the user does.</summary>
+    Public Sub PulsarBoton(ByVal tba As ToolBar, ByVal intBoton As Integer)
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tba, {New ToolBarButtonClickEventArgs(tba.Buttons(intBoton))})
+    End Sub
+
     ''' <summary>Lets the forms shown with Show run their pending events.</summary>
     Public Sub Esperar(Optional ByVal intMs As Integer = 200)
         Dim datFin As Date = Now.AddMilliseconds(intMs)

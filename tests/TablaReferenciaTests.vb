@@ -42,10 +42,6 @@ Public Class TablaReferenciaTests
         Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controles(c)))
     End Function
 
-    Private Shared Sub Boton(ByVal tba As ToolBar, ByVal intBoton As Integer)
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tba, {New ToolBarButtonClickEventArgs(tba.Buttons(intBoton))})
-    End Sub
-
     Private Shared Function Valor(ByVal strSql As String, ByVal ParamArray objValores() As Object) As String
         Dim datTabla As DataTable = Leer(modstrBDOpe, strSql, objValores)
         Return If(datTabla.Rows.Count = 0, "", datTabla.Rows(0)(0).ToString.Trim)
@@ -60,15 +56,15 @@ Public Class TablaReferenciaTests
         Try
             frm.txtCve.Text = "98"
             frm.txtDesc.Text = "CAJA NOVENTA Y OCHO"
-            Boton(frm.tbaPrincipal, 4)
+            Entorno.PulsarBoton(frm.tbaPrincipal, 4)
             Assert.Equal("CAJA NOVENTA Y OCHO", Valor("SELECT OpePos_Des FROM OpePos WHERE OpePos_Cve = @p0", "98"))
             frm.txtCve.Text = "98"
             Assert.Equal("CAJA NOVENTA Y OCHO", frm.txtDesc.Text)
             frm.txtDesc.Text = "CAJA 98"
-            Boton(frm.tbaPrincipal, 4)
+            Entorno.PulsarBoton(frm.tbaPrincipal, 4)
             Assert.Equal("CAJA 98", Valor("SELECT OpePos_Des FROM OpePos WHERE OpePos_Cve = @p0", "98"))
             frm.txtCve.Text = "98"
-            Boton(frm.tbaPrincipal, 8)
+            Entorno.PulsarBoton(frm.tbaPrincipal, 8)
             Assert.Equal("", Valor("SELECT OpePos_Cve FROM OpePos WHERE OpePos_Cve = @p0", "98"))
         Finally
             frm.Close()
@@ -104,7 +100,7 @@ Public Class TablaReferenciaTests
                                                     Dim frmPos As frmIar_AltaTerminalesPos = CType(f, frmIar_AltaTerminalesPos)
                                                     frmPos.txtCve.Text = "97"
                                                     frmPos.txtDesc.Text = "CAJA PRUEBA"
-                                                    Boton(frmPos.tbaPrincipal, 4)
+                                                    Entorno.PulsarBoton(frmPos.tbaPrincipal, 4)
                                                     frmPos.Close()
                                                 End Sub)
             frm.mnuAltPos.PerformClick()
