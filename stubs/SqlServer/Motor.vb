@@ -1,11 +1,11 @@
 ' Sustituto de SQL Server (que aqui no se puede tener), su motor: cada sentencia va a SQLite (Mono.Data.Sqlite), un archivo por
-' base de datos en la carpeta de datos. Aqui estan las sentencias que SQLite no tiene (ALTER TABLE
-' ALTER COLUMN / DROP CONSTRAINT, procedimientos almacenados, sp_attach_db, DBCC CHECKIDENT, USE ...)
-' y el tipo de cada columna del resultado, sacado del tipo declarado.
+' base de datos en la carpeta de datos. Aqui estan las sentencias que SQLite no tiene (CREATE/DROP DATABASE,
+' ALTER TABLE ADD / ALTER COLUMN / DROP CONSTRAINT, procedimientos almacenados, sp_attach_db / sp_detach_db,
+' DBCC CHECKIDENT, TRUNCATE) y el tipo de cada columna del resultado, sacado del tipo declarado.
 
 Friend Class claColumna
     Public Nombre As String
-    Public Tipo As String       ' char, varchar, int, bit, dec, flt, datetime, bin
+    Public Tipo As String       ' char, varchar, int, dec, flt, datetime, bin
     Public Largo As Integer     ' caracteres (char/varchar, -1 = max), bytes (int, flt)
     Public Precision As Byte = 38
     Public Escala As Byte
@@ -16,7 +16,6 @@ Friend Class claResultado
     Public Filas As New List(Of Object())
     Public Cuenta As Long = -1
     Public Comando As Integer
-    Public BaseNueva As String
 End Class
 
 Friend Class claErrorSql
@@ -30,7 +29,6 @@ End Class
 
 Friend Class claEstado
     Public Base As String = "master"
-    Public SoloFormato As Boolean
 End Class
 
 Module modMotor
@@ -39,7 +37,6 @@ Module modMotor
     Public ReadOnly objCandado As New Object
     Private ReadOnly dicAdjuntas As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly dicConexiones As New Dictionary(Of String, SqliteConnection)(StringComparer.OrdinalIgnoreCase)
-    Private ReadOnly dicTexto As New Dictionary(Of String, HashSet(Of String))(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly dicEsquema As New Dictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly bolTraza As Boolean = Environment.GetEnvironmentVariable("SQLSERVER_TRAZA") = "1"
 
@@ -73,28 +70,13 @@ Module modMotor
 
     Private Sub CierraBase(ByVal strBase As String)
         If dicConexiones.ContainsKey(strBase) Then dicConexiones(strBase).Close() : dicConexiones.Remove(strBase)
-        dicTexto.Remove(strBase) : dicEsquema.Remove(strBase)
+        dicEsquema.Remove(strBase)
     End Sub
 
     Public Sub CreaBase(ByVal strBase As String)
         If Existe(strBase) AndAlso strBase.ToLowerInvariant() <> "master" Then Throw New claErrorSql(1801, "Database '" & strBase & "' already exists. Choose a different database name.")
         Conexion(strBase)
     End Sub
-
-    ' Nombres de las columnas de texto de la base (para traducir + a ||).
-    Private Function ColumnasTexto(ByVal strBase As String) As HashSet(Of String)
-        Dim hs As HashSet(Of String) = Nothing
-        If dicTexto.TryGetValue(strBase, hs) Then Return hs
-        hs = New HashSet(Of String)
-        For Each strTabla As String In Lista(strBase, "SELECT name FROM sqlite_master WHERE type = 'table'")
-            For Each objFila As Object() In Filas(strBase, "PRAGMA table_info(""" & strTabla & """)")
-                Dim strTipo As String = CStr(objFila(2)).ToLowerInvariant()
-                If strTipo.Contains("char") OrElse strTipo.Contains("text") Then hs.Add(CStr(objFila(1)).ToLowerInvariant())
-            Next
-        Next
-        dicTexto(strBase) = hs
-        Return hs
-    End Function
 
     Private Function Filas(ByVal strBase As String, ByVal strSql As String) As List(Of Object())
         Dim lst As New List(Of Object())
@@ -119,17 +101,16 @@ Module modMotor
         End Using
     End Sub
 
-    ' Ejecuta un lote; los resultados hasta el error quedan en la lista.
+    ' Ejecuta un lote (una sentencia); los resultados hasta el error quedan en la lista.
     Public Function EjecutaLote(ByVal est As claEstado, ByVal strLote As String, ByVal dicParam As Dictionary(Of String, Object),
                                 ByRef errSql As claErrorSql) As List(Of claResultado)
         Dim lstResultados As New List(Of claResultado)
         errSql = Nothing
         SyncLock objCandado
             Try
-                For Each lst As List(Of claToken) In Divide(strLote)
-                    If bolTraza Then Console.Error.WriteLine("[" & est.Base & "] " & Texto(lst))
-                    Sentencia(est, lst, dicParam, lstResultados)
-                Next
+                Dim lst As List(Of claToken) = Recorta(Lexico(strLote))
+                If bolTraza Then Console.Error.WriteLine("[" & est.Base & "] " & Texto(lst))
+                Sentencia(est, lst, dicParam, lstResultados)
             Catch ex As claErrorSql
                 errSql = ex
             Catch ex As SqliteException
@@ -170,23 +151,14 @@ Module modMotor
         Dim str1 As String = If(lstPal.Count > 1, lstPal(1).Palabra, "")
         Dim res As New claResultado
         Select Case str0
-            Case "use"
-                If Not Existe(lstPal(1).Nombre) Then Throw New claErrorSql(911, "Database '" & lstPal(1).Nombre & "' does not exist. Make sure that the name is entered correctly.")
-                est.Base = lstPal(1).Nombre
-                res.BaseNueva = est.Base
-            Case "set"
-                If str1 = "fmtonly" Then est.SoloFormato = lstPal(2).Es("on")
-            Case "print", "declare"
-            Case "begin", "commit", "rollback"
-                If Not est.SoloFormato Then Ejecuta(est.Base, str0.ToUpperInvariant())
             Case "create", "alter", "drop"
                 Definicion(est, lstPal, lst, str0, str1)
-            Case "exec", "execute"
-                If Not est.SoloFormato Then Exec(est, lstPal, dicParam, lstResultados) : Return
+            Case "exec"
+                Exec(est, lstPal, lstResultados) : Return
             Case "dbcc"
                 ' DBCC CHECKIDENT(tabla, RESEED, n)
-                Dim strTabla As String = If(lstPal(3).Tipo = "s"c, lstPal(3).Cadena, lstPal(3).Nombre)
-                Dim strValor As String = If(lstPal.Count > 7, lstPal(7).Texto, "0")
+                Dim strTabla As String = lstPal(3).Nombre
+                Dim strValor As String = lstPal(7).Texto
                 Dim cnn As SqliteConnection = Conexion(est.Base)
                 Using cmd As New SqliteCommand("UPDATE sqlite_sequence SET seq = " & strValor & " WHERE name = @t COLLATE NOCASE", cnn)
                     cmd.Parameters.AddWithValue("@t", strTabla)
@@ -197,13 +169,9 @@ Module modMotor
                 End Using
             Case "truncate"
                 Ejecuta(est.Base, "DELETE FROM """ & lstPal(2).Nombre & """")
-                Try
-                    Ejecuta(est.Base, "DELETE FROM sqlite_sequence WHERE name = '" & lstPal(2).Nombre & "' COLLATE NOCASE")
-                Catch ex As SqliteException
-                End Try
             Case Else
                 If str0 = "insert" Then lst = SinIdentidad(est.Base, lst)
-                res = Consulta(est, Compara(est.Base, Traduce(lst, ColumnasTexto(est.Base))), dicParam)
+                res = Consulta(est, Compara(est.Base, Traduce(lst)), dicParam)
                 Select Case str0
                     Case "insert" : res.Comando = &HC3
                     Case "update" : res.Comando = &HC5
@@ -219,7 +187,6 @@ Module modMotor
     Private Function SinIdentidad(ByVal strBase As String, ByVal lst As List(Of claToken)) As List(Of claToken)
         Dim lstPal As List(Of claToken) = lst.Where(Function(t) t.Tipo <> "e"c).ToList()
         Dim i As Integer = If(lstPal.Count > 1 AndAlso lstPal(1).Es("into"), 2, 1)
-        If lstPal.Count > i + 2 AndAlso lstPal(i).Es("dbo") AndAlso lstPal(i + 1).EsOp(".") Then i += 2
         If lstPal.Count < i + 3 OrElse Not lstPal(i + 1).Es("values") OrElse Not lstPal(i + 2).EsOp("(") Then Return lst
         Dim intAbre As Integer = lst.IndexOf(lstPal(i + 2))
         Dim intValores As Integer = Comas(lst.GetRange(intAbre + 1, Cierra(lst, intAbre) - intAbre - 1)).Count
@@ -266,7 +233,7 @@ Module modMotor
                 Continue For
             End If
             Dim col As claColumna = TipoDeExpresion(strBase, Texto(lst.GetRange(intIni, intFin - intIni + 1)), Fuentes(strSql), 0)
-            If col Is Nothing OrElse Not {"int", "dec", "flt", "bit"}.Contains(col.Tipo) Then Continue For
+            If col Is Nothing OrElse Not {"int", "dec", "flt"}.Contains(col.Tipo) Then Continue For
             lst(v) = New claToken("w"c, "CAST(" & lst(v).Texto & " AS NUMERIC)")
             bolCambio = True
         Next
@@ -277,7 +244,6 @@ Module modMotor
     Private Function Consulta(ByVal est As claEstado, ByVal strSql As String, ByVal dicParam As Dictionary(Of String, Object)) As claResultado
         Dim res As New claResultado
         If bolTraza Then Console.Error.WriteLine("  sqlite> " & strSql)
-        If est.SoloFormato AndAlso Not strSql.TrimStart().StartsWith("select", StringComparison.OrdinalIgnoreCase) Then Return res
         Using cmd As New SqliteCommand(strSql, Conexion(est.Base))
             If dicParam IsNot Nothing Then
                 For Each kv As KeyValuePair(Of String, Object) In dicParam
@@ -304,7 +270,7 @@ Module modMotor
                     For i As Integer = 0 To dar.FieldCount - 1
                         obj(i) = LeeValor(dar, i)
                     Next
-                    If Not est.SoloFormato Then res.Filas.Add(obj)
+                    res.Filas.Add(obj)
                 End While
                 res.Columnas = New List(Of claColumna)
                 For i As Integer = 0 To dar.FieldCount - 1
@@ -348,8 +314,6 @@ Module modMotor
         If obj Is Nothing OrElse IsDBNull(obj) Then Return DBNull.Value
         If TypeOf obj Is DateTime Then Return CType(obj, DateTime).ToString(strFormatoFecha, CultureInfo.InvariantCulture)
         If TypeOf obj Is Decimal Then Return CDbl(obj)
-        If TypeOf obj Is Boolean Then Return If(CBool(obj), 1L, 0L)
-        If TypeOf obj Is Guid Then Return obj.ToString()
         Return obj
     End Function
 
@@ -360,22 +324,14 @@ Module modMotor
         Dim intN As Integer = If(m.Groups(2).Success, CInt(Math.Min(CLng(m.Groups(2).Value), Integer.MaxValue)), 1)
         Dim col As New claColumna
         Select Case m.Groups(1).Value
-            Case "char", "nchar" : col.Tipo = "char" : col.Largo = intN
-            Case "varchar", "nvarchar", "sysname" : col.Tipo = "varchar" : col.Largo = If(intN > 4000, -1, intN)
-            Case "text", "ntext", "uniqueidentifier" : col.Tipo = "varchar" : col.Largo = -1
+            Case "char" : col.Tipo = "char" : col.Largo = intN
+            Case "varchar" : col.Tipo = "varchar" : col.Largo = intN
+            Case "text" : col.Tipo = "varchar" : col.Largo = -1
             Case "int", "integer" : col.Tipo = "int" : col.Largo = 4
-            Case "smallint" : col.Tipo = "int" : col.Largo = 2
-            Case "tinyint" : col.Tipo = "int" : col.Largo = 1
-            Case "bigint" : col.Tipo = "int" : col.Largo = 8
-            Case "bit" : col.Tipo = "bit" : col.Largo = 1
-            Case "decimal", "numeric"
+            Case "decimal"
                 col.Tipo = "dec" : col.Precision = CByte(If(m.Groups(2).Success, intN, 18)) : col.Escala = CByte(If(m.Groups(3).Success, CInt(m.Groups(3).Value), 0))
-            Case "money" : col.Tipo = "dec" : col.Precision = 19 : col.Escala = 4
-            Case "smallmoney" : col.Tipo = "dec" : col.Precision = 10 : col.Escala = 4
-            Case "float", "double" : col.Tipo = "flt" : col.Largo = 8
-            Case "real" : col.Tipo = "flt" : col.Largo = 4
-            Case "datetime", "smalldatetime", "date", "datetime2" : col.Tipo = "datetime"
-            Case "image", "varbinary", "binary", "blob" : col.Tipo = "bin" : col.Largo = -1
+            Case "datetime" : col.Tipo = "datetime"
+            Case "image" : col.Tipo = "bin" : col.Largo = -1
             Case Else : Return Nothing
         End Select
         Return col
@@ -395,7 +351,6 @@ Module modMotor
         Next
         For Each lstItem As List(Of claToken) In Comas(lst.GetRange(intSel + 1, intFin - intSel - 1))
             Dim lstSin As List(Of claToken) = lstItem.Where(Function(t) t.Tipo <> "e"c).ToList()
-            If lstSin.Count > 0 AndAlso lstSin(0).Es("distinct", "all") Then lstSin.RemoveAt(0)
             If lstSin.Count = 0 Then Continue For
             Dim strAlias As String = lstSin(lstSin.Count - 1).Nombre
             Dim intExpr As Integer = lstSin.Count
@@ -460,9 +415,8 @@ Module modMotor
             If colIn IsNot Nothing AndAlso colIn.Tipo = "dec" Then colIn.Precision = 38
             Return colIn
         End If
-        If Text.RegularExpressions.Regex.IsMatch(e, "^(count|month|year|day|len|charindex)\s*\(") Then Return New claColumna With {.Tipo = "int", .Largo = 4}
-        If e.Contains("'") OrElse e.Contains("||") OrElse Text.RegularExpressions.Regex.IsMatch(e, "\b(izquierda|derecha|substring|substr|upper|lower|ltrim|rtrim|replace|space)\s*\(") Then Return New claColumna With {.Tipo = "varchar", .Largo = 4000}
-        If Text.RegularExpressions.Regex.IsMatch(e, "^(fecha|getdate)\s*\(") Then Return New claColumna With {.Tipo = "datetime"}
+        If Text.RegularExpressions.Regex.IsMatch(e, "^(count|month|len)\s*\(") Then Return New claColumna With {.Tipo = "int", .Largo = 4}
+        If e.Contains("'") OrElse Text.RegularExpressions.Regex.IsMatch(e, "\b(izquierda|substring)\s*\(") Then Return New claColumna With {.Tipo = "varchar", .Largo = 4000}
         If e.Contains(" as blob") Then Return New claColumna With {.Tipo = "bin", .Largo = -1}
         If e.StartsWith("varp") Then Return New claColumna With {.Tipo = "flt", .Largo = 8}
         m = Text.RegularExpressions.Regex.Match(e, "^-?\d+(?:\.(\d*))?$")
@@ -516,7 +470,6 @@ Module modMotor
                     Return If(str.Length >= col.Largo, str.Substring(0, col.Largo), str.PadRight(col.Largo))
                 Case "varchar" : Return If(TypeOf obj Is Byte(), Encoding.UTF8.GetString(CType(obj, Byte())), Convert.ToString(obj, CultureInfo.InvariantCulture))
                 Case "int" : Return Convert.ToInt64(obj, CultureInfo.InvariantCulture)
-                Case "bit" : Return Convert.ToBoolean(obj, CultureInfo.InvariantCulture)
                 Case "dec" : Return Math.Round(Convert.ToDecimal(obj, CultureInfo.InvariantCulture), col.Escala, MidpointRounding.AwayFromZero)
                 Case "flt" : Return Convert.ToDouble(obj, CultureInfo.InvariantCulture)
                 Case "datetime"
@@ -532,8 +485,7 @@ Module modMotor
     ' CREATE / ALTER / DROP.
     Private Sub Definicion(ByVal est As claEstado, ByVal lstPal As List(Of claToken), ByVal lst As List(Of claToken), ByVal str0 As String, ByVal str1 As String)
         Dim strBase As String = est.Base
-        If est.SoloFormato Then Return
-        dicTexto.Remove(strBase) : dicEsquema.Remove(strBase)
+        dicEsquema.Remove(strBase)
         If str1 = "database" Then
             Dim strNombre As String = lstPal(2).Nombre
             If str0 = "create" Then CreaBase(strNombre) : Return
@@ -545,44 +497,35 @@ Module modMotor
                 Return
             End If
         End If
-        If str1 = "proc" OrElse str1 = "procedure" Then
-            Dim strNombre As String = NombreObjeto(lstPal, 2)
+        If str1 = "procedure" Then
             Ejecuta(strBase, "CREATE TABLE IF NOT EXISTS _proc (nombre TEXT PRIMARY KEY COLLATE NOCASE, parametros TEXT, cuerpo TEXT)")
-            If str0 = "drop" Then Ejecuta(strBase, "DELETE FROM _proc WHERE nombre = '" & strNombre & "'") : Return
-            Procedimiento(strBase, strNombre, lst)
+            Procedimiento(strBase, NombreObjeto(lstPal, 2), lst)
             Return
         End If
         If str1 = "table" AndAlso str0 = "create" Then
             Dim strNombre As String = Nothing
-            Dim lstPartes As List(Of List(Of claToken)) = PartesTabla(Expresiones(lst, Nothing), strNombre)
+            Dim lstPartes As List(Of List(Of claToken)) = PartesTabla(lst, strNombre)
             Ejecuta(strBase, TablaSqlite(strNombre, lstPartes))
             Disparadores(strBase, strNombre)
             Return
         End If
         If str1 = "table" AndAlso str0 = "alter" Then AlterTable(strBase, lst) : Return
-        If str1 = "view" AndAlso str0 = "alter" Then
-            Ejecuta(strBase, "DROP VIEW IF EXISTS """ & NombreObjeto(lstPal, 2) & """")
-            Dim lstNueva As New List(Of claToken)(lst)
-            lstNueva(lstNueva.IndexOf(lstPal(0))) = New claToken("w"c, "CREATE")
-            Ejecuta(strBase, Traduce(lstNueva, ColumnasTexto(strBase)))
-            Return
-        End If
-        Ejecuta(strBase, Traduce(lst, ColumnasTexto(strBase)))
-        dicTexto.Remove(strBase) : dicEsquema.Remove(strBase)
+        Ejecuta(strBase, Traduce(lst))
+        dicEsquema.Remove(strBase)
     End Sub
 
-    ' Nombre de un objeto a partir de la posicion i, sin dbo.
+    ' Nombre de un objeto a partir de la posicion i, sin dbo. ("[dbo].[sp_CliPorIns]").
     Private Function NombreObjeto(ByVal lstPal As List(Of claToken), ByVal i As Integer) As String
         If lstPal(i).Es("dbo") AndAlso lstPal(i + 1).EsOp(".") Then i += 2
         Return lstPal(i).Nombre
     End Function
 
-    ' Triggers que guardan las fechas en una sola forma (yyyy-MM-dd HH:mm:ss).
+    ' Triggers que guardan las fechas en una sola forma (yyyy-MM-dd HH:mm:ss); se rehacen tras ALTER TABLE.
     Private Sub Disparadores(ByVal strBase As String, ByVal strTabla As String)
         Ejecuta(strBase, "DROP TRIGGER IF EXISTS ""_fi_" & strTabla & """; DROP TRIGGER IF EXISTS ""_fu_" & strTabla & """")
         Dim lstFechas As New List(Of String)
         For Each objFila As Object() In Filas(strBase, "PRAGMA table_info(""" & strTabla & """)")
-            If Text.RegularExpressions.Regex.IsMatch(CStr(objFila(2)), "^\s*(datetime|smalldatetime|date|datetime2)\b", Text.RegularExpressions.RegexOptions.IgnoreCase) Then lstFechas.Add("""" & CStr(objFila(1)) & """")
+            If CStr(objFila(2)).StartsWith("datetime") Then lstFechas.Add("""" & CStr(objFila(1)) & """")
         Next
         If lstFechas.Count = 0 Then Return
         Dim strCuerpo As String = " BEGIN UPDATE """ & strTabla & """ SET " & String.Join(", ", lstFechas.Select(Function(c) c & " = fecha(" & c & ")")) & " WHERE rowid = NEW.rowid; END"
@@ -590,55 +533,35 @@ Module modMotor
         Ejecuta(strBase, "CREATE TRIGGER ""_fu_" & strTabla & """ AFTER UPDATE OF " & String.Join(", ", lstFechas) & " ON """ & strTabla & """" & strCuerpo)
     End Sub
 
-    ' ALTER TABLE t ADD a tipo, b tipo / ALTER COLUMN / DROP CONSTRAINT / DROP COLUMN.
+    ' ALTER TABLE t ADD a tipo / ALTER COLUMN a tipo / DROP CONSTRAINT PK_t.
     Private Sub AlterTable(ByVal strBase As String, ByVal lst As List(Of claToken))
-        Dim lstTodo As List(Of claToken) = Expresiones(lst, Nothing)
-        Dim lstSin As List(Of claToken) = lstTodo.Where(Function(t) t.Tipo <> "e"c).ToList()
+        Dim lstSin As List(Of claToken) = lst.Where(Function(t) t.Tipo <> "e"c).ToList()
         Dim strTabla As String = lstSin(2).Nombre
         Dim strAccion As String = lstSin(3).Palabra
-        Dim lstResto As List(Of claToken) = Recorta(lstTodo.Skip(lstTodo.IndexOf(lstSin(3)) + 1).ToList())
+        Dim lstResto As List(Of claToken) = Recorta(lst.Skip(lst.IndexOf(lstSin(3)) + 1).ToList())
         If strAccion = "add" Then
-            If lstResto.Count > 0 AndAlso lstResto(0).Es("column") Then lstResto = Recorta(lstResto.Skip(1).ToList())
-            For Each lstParte As List(Of claToken) In Comas(lstResto)
-                If EsRestriccion(lstParte) Then
-                    If lstParte.Any(Function(t) t.Es("primary")) Then Reconstruye(strBase, strTabla, Sub(l) l.Add(Texto(lstParte)))
-                    Continue For
-                End If
-                Dim strIdent As String = Nothing
-                Dim strDef As String = Columna(lstParte, strIdent)
-                Dim strMin As String = strDef.ToLowerInvariant()
-                If strIdent IsNot Nothing OrElse (strMin.Contains("not null") AndAlso Not strMin.Contains("default")) Then
-                    Reconstruye(strBase, strTabla, Sub(l) l.Add(strDef))
-                Else
-                    Ejecuta(strBase, "ALTER TABLE """ & strTabla & """ ADD COLUMN " & strDef)
-                End If
-            Next
+            Ejecuta(strBase, "ALTER TABLE """ & strTabla & """ ADD COLUMN " & Columna(lstResto))
         ElseIf strAccion = "alter" Then
-            If lstResto(0).Es("column") Then lstResto = Recorta(lstResto.Skip(1).ToList())
+            lstResto = Recorta(lstResto.Skip(1).ToList())      ' COLUMN
             Dim strCol As String = lstResto(0).Palabra
-            Dim strIdent As String = Nothing
-            Dim strDef As String = Columna(lstResto, strIdent)
+            Dim strDef As String = Columna(lstResto)
             Reconstruye(strBase, strTabla, Sub(l)
                                                Dim i As Integer = l.FindIndex(Function(s) Lexico(s)(0).Palabra = strCol)
                                                If i < 0 Then Throw New claErrorSql(4924, "ALTER TABLE ALTER COLUMN failed because column '" & strCol & "' does not exist in table '" & strTabla & "'.")
                                                l(i) = strDef
                                            End Sub)
-        ElseIf strAccion = "drop" AndAlso lstResto(0).Es("constraint") Then
-            Dim strRes As String = lstResto(Sig(lstResto, 0)).Palabra
+        Else
+            ' DROP CONSTRAINT de la llave primaria: "PRIMARY KEY (col)" o PRIMARY KEY en la definicion de la columna.
             Reconstruye(strBase, strTabla, Sub(l)
-                                               Dim i As Integer = l.FindIndex(Function(s) Lexico(s).Where(Function(t) t.Tipo <> "e"c).Take(2).Last().Palabra = strRes AndAlso s.Trim().StartsWith("constraint", StringComparison.OrdinalIgnoreCase))
-                                               If i < 0 AndAlso strRes.StartsWith("pk") Then i = l.FindIndex(Function(s) s.Trim().StartsWith("primary", StringComparison.OrdinalIgnoreCase))
+                                               Dim i As Integer = l.FindIndex(Function(s) EsRestriccion(Recorta(Lexico(s))))
                                                If i >= 0 Then
                                                    l.RemoveAt(i)
-                                               ElseIf strRes.StartsWith("pk") Then
-                                                   ' PRIMARY KEY en la definicion de la columna.
+                                               Else
                                                    For k As Integer = 0 To l.Count - 1
                                                        If l(k).IndexOf("AUTOINCREMENT", StringComparison.OrdinalIgnoreCase) < 0 Then l(k) = Text.RegularExpressions.Regex.Replace(l(k), "\bprimary\s+key\b", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
                                                    Next
                                                End If
                                            End Sub)
-        Else
-            Ejecuta(strBase, "ALTER TABLE """ & strTabla & """ " & Texto(lstSin.Skip(3).Select(Function(t) New claToken(t.Tipo, t.Texto & " "))))
         End If
         Disparadores(strBase, strTabla)
     End Sub
@@ -674,79 +597,37 @@ Module modMotor
         End Try
     End Sub
 
-    ' CREATE PROCEDURE nombre @p tipo [= defecto], ... AS cuerpo: se guarda en _proc.
+    ' CREATE / ALTER PROCEDURE nombre @p [AS] tipo, ... AS sentencia: se guarda en _proc.
     Private Sub Procedimiento(ByVal strBase As String, ByVal strNombre As String, ByVal lst As List(Of claToken))
         ' El AS del cuerpo (no el de "@p AS tipo").
         Dim intAs As Integer = -1
         For i As Integer = 0 To lst.Count - 1
             If lst(i).Es("as") AndAlso Not lst(Ant(lst, i)).Tipo = "v"c Then intAs = i : Exit For
         Next
-        Dim lstParam As New List(Of String)
-        For Each lstParte As List(Of claToken) In Comas(lst.GetRange(0, intAs).SkipWhile(Function(t) t.Tipo <> "v"c).ToList())
-            If lstParte.Count = 0 OrElse lstParte(0).Tipo <> "v"c Then Continue For
-            Dim intIgual As Integer = lstParte.FindIndex(Function(t) t.EsOp("="))
-            lstParam.Add(lstParte(0).Texto & If(intIgual >= 0, vbTab & lstParte(Sig(lstParte, intIgual)).Texto, ""))
-        Next
-        Dim lstCuerpo As List(Of claToken) = Recorta(lst.Skip(intAs + 1).ToList())
-        If lstCuerpo.Count > 0 AndAlso lstCuerpo(0).Es("begin") AndAlso lstCuerpo(lstCuerpo.Count - 1).Es("end") Then lstCuerpo = Recorta(lstCuerpo.GetRange(1, lstCuerpo.Count - 2))
+        Dim lstParam As List(Of String) = lst.GetRange(0, intAs).Where(Function(t) t.Tipo = "v"c).Select(Function(t) t.Texto).ToList()
         Using cmd As New SqliteCommand("INSERT OR REPLACE INTO _proc (nombre, parametros, cuerpo) VALUES (@n, @p, @c)", Conexion(strBase))
             cmd.Parameters.AddWithValue("@n", strNombre)
             cmd.Parameters.AddWithValue("@p", String.Join(vbLf, lstParam))
-            cmd.Parameters.AddWithValue("@c", Texto(lstCuerpo))
+            cmd.Parameters.AddWithValue("@c", Texto(Recorta(lst.Skip(intAs + 1).ToList())))
             cmd.ExecuteNonQuery()
         End Using
     End Sub
 
-    Private Function Valor(ByVal lst As List(Of claToken), ByVal dicParam As Dictionary(Of String, Object)) As Object
-        Dim tok As claToken = lst(0)
-        If tok.EsOp("-") AndAlso lst.Count > 1 Then tok = New claToken("n"c, "-" & lst(Sig(lst, 0)).Texto)
-        Select Case tok.Tipo
-            Case "s"c : Return tok.Cadena
-            Case "n"c
-                If tok.Texto.Contains(".") Then Return Double.Parse(tok.Texto, CultureInfo.InvariantCulture)
-                Return Long.Parse(tok.Texto, CultureInfo.InvariantCulture)
-            Case "v"c
-                Dim obj As Object = Nothing
-                If dicParam IsNot Nothing Then
-                    For Each kv As KeyValuePair(Of String, Object) In dicParam
-                        If String.Equals(kv.Key, tok.Texto, StringComparison.OrdinalIgnoreCase) Then obj = kv.Value
-                    Next
-                End If
-                Return If(obj, DBNull.Value)
-            Case Else : Return DBNull.Value
-        End Select
-    End Function
-
-    ' EXEC de sp_attach_db, sp_detach_db o de un procedimiento guardado.
-    Public Sub Exec(ByVal est As claEstado, ByVal lstPal As List(Of claToken), ByVal dicParam As Dictionary(Of String, Object),
-                    ByVal lstResultados As List(Of claResultado))
+    ' EXEC [dbo.]nombre 'valor', ...: sp_attach_db, sp_detach_db o un procedimiento guardado.
+    Private Sub Exec(ByVal est As claEstado, ByVal lstPal As List(Of claToken), ByVal lstResultados As List(Of claResultado))
         Dim i As Integer = 1
         If lstPal(i).Es("dbo") AndAlso lstPal(i + 1).EsOp(".") Then i += 2
         Dim strNombre As String = lstPal(i).Nombre
-        Dim lstArgs As New List(Of KeyValuePair(Of String, Object))
-        If lstPal.Count > i + 1 Then
-            For Each lstArg As List(Of claToken) In Comas(lstPal.Skip(i + 1).ToList())
-                If lstArg.Count >= 3 AndAlso lstArg(0).Tipo = "v"c AndAlso lstArg(1).EsOp("=") Then
-                    lstArgs.Add(New KeyValuePair(Of String, Object)(lstArg(0).Texto, Valor(lstArg.Skip(2).ToList(), dicParam)))
-                ElseIf lstArg.Count > 0 Then
-                    lstArgs.Add(New KeyValuePair(Of String, Object)(Nothing, Valor(lstArg, dicParam)))
-                End If
-            Next
-        End If
-        EjecutaProc(est, strNombre, lstArgs, lstResultados)
-    End Sub
-
-    Public Sub EjecutaProc(ByVal est As claEstado, ByVal strNombre As String, ByVal lstArgs As List(Of KeyValuePair(Of String, Object)),
-                           ByVal lstResultados As List(Of claResultado))
+        Dim lstArgs As List(Of String) = lstPal.Skip(i + 1).Where(Function(t) t.Tipo = "s"c).Select(Function(t) t.Cadena).ToList()
         Select Case strNombre.ToLowerInvariant()
             Case "sp_attach_db"
-                Dim strBase As String = CStr(lstArgs(0).Value)
-                Dim strRuta As String = CStr(lstArgs(1).Value).Replace("\", "/")
+                Dim strBase As String = lstArgs(0)
+                Dim strRuta As String = lstArgs(1).Replace("\", "/")
                 If Existe(strBase) Then Throw New claErrorSql(1801, "Database '" & strBase & "' already exists. Choose a different database name.")
                 If Not File.Exists(strRuta) Then Throw New claErrorSql(5120, "Unable to open the physical file """ & strRuta & """. Operating system error 2: ""2(The system cannot find the file specified.)"".")
                 dicAdjuntas(strBase) = Path.GetFullPath(strRuta)
             Case "sp_detach_db"
-                Dim strBase As String = CStr(lstArgs(0).Value)
+                Dim strBase As String = lstArgs(0)
                 If Not dicAdjuntas.ContainsKey(strBase) AndAlso Not Existe(strBase) Then Throw New claErrorSql(15010, "The database '" & strBase & "' does not exist. Supply a valid database name.")
                 CierraBase(strBase)
                 dicAdjuntas.Remove(strBase)
@@ -763,23 +644,13 @@ Module modMotor
                 Catch ex As SqliteException
                 End Try
                 If lstFila Is Nothing OrElse lstFila.Count = 0 Then Throw New claErrorSql(2812, "Could not find stored procedure '" & strNombre & "'.")
+                ' Los valores van por posicion.
                 Dim dicProc As New Dictionary(Of String, Object)
-                Dim k As Integer = 0
-                For Each strParam As String In CStr(lstFila(0)(0)).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim arr() As String = strParam.Split(vbTab(0))
-                    Dim obj As Object = If(arr.Length > 1, Valor(Lexico(arr(1)), Nothing), DBNull.Value)
-                    Dim kvNom = lstArgs.FirstOrDefault(Function(a) String.Equals(a.Key, arr(0), StringComparison.OrdinalIgnoreCase))
-                    If kvNom.Key IsNot Nothing Then
-                        obj = kvNom.Value
-                    ElseIf k < lstArgs.Count AndAlso lstArgs(k).Key Is Nothing Then
-                        obj = lstArgs(k).Value
-                    End If
-                    dicProc(arr(0)) = obj
-                    k += 1
+                Dim arrParam() As String = CStr(lstFila(0)(0)).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                For k As Integer = 0 To arrParam.Length - 1
+                    dicProc(arrParam(k)) = If(k < lstArgs.Count, CObj(lstArgs(k)), DBNull.Value)
                 Next
-                For Each lst As List(Of claToken) In Divide(CStr(lstFila(0)(1)))
-                    Sentencia(est, lst, dicProc, lstResultados)
-                Next
+                Sentencia(est, Lexico(CStr(lstFila(0)(1))), dicProc, lstResultados)
                 Return
         End Select
         lstResultados.Add(New claResultado)

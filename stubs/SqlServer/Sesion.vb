@@ -33,10 +33,6 @@ Friend Class claSesion
                         Dim ms As New MemoryStream
                         Done(ms, &HFD, &H20, 0, 0)
                         Envia(ms)
-                    Case Else
-                        Dim ms As New MemoryStream
-                        Done(ms, &HFD, 0, 0, 0)
-                        Envia(ms)
                 End Select
             Loop
         Catch ex As IOException
@@ -224,13 +220,8 @@ Friend Class claSesion
     Private Sub Rpc(ByVal arr() As Byte)
         Dim intPos As Integer = BitConverter.ToInt32(arr, 0)
         Dim intLargo As Integer = BitConverter.ToUInt16(arr, intPos) : intPos += 2
-        Dim strProc As String
-        If intLargo = &HFFFF Then
-            Dim intId As Integer = BitConverter.ToUInt16(arr, intPos) : intPos += 2
-            strProc = If(intId = 10, "sp_executesql", "#" & intId)
-        Else
-            strProc = Encoding.Unicode.GetString(arr, intPos, intLargo * 2) : intPos += intLargo * 2
-        End If
+        ' El procedimiento (por numero o por nombre) es sp_executesql, el unico que manda el SqlClient.
+        intPos += If(intLargo = &HFFFF, 2, intLargo * 2)
         intPos += 2     ' OptionFlags
         Dim lstParam As New List(Of KeyValuePair(Of String, Object))
         While intPos < arr.Length AndAlso arr(intPos) <> &H80 AndAlso arr(intPos) <> &HFF
@@ -239,46 +230,28 @@ Friend Class claSesion
             intPos += 1     ' StatusFlags
             lstParam.Add(New KeyValuePair(Of String, Object)(strNom, LeeParametro(arr, intPos)))
         End While
+        ' sp_executesql: el texto, la declaracion de los parametros y sus valores.
         Dim errSql As claErrorSql = Nothing
-        Dim lst As New List(Of claResultado)
-        If strProc.ToLowerInvariant() = "sp_executesql" Then
-            Dim dicParam As New Dictionary(Of String, Object)
-            For i As Integer = 2 To lstParam.Count - 1
-                dicParam(lstParam(i).Key) = lstParam(i).Value
-            Next
-            lst = EjecutaLote(est, CStr(lstParam(0).Value), dicParam, errSql)
-        Else
-            SyncLock objCandado
-                Try
-                    EjecutaProc(est, strProc, lstParam.Select(Function(p) New KeyValuePair(Of String, Object)(If(p.Key = "", Nothing, p.Key), p.Value)).ToList(), lst)
-                Catch ex As claErrorSql
-                    errSql = ex
-                Catch ex As Exception
-                    errSql = New claErrorSql(50000, ex.Message)
-                End Try
-            End SyncLock
-        End If
-        Responde(lst, errSql, True)
+        Dim dicParam As New Dictionary(Of String, Object)
+        For i As Integer = 2 To lstParam.Count - 1
+            dicParam(lstParam(i).Key) = lstParam(i).Value
+        Next
+        Responde(EjecutaLote(est, CStr(lstParam(0).Value), dicParam, errSql), errSql, True)
     End Sub
 
-    ' TYPE_INFO y valor de un parametro RPC.
+    ' TYPE_INFO y valor de un parametro RPC: los tipos que manda el SqlClient para los valores del programa
+    ' (Integer, Date, Decimal, String y SqlDbType.Char).
     Private Function LeeParametro(ByVal arr() As Byte, ByRef p As Integer) As Object
         Dim bytTipo As Byte = arr(p) : p += 1
         Select Case bytTipo
-            Case &H30, &H32, &H34, &H38, &H3A, &H3B, &H3C, &H3D, &H3E, &H7A, &H7F     ' largo fijo
-                Dim intCan As Integer = If(bytTipo = &H30 OrElse bytTipo = &H32, 1, If(bytTipo = &H34, 2, If(bytTipo = &H38 OrElse bytTipo = &H3A OrElse bytTipo = &H3B OrElse bytTipo = &H7A, 4, 8)))
-                Dim bytN As Byte = If(bytTipo = &H32, &H68, If(bytTipo = &H3B OrElse bytTipo = &H3E, &H6D, If(bytTipo = &H3C OrElse bytTipo = &H7A, &H6E, If(bytTipo = &H3A OrElse bytTipo = &H3D, &H6F, &H26))))
-                Dim obj As Object = ValorFijo(bytN, arr, p, intCan)
-                p += intCan
-                Return obj
-            Case &H26, &H68, &H6D, &H6E, &H6F, &H24                                  ' BYTELEN
+            Case &H26, &H6F                                                           ' INTN, DATETIMEN
                 p += 1
                 Dim intCan As Integer = arr(p) : p += 1
                 If intCan = 0 Then Return DBNull.Value
-                Dim obj As Object = If(bytTipo = &H24, New Guid(arr.Skip(p).Take(16).ToArray()), ValorFijo(bytTipo, arr, p, intCan))
+                Dim obj As Object = ValorFijo(bytTipo, arr, p, intCan)
                 p += intCan
                 Return obj
-            Case &H6A, &H6C                                                           ' DECIMALN, NUMERICN
+            Case &H6C                                                                 ' NUMERICN
                 p += 1
                 Dim bytEscala As Byte = arr(p + 1) : p += 2
                 Dim intCan As Integer = arr(p) : p += 1
@@ -288,25 +261,9 @@ Friend Class claSesion
                 Dim decValor As New Decimal(BitConverter.ToInt32(arrMag, 0), BitConverter.ToInt32(arrMag, 4), BitConverter.ToInt32(arrMag, 8), arr(p) = 0, bytEscala)
                 p += intCan
                 Return decValor
-            Case &H28, &H29, &H2A, &H2B                                               ' DATE, TIME, DATETIME2, DATETIMEOFFSET
-                Dim bytEscala As Byte = 0
-                If bytTipo <> &H28 Then bytEscala = arr(p) : p += 1
-                Dim intCan As Integer = arr(p) : p += 1
-                If intCan = 0 Then Return DBNull.Value
-                Dim arrV(7) As Byte
-                Dim intHora As Integer = If(bytTipo = &H28, 0, If(bytEscala <= 2, 3, If(bytEscala <= 4, 4, 5)))
-                Array.Copy(arr, p, arrV, 0, intHora)
-                Dim lngHora As Long = BitConverter.ToInt64(arrV, 0)
-                Dim arrD(3) As Byte
-                Dim intDia As Integer = 0
-                If bytTipo <> &H29 Then Array.Copy(arr, p + intHora, arrD, 0, 3) : intDia = BitConverter.ToInt32(arrD, 0)
-                p += intCan
-                Dim datValor As DateTime = New DateTime(1, 1, 1).AddDays(intDia).AddTicks(lngHora * CLng(Math.Pow(10, 7 - bytEscala)))
-                Return datValor
-            Case &HA5, &HA7, &HAD, &HAF, &HE7, &HEF                                  ' USHORTLEN
+            Case &HAF, &HE7                                                           ' BIGCHAR, NVARCHAR
                 Dim intMax As Integer = BitConverter.ToUInt16(arr, p) : p += 2
-                Dim bolTexto As Boolean = bytTipo <> &HA5 AndAlso bytTipo <> &HAD
-                If bolTexto Then p += 5
+                p += 5      ' intercalacion
                 Dim arrV() As Byte
                 If intMax = &HFFFF Then
                     arrV = LeePlp(arr, p)
@@ -315,18 +272,7 @@ Friend Class claSesion
                     If intCan = &HFFFF Then arrV = Nothing Else arrV = arr.Skip(p).Take(intCan).ToArray() : p += intCan
                 End If
                 If arrV Is Nothing Then Return DBNull.Value
-                If Not bolTexto Then Return arrV
-                Return If(bytTipo = &HE7 OrElse bytTipo = &HEF, Encoding.Unicode.GetString(arrV), Encoding.GetEncoding(1252).GetString(arrV))
-            Case &H22, &H23, &H63                                                     ' IMAGE, TEXT, NTEXT
-                p += 4
-                If bytTipo <> &H22 Then p += 5
-                Dim intCan As Integer = BitConverter.ToInt32(arr, p) : p += 4
-                If intCan = -1 Then Return DBNull.Value
-                Dim arrV() As Byte = arr.Skip(p).Take(intCan).ToArray() : p += intCan
-                If bytTipo = &H22 Then Return arrV
-                Return If(bytTipo = &H63, Encoding.Unicode.GetString(arrV), Encoding.GetEncoding(1252).GetString(arrV))
-            Case &H1F
-                Return DBNull.Value
+                Return If(bytTipo = &HE7, Encoding.Unicode.GetString(arrV), Encoding.GetEncoding(1252).GetString(arrV))
             Case Else
                 Throw New claErrorSql(8009, "The incoming tabular data stream (TDS) remote procedure call (RPC) protocol stream is incorrect. Type 0x" & bytTipo.ToString("X2") & " is not supported.")
         End Select
@@ -346,18 +292,10 @@ Friend Class claSesion
 
     Private Shared Function ValorFijo(ByVal bytTipo As Byte, ByVal arr() As Byte, ByVal p As Integer, ByVal intCan As Integer) As Object
         Select Case bytTipo
-            Case &H68 : Return arr(p) <> 0
-            Case &H6D : Return If(intCan = 4, CDbl(BitConverter.ToSingle(arr, p)), BitConverter.ToDouble(arr, p))
-            Case &H6E
-                If intCan = 4 Then Return BitConverter.ToInt32(arr, p) / 10000D
-                Return ((CLng(BitConverter.ToInt32(arr, p)) << 32) Or BitConverter.ToUInt32(arr, p + 4)) / 10000D
             Case &H6F
-                If intCan = 4 Then Return datBase.AddDays(BitConverter.ToUInt16(arr, p)).AddMinutes(BitConverter.ToUInt16(arr, p + 2))
                 Return datBase.AddDays(BitConverter.ToInt32(arr, p)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(arr, p + 4) / 0.3))
             Case Else
                 Select Case intCan
-                    Case 1 : Return CLng(arr(p))
-                    Case 2 : Return CLng(BitConverter.ToInt16(arr, p))
                     Case 4 : Return CLng(BitConverter.ToInt32(arr, p))
                     Case Else : Return BitConverter.ToInt64(arr, p)
                 End Select
@@ -379,9 +317,6 @@ Friend Class claSesion
                     Fila(ms, res.Columnas, obj)
                 Next
                 Done(ms, bytDone, intEstado Or &H10, &HC1, res.Filas.Count)
-            ElseIf res.BaseNueva IsNot Nothing Then
-                EnvChange(ms, 1, res.BaseNueva, "master")
-                Done(ms, bytDone, intEstado, 0, 0)
             Else
                 Done(ms, bytDone, intEstado Or If(res.Cuenta >= 0, &H10, 0), res.Comando, Math.Max(0, res.Cuenta))
             End If
@@ -409,7 +344,6 @@ Friend Class claSesion
                     PonU16(ms, If(bolMax, &HFFFF, col.Largo * 2))
                     Pon(ms, arrColacion)
                 Case "int" : Pon(ms, &H26, CByte(col.Largo))
-                Case "bit" : Pon(ms, &H68, 1)
                 Case "dec" : Pon(ms, &H6A, 17, col.Precision, col.Escala)
                 Case "flt" : Pon(ms, &H6D, CByte(col.Largo))
                 Case "datetime" : Pon(ms, &H6F, 8)
@@ -445,8 +379,6 @@ Friend Class claSesion
                     End If
                 Case "int"
                     If bolNulo Then Pon(ms, 0) Else Pon(ms, CByte(col.Largo)) : Pon(ms, BitConverter.GetBytes(CLng(obj)).Take(col.Largo).ToArray())
-                Case "bit"
-                    If bolNulo Then Pon(ms, 0) Else Pon(ms, 1, CByte(If(CBool(obj), 1, 0)))
                 Case "dec"
                     If bolNulo Then
                         Pon(ms, 0)
