@@ -131,6 +131,33 @@ Public Class InstalarVentaTests
         Assert.Contains(Mensajes, Function(m) m.Contains("VENTA CUANTIFICADA CORRECTAMENTE"))
     End Sub
 
+    ''' <summary>
+    ''' S2: the unattended start opens the screen with mMet 1; its Load installs the day (mAud 1:
+    ''' mdatFec1) with no message and closes.
+    ''' </summary>
+    <Fact>
+    Public Sub Desatendido_instala_el_dia_y_cierra()
+        Respaldo(datDia)
+        Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", Format(datDia, "yyyyMMdd"))
+        ResponderMensajes()
+        mMet = 1
+        mAud = 1
+        mdatFec1 = datDia
+        Dim frm As New frmIar_AltInsVtaPdv
+        Try
+            frm.Show()
+            Esperar()
+        Finally
+            mMet = 0
+            mAud = 0
+        End Try
+
+        Assert.True(frm.IsDisposed)
+        Assert.Empty(Mensajes)
+        Assert.Equal(2D, CDec(Leer(modstrBDOpe, "SELECT OpeVta_Can FROM OpeVta WHERE OpeVta_Cve = '6161111'").Rows(0)(0)))
+        Assert.Equal(1, Cuenta("SELECT * FROM OpePrm WHERE OpePrm_Cve = '0001' AND OpePrm_FecVta = @p0", Format(datDia, "yyyyMMdd")))
+    End Sub
+
     <Fact>
     Public Sub Instalar_sin_respaldo_del_dia_avisa_y_no_registra()
         Dim datSinRespaldo As Date = datDia.AddDays(-1)
