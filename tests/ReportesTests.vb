@@ -19,7 +19,7 @@ Public Class ReportesTests
     Private ReadOnly strTrfIar As String = Mid(CurDir(), 1, 2) & "/TrfIar"
     Private ReadOnly bolTrfIar As Boolean = Not Directory.Exists(strTrfIar)
     Private ReadOnly lstCreados As New List(Of String)
-    Private Shared ReadOnly strTablas() As String = {"OpeVta", "OpePlu", "OpeAlm", "OpePos", "OpeLoc", "OpeRec", "OpeTip", "OpeIar", "OpeAnv",
+    Private Shared ReadOnly strTablas() As String = {"OpeVta", "OpePlu", "OpeAlm", "OpePos", "OpeLoc", "OpeRec", "OpeIar", "OpeAnv",
                                                      "OpeRot", "OpeCua", "OpeIns", "OpeAju", "OpeVnc", "OpeJus", "OpeCli", "OpeSuc", "OpeCyd", "OpeIfi", "OpeCif"}
 
     Public Sub New()
@@ -43,6 +43,7 @@ Public Class ReportesTests
         If frmPantalla IsNot Nothing Then frmPantalla.Close() : frmPantalla.Dispose()
         modStaRep = 0
         Ejecutar(modstrBDOpe, "UPDATE OpePrm SET OpePrm_Suc = '000', OpePrm_NomSuc = NULL")
+        Ejecutar(modstrBDOpe, "UPDATE OpeTip SET OpeTip_Plu = NULL")
         For Each strTabla As String In strTablas
             Ejecutar(modstrBDOpe, "DELETE FROM " & strTabla)
         Next
@@ -52,8 +53,8 @@ Public Class ReportesTests
         If bolTrfIar Then Directory.Delete(strTrfIar, True)
     End Sub
 
-    ''' <summary>Two of everything: terminal 01 / location 1 / warehouse 001 / food (type 0) and
-    ''' terminal 02 / location 2 / warehouse 002 / drinks (type 1), sold, quantified and analysed
+    ''' <summary>Two of everything: terminal 01 / location 1 / warehouse 001 / Alimentos (type 0) and
+    ''' terminal 02 / location 2 / warehouse 002 / Bebidas (type 1), sold, quantified and analysed
     ''' on two days, with the inventory the leak screens read.</summary>
     Private Shared Sub Sembrar()
         For Each strTabla As String In strTablas
@@ -65,7 +66,7 @@ Public Class ReportesTests
         Ejecutar(O, "INSERT INTO OpePos VALUES ('01', 'CAJA BARRA'), ('02', 'CAJA TERRAZA')")
         Ejecutar(O, "INSERT INTO OpeLoc VALUES ('1', 'BARRA'), ('2', 'TERRAZA')")
         Ejecutar(O, "INSERT INTO OpeAlm VALUES ('001', 'ALMACEN BARRA', '', '', '0'), ('002', 'ALMACEN TERRAZA', '', '', '0')")
-        Ejecutar(O, "INSERT INTO OpeTip VALUES ('0', 'ALIMENTOS', 10, '', ''), ('1', 'BEBIDAS', 5, '', '')")
+        Ejecutar(O, "UPDATE OpeTip SET OpeTip_Plu = CASE OpeTip_Cve WHEN '0' THEN 10 WHEN '1' THEN 5 END")
         Ejecutar(O, "INSERT INTO OpePlu (OpePlu_Plu, OpePlu_Nom, OpePlu_Tip) VALUES ('10001', 'PASTEL CHOCOLATE', '0'), ('20001', 'CAFE AMERICANO', '1')")
         Ejecutar(O, "INSERT INTO OpeRec (OpeRec_Cve, OpeRec_Des, OpeRec_Tip) VALUES ('010001', 'PASTEL', '0'), ('020001', 'CAFE', '1')")
         Ejecutar(O, "INSERT INTO OpeIar VALUES ('0110001', '01', '10001', '001', '1', '10', '100', '1', '001'), ('0220001', '02', '20001', '002', '2', '20', '200', '1', '001')")
@@ -191,9 +192,9 @@ Public Class ReportesTests
 
     <Fact>
     Public Sub R4_Analisis_de_la_venta()
-        Reporte_con_filtro("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "ALIMENTOS", "", "POR LOCALIZACION")
-        Reporte_con_filtro("frmIar_CalcAnvAlmTip", "", "", "cyrVtaAlmTip.rpt", "BEBIDAS", "", "POR ALMACEN")
-        Reporte_con_filtro("frmIar_CalcAnvTip", "", "", "cyrVtaAlmTip3.rpt", "ALIMENTOS", "", "POR CLASIFICACION")
+        Reporte_con_filtro("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "Alimentos", "", "POR LOCALIZACION")
+        Reporte_con_filtro("frmIar_CalcAnvAlmTip", "", "", "cyrVtaAlmTip.rpt", "Bebidas", "", "POR ALMACEN")
+        Reporte_con_filtro("frmIar_CalcAnvTip", "", "", "cyrVtaAlmTip3.rpt", "Alimentos", "", "POR CLASIFICACION")
     End Sub
 
     <Fact>
@@ -201,7 +202,7 @@ Public Class ReportesTests
         Analisis_del_periodo("frmIar_CalcAnvDiaTot", "cyrAnvDiaTot.rpt", "VENTA TOTAL")
         Analisis_del_periodo("frmIar_CalcAnvDiaLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")
         Analisis_del_periodo("frmIar_CalcAnvDiaAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")
-        Analisis_del_periodo("frmIar_CalcAnvDiaTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")
+        Analisis_del_periodo("frmIar_CalcAnvDiaTip", "cyrVtaAlmTip3.rpt", "Alimentos")
     End Sub
 
     <Fact>
@@ -209,7 +210,7 @@ Public Class ReportesTests
         Analisis_del_periodo("frmIar_CalcAnvAnuTot", "cyrAnvDiaTot.rpt", "ANUAL")
         Analisis_del_periodo("frmIar_CalcAnvAnuLoc", "cyrAnvDiaLoc.rpt", "TERRAZA")
         Analisis_del_periodo("frmIar_CalcAnvAnuAlm", "cyrAnvDiaLoc.rpt", "ALMACEN TERRAZA")
-        Analisis_del_periodo("frmIar_CalcAnvAnuTip", "cyrVtaAlmTip3.rpt", "ALIMENTOS")
+        Analisis_del_periodo("frmIar_CalcAnvAnuTip", "cyrVtaAlmTip3.rpt", "Alimentos")
     End Sub
 
     <Fact>
