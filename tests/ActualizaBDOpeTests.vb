@@ -1,23 +1,22 @@
-Imports System.IO
+Imports System.Reflection
 
 ''' <summary>
 ''' S4 and S5: the two upgrade paths of the operations database, each on a new BDOpe made from the
-''' program's own script through the SQL Server stand-in.
+''' program's own script through the SQL Server stand-in, on the install that start.sh lays out.
 ''' </summary>
 Public Class ActualizaBDOpeTests
     Implements IDisposable
 
     Private Const strBD As String = "BDOpe_000009_2026"
-    Private ReadOnly strProgramas As String = Path.Combine(Path.GetTempPath(), "jalnolor-pf")
 
     Public Sub New()
         Entorno.Preparar()
+        InicioTests.Instalar()
         Entorno.CrearBase(strBD, "BDOpe.sql")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Entorno.BorrarBase(strBD)
-        If Directory.Exists(strProgramas) Then Directory.Delete(strProgramas, True)
     End Sub
 
     Private Function Marcas() As Integer
@@ -25,15 +24,13 @@ Public Class ActualizaBDOpeTests
         Return Left(strVector, 100).Count(Function(c) c = "1"c)
     End Function
 
+    ''' <summary>
+    ''' Load's order on one database: the library's AutVerOpe (step 40 reads the SAT product catalog
+    ''' from Program Files), then the main form's own Verifica_Version, and the form stays open.
+    ''' </summary>
     <Fact>
-    Public Sub S4_AutVerOpe_lleva_la_base_nueva_a_la_version_vigente()
-        ' Step 40 reads the SAT product catalog from the Program Files folder of the installation.
-        Dim strTxtSat As String = Path.Combine(strProgramas, "SoftEjemplo", "Facturación", "TxtSat")
-        Directory.CreateDirectory(strTxtSat)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TxtSat", "c_ClaveProdServ.csv"), Path.Combine(strTxtSat, "c_ClaveProdServ.csv"))
+    Public Sub S4_AutVerOpe_y_luego_Verifica_Version_del_menu_aceptan_la_base_nueva()
         Environment.SetEnvironmentVariable("processor_architecture", "x86")
-        Environment.SetEnvironmentVariable("programfiles", strProgramas)
-
         Dim claActBDOpe As New dllActualizaBDOpe.claActBDOpe
         Assert.Equal("False", claActBDOpe.AutVerOpe(modstrcnnBDCnt, Entorno.Cadena(strBD)))
 
@@ -43,6 +40,14 @@ Public Class ActualizaBDOpeTests
         Assert.Equal("BNM840515VB1", Entorno.Leer(strBD, "SELECT OpeSatBan_Rfc FROM OpeSatBan WHERE OpeSatBan_Cve = '002'").Rows(0)(0).ToString.Trim)
         ' A second run finds every step done and still reports no mismatch.
         Assert.Equal("False", claActBDOpe.AutVerOpe(modstrcnnBDCnt, Entorno.Cadena(strBD)))
+
+        modstrBDOpe = strBD
+        modstrcnnBDOpe = Entorno.Cadena(strBD)
+        Entorno.ResponderMensajes()
+        Dim frm As New frmIar_MenuPrincipal
+        GetType(frmIar_MenuPrincipal).GetMethod("Verifica_Version", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+        Assert.Empty(Entorno.Mensajes)
+        Assert.False(frm.IsDisposed)
     End Sub
 
     <Fact>
@@ -55,8 +60,8 @@ Public Class ActualizaBDOpeTests
         Assert.Equal(34, Marcas())
         Assert.Empty(Entorno.Mensajes)
 
-        ' A database marked by a newer step than this build knows is refused with the code's message.
-        Entorno.Ejecutar(strBD, "UPDATE OpeVersion SET OpeVersion_Vector = @p0", StrDup(35, "1") & StrDup(215, "0"))
+        ' A database whose vector stops before step 34 (marked by an older version) is refused with the code's message.
+        Entorno.Ejecutar(strBD, "UPDATE OpeVersion SET OpeVersion_Vector = @p0", StrDup(33, "1"))
         claActualiza.Verifica_Version()
         Assert.True(claActualiza.bolAutVersion)
         Assert.Contains("no puede operar con esta Base de Datos", Entorno.Mensajes(0))

@@ -2,9 +2,9 @@ Imports System.IO
 Imports System.Reflection
 
 ''' <summary>
-''' S1-S3, M2, M6, M7 and the menu items of frmIar_MenuPrincipal. The start runs on this machine's
-''' install: program files (env programfiles) with the utilities that claseValidaUtiKeyDoc asks
-''' for, SierraDocs on the working folder's drive, and no ss.dat and no licence.
+''' S1-S3, M2, M6, M7 and the menu items of frmIar_MenuPrincipal. The start runs on the install that
+''' start.sh lays out (Program Files in env programfiles, SierraDocs and NortevaDocs on the working
+''' folder's drive), with no ss.dat and no licence.
 ''' </summary>
 Public Class InicioTests
     Implements IDisposable
@@ -12,32 +12,34 @@ Public Class InicioTests
     Private Const strBDOpe As String = "BDOpe_" & Entorno.strLicencia & "_" & Entorno.strAno
     Private ReadOnly strCarpeta As String = AppDomain.CurrentDomain.BaseDirectory
     Private ReadOnly strUnidad As String = Mid(strCarpeta, 1, 2)
-    Private ReadOnly strPF As String = Path.Combine(Path.GetTempPath(), "jalnolor-pf")
     Private lstAbiertas As New List(Of String), lstPrevias As New List(Of Form)
     Private WithEvents tmrPantallas As New Timer With {.Interval = 150}
     Private accPantalla As Action(Of Form)
 
     Public Sub New()
-        ChDir(strCarpeta)
-        Environment.SetEnvironmentVariable("programfiles", strPF)
-        For Each strArchivo As String In {"Utilerias Sierra/Utilerias de Base de Datos SQL/SieIbd.exe", "Utilerias SIERRA/Autorizar Licencia/SieKey.exe"}
-            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(strPF, strArchivo)))
-            File.WriteAllText(Path.Combine(strPF, strArchivo), "")
-        Next
-        For Each strCarpeta As String In {"SierraDocs/Imag", "SierraDocs/Pdv", "SierraDocs/Pdf", "NortevaDocs"}
-            Directory.CreateDirectory(strUnidad & "/" & strCarpeta)
-        Next
-        ' The code's own switch for several copies: the SQL stand-in is a mono process too.
-        File.WriteAllText(strUnidad & "/NortevaDocs/norteva.txt", "")
+        Entorno.Preparar()
+        Instalar()
     End Sub
 
+    ''' <summary>
+    ''' What an installation leaves on disk, laid out by start.sh itself on the tests' drive and in
+    ''' their Program Files folder (env programfiles). It stays there, as an installation does.
+    ''' </summary>
+    Friend Shared Sub Instalar()
+        Dim strBin As String = AppDomain.CurrentDomain.BaseDirectory
+        Environment.SetEnvironmentVariable("programfiles", Mid(strBin, 1, 2) & "/ProgramFiles")
+        Process.Start(New ProcessStartInfo("bash", String.Format("""{0}"" layout ""{1}"" {2}", Path.GetFullPath(Path.Combine(strBin, "../../../../start.sh")), strBin, modSvrSql)) With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
+    ''' <summary>Removes what the tests add to the install: the start mode, the log, the manual, the reports.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         tmrPantallas.Stop()
         ChDir(strCarpeta)
         mMet = 0
-        Directory.Delete(strPF, True)
-        Directory.Delete(strUnidad & "/SierraDocs", True)
-        Directory.Delete(strUnidad & "/NortevaDocs", True)
+        For Each strArchivo As String In {"/NortevaDocs/mMet.txt", "/SierraDocs/Pdv/Bitacora_Iar.log", "/SierraDocs/Pdf/ManualIar.pdf"}
+            File.Delete(strUnidad & strArchivo)
+        Next
+        If Directory.Exists(strUnidad & "/NortevaDocs/Ventas") Then Directory.Delete(strUnidad & "/NortevaDocs/Ventas", True)
     End Sub
 
     ''' <summary>Each screen the menu opens (not a message box) is recorded and handed to accPantalla.</summary>
@@ -193,9 +195,7 @@ Public Class InicioTests
     Public Sub Cada_opcion_del_menu_abre_su_pantalla()
         Entorno.Preparar()
         Entorno.ResponderMensajes()
-        ' What the screens need to stay open: a classification and an installed sale day.
-        Dim bolTip As Boolean = Entorno.Leer(strBDOpe, "SELECT * FROM OpeTip").Rows.Count = 0
-        If bolTip Then Entorno.Ejecutar(strBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
+        ' What the screens need to stay open besides the script's classifications: an installed sale day.
         Entorno.Ejecutar(strBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = @p0, OpePrm_UltNumSuc = '001' WHERE OpePrm_Cve = '0001'", Today.AddDays(-1))
         accPantalla = Sub(frmAbierta) frmAbierta.Close()
         tmrPantallas.Start()
@@ -206,8 +206,8 @@ Public Class InicioTests
             {frm.AltaTablaDeReferenciaToolStripMenuItem, "frmIar_AltTabRef"}, {frm.AltaInstalarentaToolStripMenuItem, "frmIar_AltInsVtaPdv"},
             {frm.InstalarVentaToolStripMenuItem, "frmIar_AltInsVtaPdv"}, {frm.AltaRegistrarToolStripMenuItem, "frmIar_AltRegCdx"},
             {frm.RepTerminalesPosToolStripMenuItem1, "frmIar_ConsultarTerminalesPos"}, {frm.RepAlmacenesToolStripMenuItem1, "frmIar_ConsultaAlmacen"},
-            {frm.RepLocalizacionesToolStripMenuItem1, "frmIar_ConsultarLocs"}, {frm.DefinirPeriodoToolStripMenuItem, "frmIar_ManPer"},
-            {frm.PeríodoToolStripMenuItem1, "frmIar_ManPer"}}
+            {frm.RepLocalizacionesToolStripMenuItem1, "frmIar_ConsultarLocs"}, {frm.RepAltoMovimientoToolStripMenuItem, "frmIar_ConsultarAltoMov"},
+            {frm.DefinirPeriodoToolStripMenuItem, "frmIar_ManPer"}, {frm.PeríodoToolStripMenuItem1, "frmIar_ManPer"}}
         Dim lstEsperadas As New List(Of String), lstVistas As New List(Of String)
         For Each kvOpcion In lstOpciones
             lstAbiertas.Clear()
@@ -220,7 +220,6 @@ Public Class InicioTests
             lstEsperadas.Add(kvOpcion.Key.Name & ": " & kvOpcion.Value)
             lstVistas.Add(kvOpcion.Key.Name & ": " & lstAbiertas.FirstOrDefault())
         Next
-        If bolTip Then Entorno.Ejecutar(strBDOpe, "DELETE FROM OpeTip WHERE OpeTip_Cve = '0'")
         Assert.Equal(lstEsperadas, lstVistas)
     End Sub
 

@@ -1919,19 +1919,20 @@ Public Class claseActualizaBDOpe
     End Sub
 
     ''' <summary>
-    ''' Counts the marked positions and blocks the program unless there are exactly 34.
+    ''' Counts the marked positions of its own steps and blocks the program unless all 34 are marked.
     ''' </summary>
     Private Sub Validar_Version()
         intVer = 0
-        ' Scans positions 1 to 100. Mid$ returns "" past the end of the string, so a shorter
-        ' vector simply counts fewer marks.
-        For intI = 1 To 100
+        ' Scans only positions 1 to 34, its own steps: positions 35 to 44 are the library's
+        ' (claActBDOpe), which checks them itself. Mid$ returns "" past the end of the string, so a
+        ' shorter vector simply counts fewer marks.
+        For intI = 1 To 34
             If Mid$(strVector, intI, 1) = "1" Then
                 intVer = intVer + 1
             End If
         Next
-        ' The expected count equals the number of steps. A database with a 35th position marked is
-        ' blocked just like one missing a step. Adding a step means raising this number to match.
+        ' The expected count equals the number of steps. A database missing a step is blocked.
+        ' Adding a step means raising this number and the scanned positions to match.
         If intVer <> 34 Then
             MessageBox.Show("La versión instalada de su software no puede operar con esta Base de Datos." & Chr(13) & _
                 "Instale la versión mas actualizada de software.", "Versión de software no compatible", _
