@@ -18,7 +18,7 @@ Public Class CatalogosTests
     ''' <summary>Removes the rows the tests make, before and after each.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each strBorrar As String In {"OpeAlm WHERE OpeAlm_Clave IN ('091', '092', '097')", "OpeSuc WHERE OpeSuc_Cve IN ('095', '096')",
-                                         "OpeTip WHERE OpeTip_Cve = '0'", "OpeJus WHERE OpeJus_Cve = '00042'", "OpeCli WHERE OpeCli_Cve IN ('00042', '00043')",
+                                         "OpeJus WHERE OpeJus_Cve = '00042'", "OpeCli WHERE OpeCli_Cve IN ('00042', '00043')",
                                          "OpeIar WHERE OpeIar_Cve = '9799901'", "OpePos WHERE OpePos_Cve = '97'", "OpePlu WHERE OpePlu_Plu = '99901'"}
             Ejecutar(modstrBDOpe, "DELETE FROM " & strBorrar)
         Next
@@ -167,7 +167,6 @@ Public Class CatalogosTests
 
     <Fact>
     Public Sub A3_Localizaciones()
-        Ejecutar(modstrBDOpe, "INSERT INTO OpeTip (OpeTip_Cve, OpeTip_Des) VALUES ('0', 'ALIMENTOS')")
         ' The branches the licence allows: as many as there are now, plus the one the test adds.
         modCnr = Leer(modstrBDOpe, "SELECT * FROM OpeSuc WHERE OpeSuc_Cve <> '000'").Rows.Count.ToString
         Dim frm As New frmIar_AltaLoc
@@ -247,8 +246,14 @@ Public Class CatalogosTests
         frmCon.Close()
         modStaRep = 0
 
-        frm.txtCli.Text = "42"
-        Tecla(frm.txtCli, Keys.Enter)
+        ' Consultar loads the concept picked in its lookup.
+        EnDialogo(Of frmIar_ConsultarConCtoJus)(frm.ConsultarToolStripButton,
+            Sub(frmJus)
+                frmJus.txtNombre.Text = "PERSONAL"
+                frmJus.grdGpo.CurrentRowIndex = 0
+                frmJus.InsertarToolStripButton.PerformClick()
+            End Sub)
+        Assert.Equal("COMIDA DEL PERSONAL", frm.lblCli.Text)
         frm.BorrarToolStripButton.PerformClick()
         Assert.Equal(0, Leer(modstrBDOpe, "SELECT * FROM OpeJus WHERE OpeJus_Cve = '00042'").Rows.Count)
         frm.Close()

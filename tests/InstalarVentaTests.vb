@@ -18,7 +18,6 @@ Public Class InstalarVentaTests
         New String() {"OpePos", "OpePos_Cve = '61'", "'61', 'CAJA 61'"},
         New String() {"OpeLoc", "OpeLoc_Cve = '6'", "'6', 'LOCAL 6'"},
         New String() {"OpeAlm", "OpeAlm_Clave = '601'", "'601', 'ALMACEN 601', '', '', '0'"},
-        New String() {"OpeTip", "OpeTip_Cve = '1'", "'1', 'ALIMENTOS', 0, '', ''"},
         New String() {"OpeIar", "OpeIar_Cve = '6161111'", "'6161111', '61', '61111', '601', '6', '11', '111', '0', '000'"},
         New String() {"OpeRec", "OpeRec_Cve = '561111'", "'561111', 'ENSALADA', 'PZA', '', '', '', '', '', '1', '', 0, 116, 30, 0"},
         New String() {"OpeCdx", "OpeCdx_Cve = '561111'", Nothing},
@@ -58,6 +57,7 @@ Public Class InstalarVentaTests
             Ejecutar(modstrBDOpe, "DELETE FROM " & strFila(0) & " WHERE " & strFila(1))
         Next
         Ejecutar(modstrBDOpe, "UPDATE OpePrm SET OpePrm_FecVta = NULL, OpePrm_UltNumSuc = NULL WHERE OpePrm_Cve = '0001'")
+        Ejecutar(modstrBDOpe, "UPDATE OpeTip SET OpeTip_Plu = NULL")
     End Sub
 
     ''' <summary>

@@ -26,7 +26,7 @@ Public Class MantenimientoTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If frmPantalla IsNot Nothing Then frmPantalla.Close() : frmPantalla.Dispose()
         modStaRep = 0
-        Vaciar("OpeAnv", "OpeRot", "OpeLoc", "OpeTip", "OpeAlm", "IarSeguridad", "OpePlu", "OpeRec", "OpePos", "OpeIar", "OpeVnc")
+        Vaciar("OpeAnv", "OpeRot", "OpeLoc", "OpeAlm", "IarSeguridad", "OpePlu", "OpeRec", "OpePos", "OpeIar", "OpeVnc")
     End Sub
 
     Private Shared Sub Vaciar(ByVal ParamArray strTablas() As String)
@@ -68,9 +68,8 @@ Public Class MantenimientoTests
 
     ''' <summary>Two days of sales analysis: net 200 with a loss of 10, then net 100 with 4.</summary>
     Private Shared Sub Sembrar_Anv()
-        Vaciar("OpeAnv", "OpeRot", "OpeLoc", "OpeTip", "OpeAlm")
+        Vaciar("OpeAnv", "OpeRot", "OpeLoc", "OpeAlm")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeLoc VALUES ('1', 'BARRA')")
-        Ejecutar(modstrBDOpe, "INSERT INTO OpeTip VALUES ('1', 'ALIMENTOS', 10, '', '')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeAlm VALUES ('001', 'ALMACEN BARRA', '', '', '0')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpeAnv VALUES (@p0, '1', '1', '001', 1, 10, 4, 200, 32, 0, 80, 0, 0, '001'), (@p1, '1', '1', '001', 1, 10, 2, 100, 16, 0, 40, 0, 0, '001')", datDia1, datDia2)
         Ejecutar(modstrBDOpe, "INSERT INTO OpeRot VALUES (@p0, '1', 1, 10, 10, 10), (@p1, '1', 1, 10, 10, 4)", datDia1, datDia2)

@@ -76,8 +76,6 @@ Public Class frmIar_AltConcCtoJus
     Private Sub frmPru_AltaGrupo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ClaseLogoSierra1 As ClaseLogoSierra
 
-        ' Cleared before anything can read it, so the Consultar button only sees a key picked in
-        ' this session.
         modClaveCli = ""
         strCli = ""
         Call Msg_Error()
@@ -203,8 +201,8 @@ Public Class frmIar_AltConcCtoJus
         Dim frmM As New frmIar_ConsultarConCtoJus
 
         frmM.ShowDialog()
-        ' This path reads modClaveGpo and looks up through vwJus. The Consultar button reads
-        ' modClaveCli and uses OpeCli.
+        ' This path reads modClaveGpo and looks up through vwJus. The Consultar button reads it
+        ' too and uses OpeCli.
         If modClaveGpo = "" Then
             txtCli.Focus()
         Else
@@ -504,11 +502,11 @@ Public Class frmIar_AltConcCtoJus
         Dim frmM As New frmIar_ConsultarConCtoJus
 
         frmM.ShowDialog()
-        If modClaveCli = "" Then
+        If modClaveGpo = "" Then
             txtCli.Focus()
         Else
             bolBanCto = True
-            txtCli.Text = modClaveCli
+            txtCli.Text = modClaveGpo
         End If
     End Sub
 #End Region
