@@ -226,6 +226,20 @@ Public Class ReportesTests
         Analisis_del_periodo("frmIar_CalcFugAnuTip", "cyrFugAnuTot.rpt", "ANUAL")
     End Sub
 
+    ''' <summary>"Todos" in the classification box lists every classification; one classification lists only its own.</summary>
+    <Fact>
+    Public Sub Todos_lista_cada_clasificacion()
+        Abrir("frmIar_CalcAnvAnuTip")
+        Dim cmbTip As ComboBox = CType(Miembro(frmPantalla, "cmbTip"), ComboBox)
+        Dim Tipos = Function() CType(CType(Miembro(frmPantalla, "grdCdx"), DataGrid).DataSource, DataView).ToTable(True, "aTip").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("aTip"))).OrderBy(Function(s) s)
+        cmbTip.SelectedIndex = cmbTip.Items.Count - 1
+        Assert.Equal("Todos", cmbTip.Text)
+        Assert.Equal({"0", "1"}, Tipos())
+        cmbTip.SelectedIndex = 1
+        Assert.Equal({"1"}, Tipos())
+        Assert.Empty(Mensajes)
+    End Sub
+
     ''' <summary>With no sale installed (no POS-B file, position 137 off) the screen says so.</summary>
     <Fact>
     Public Sub Sin_venta_instalada_avisa()

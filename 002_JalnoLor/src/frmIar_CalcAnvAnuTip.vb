@@ -238,7 +238,7 @@ Public Class frmIar_CalcAnvAnuTip
         ' gives "(aNumSuc LIKE '01*')", so a partly typed branch still filters.
         strFilSuc = "(aNumSuc LIKE " & PreparaStr(txtSuc.Text & "*") & ")"
         strFiltro = ""
-        If cmbTip.SelectedIndex.ToString <> "" Then strFiltro = strFilTip
+        If cmbTip.SelectedIndex <> 5 Then strFiltro = strFilTip
 
         If strFiltro = "" Then
             If txtSuc.Text <> "" Then strFiltro = strFilSuc

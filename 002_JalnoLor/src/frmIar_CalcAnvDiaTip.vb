@@ -442,9 +442,8 @@ Public Class frmIar_CalcAnvDiaTip
         ' that branch only.
         strFilSuc = "(" & "aNumSuc LIKE " & PreparaStr(txtSuc.Text & "*") & ")"
         strFiltro = strFilFecha
-        ' SelectedIndex.ToString is never empty (no selection gives "-1"), so the classification
-        ' filter is always added.
-        If cmbTip.SelectedIndex.ToString <> "" Then
+        ' "Todos" (index 5, after the classifications) adds no classification filter.
+        If cmbTip.SelectedIndex <> 5 Then
             strFiltro = strFiltro & " AND " & strFilTip
         End If
         If txtSuc.Text <> "" Then

@@ -480,7 +480,7 @@ Public Class frmIar_CalcFugAnuTip
         strFilTip = "(aTip = " & PreparaStr(cmbTip.SelectedIndex.ToString()) & ")"
         strFilSuc = "(aNumSuc LIKE " & PreparaStr(txtSuc.Text & "*") & ")"
         strFiltro = ""
-        If cmbTip.SelectedIndex.ToString() <> "" Then
+        If cmbTip.SelectedIndex <> 5 Then
             strFiltro = strFilTip
         End If
         If strFiltro = "" Then
