@@ -17,6 +17,7 @@ Public Class ActualizaBDOpeTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Entorno.BorrarBase(strBD)
+        InicioTests.Desinstalar()
     End Sub
 
     Private Function Marcas() As Integer

@@ -23,7 +23,7 @@ Public Class InicioTests
 
     ''' <summary>
     ''' What an installation leaves on disk, laid out by start.sh itself on the tests' drive and in
-    ''' their Program Files folder (env programfiles). It stays there, as an installation does.
+    ''' their Program Files folder (env programfiles).
     ''' </summary>
     Friend Shared Sub Instalar()
         Dim strBin As String = AppDomain.CurrentDomain.BaseDirectory
@@ -31,15 +31,18 @@ Public Class InicioTests
         Process.Start(New ProcessStartInfo("bash", String.Format("""{0}"" layout ""{1}"" {2}", Path.GetFullPath(Path.Combine(strBin, "../../../../start.sh")), strBin, modSvrSql)) With {.UseShellExecute = False}).WaitForExit()
     End Sub
 
-    ''' <summary>Removes what the tests add to the install: the start mode, the log, the manual, the reports.</summary>
+    ''' <summary>Removes that layout, with what the tests added to it.</summary>
+    Friend Shared Sub Desinstalar()
+        For Each strCarpeta As String In {"/ProgramFiles", "/SierraDocs", "/NortevaDocs"}
+            Directory.Delete(Mid(AppDomain.CurrentDomain.BaseDirectory, 1, 2) & strCarpeta, True)
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         tmrPantallas.Stop()
         ChDir(strCarpeta)
         mMet = 0
-        For Each strArchivo As String In {"/NortevaDocs/mMet.txt", "/SierraDocs/Pdv/Bitacora_Iar.log", "/SierraDocs/Pdf/ManualIar.pdf"}
-            File.Delete(strUnidad & strArchivo)
-        Next
-        If Directory.Exists(strUnidad & "/NortevaDocs/Ventas") Then Directory.Delete(strUnidad & "/NortevaDocs/Ventas", True)
+        Desinstalar()
     End Sub
 
     ''' <summary>Each screen the menu opens (not a message box) is recorded and handed to accPantalla.</summary>
