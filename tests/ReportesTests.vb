@@ -226,6 +226,22 @@ Public Class ReportesTests
         Analisis_del_periodo("frmIar_CalcFugAnuTip", "cyrFugAnuTot.rpt", "ANUAL")
     End Sub
 
+    ''' <summary>
+    ''' Fugas y mermas and Análisis anual, total: the month counts each day's rotation once, however
+    ''' many analysis rows the day has and though both days hold the same figures (2 plus, 6 lost).
+    ''' </summary>
+    <Fact>
+    Public Sub R8_Rotacion_del_mes_una_vez_por_dia()
+        Ejecutar(modstrBDOpe, "UPDATE OpeRot SET OpeRot_Per = 3")
+        For Each strForma As String In {"frmIar_CalcFugAnuTot", "frmIar_CalcAnvAnuTot"}
+            Dim davMes As DataView = CType(CType(Miembro(Abrir(strForma), "grdCdx"), DataGrid).DataSource, DataView)
+            Assert.Equal(1, davMes.Count)
+            Assert.Equal(4D, CDec(davMes(0)("aPlu")))
+            Assert.Equal(12D, CDec(davMes(0)("aPer")))
+        Next
+        Assert.Empty(Mensajes)
+    End Sub
+
     ''' <summary>With no sale installed (no POS-B file, position 137 off) the screen says so.</summary>
     <Fact>
     Public Sub Sin_venta_instalada_avisa()

@@ -186,10 +186,13 @@ Module modTraductor
         Return 0
     End Function
 
-    ' Tabla o condicion que empieza en p, hasta la siguiente union u ON.
+    ' Tabla o condicion que empieza en p, hasta la siguiente union u ON (una subconsulta entre parentesis va entera).
     Private Function Tramo(ByVal t As List(Of claToken), ByRef p As Integer) As String
         Dim intIni As Integer = p
-        While p < t.Count AndAlso Union(t, p) = 0 AndAlso Not t(p).Es("on") : p += 1 : End While
+        While p < t.Count AndAlso Union(t, p) = 0 AndAlso Not t(p).Es("on")
+            If t(p).EsOp("(") Then p = Cierra(t, p)
+            p += 1
+        End While
         Return String.Join(" ", t.Skip(intIni).Take(p - intIni).Select(Function(x) x.Texto))
     End Function
 
