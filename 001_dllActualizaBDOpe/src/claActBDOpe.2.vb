@@ -120,7 +120,11 @@ Partial Public Class claActBDOpe
                 If intI > 5 Then
                     Dim myarray As String() = Split(strLinea, ",")
                     strCve = myarray(0)
-                    strDes = myarray(1).Trim()
+                    Try
+                        strDes = myarray(1).Trim()
+                    Catch ex As Exception
+                        strDes = ""
+                    End Try
                     strDatos = "INSERT INTO OpeSatProdServ VALUES (" + PreparaStr(strCve) + "," + PreparaStr(strDes) + ")"
                     Actualiza_datos2()
                 End If
@@ -130,6 +134,9 @@ Partial Public Class claActBDOpe
 
             cmdDatos.Dispose()
         Catch ex As Exception
+        Finally
+            FileClose(1)
+            cnnBDOpe.Close()
         End Try
     End Sub
     Private Sub Alta_De_UrlAsignado()
@@ -152,8 +159,8 @@ Partial Public Class claActBDOpe
         strLoc = Mid(strVecFac, 98, 3)
         strNomLoc = ""
         Mid(strVecFac, 98, 3) = "000"
-        ' This statement has no WHERE clause, so it applies to every OpePrm row.
-        strVersion = "UPDATE OpePrm SET OpePrm_Suc = " + PreparaStr(strLoc) + ", OpePrm_NomSuc = " + PreparaStr(strNomLoc) + ", OpePrm_VecFac = " + PreparaStr(strVecFac)
+        ' This statement applies only to the OpePrm row of the current company key.
+        strVersion = "UPDATE OpePrm SET OpePrm_Suc = " + PreparaStr(strLoc) + ", OpePrm_NomSuc = " + PreparaStr(strNomLoc) + ", OpePrm_VecFac = " + PreparaStr(strVecFac) + " WHERE OpePrm_Cve = " + PreparaStr(strClave)
         Actualiza_BDOpe()
     End Sub
     Private Sub Leer_TablaVersion()
@@ -390,7 +397,7 @@ Partial Public Class claActBDOpe
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -419,7 +426,7 @@ Partial Public Class claActBDOpe
                     End Try
                     ' Left-pads the key to three digits, so "2" becomes "002", matching the keys
                     ' used in Actualizar_BcoSat.
-                    strCve = StrDup(3 - Len(strCve), "0") + strCve
+                    strCve = strCve.PadLeft(3, "0"c)
                     Try
                         strNom = myarray(1).Trim
                     Catch ex As Exception
@@ -435,6 +442,9 @@ Partial Public Class claActBDOpe
             cmdDatos.Dispose()
         Catch ex As Exception
 
+        Finally
+            FileClose(1)
+            cnnBDOpe.Close()
         End Try
     End Sub
     Private Sub Borra_CatBanSat()
