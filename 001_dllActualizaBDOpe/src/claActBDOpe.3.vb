@@ -141,8 +141,8 @@ Partial Public Class claActBDOpe
         ' fixed and must not be open elsewhere at the same time.
         FileOpen(1, strArch, OpenMode.Input)
         Dim astrLinea() As String
-        ' Any error inside this Try is swallowed silently. Rows already inserted stay in the table
-        ' and the caller gets no sign of it.
+        ' Any error inside this Try closes the file and the connection. Rows already inserted stay
+        ' in the table and the caller gets no sign of it.
         Try
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
@@ -151,9 +151,13 @@ Partial Public Class claActBDOpe
                 strLinea = LineInput(1)
                 intI = intI + 1
                 If intI > 5 Then
-                    ' The split is on every comma with no quote handling. Only the text between
-                    ' the first and second commas is kept as the description.
-                    astrLinea = Split(strLinea, ",")
+                    ' The split is on commas, and quoted fields keep their commas. Only the second
+                    ' field is kept as the description.
+                    Using prsLinea As New Microsoft.VisualBasic.FileIO.TextFieldParser(New StringReader(strLinea))
+                        prsLinea.SetDelimiters(",")
+                        prsLinea.HasFieldsEnclosedInQuotes = True
+                        astrLinea = prsLinea.ReadFields()
+                    End Using
 
 
                     ' A missing field becomes an empty string instead of an error, so even a blank
@@ -182,7 +186,8 @@ Partial Public Class claActBDOpe
             cnnBDOpe.Close()
             cmdDatos.Dispose()
         Catch ex As Exception
-
+            FileClose(1)
+            cnnBDOpe.Close()
         End Try
     End Sub
 
@@ -234,7 +239,8 @@ Partial Public Class claActBDOpe
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         Catch ex As Exception
-
+            FileClose(1)
+            cnnBDOpe.Close()
         End Try
     End Sub
 
@@ -267,9 +273,9 @@ Partial Public Class claActBDOpe
         Catch ex As Exception
 
         Finally
-            cmdOpe.Dispose()
+            If cmdOpe IsNot Nothing Then cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -322,7 +328,8 @@ Partial Public Class claActBDOpe
             Loop
             FileClose(1)
         Catch ex As Exception
-
+            FileClose(1)
+            cnnBDOpe.Close()
         End Try
         cnnBDOpe.Close()
         cmdDatos.Dispose()
@@ -370,9 +377,9 @@ Partial Public Class claActBDOpe
         Catch ex As Exception
 
         Finally
-            cmdOpe.Dispose()
+            If cmdOpe IsNot Nothing Then cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
