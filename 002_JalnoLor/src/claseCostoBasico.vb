@@ -92,6 +92,8 @@ Public Class claseCostoBasico
 
         Catch ex As Exception
 
+            If mMet = 0 Then MessageBox.Show(ex.Message.ToString)
+
         Finally
 
             dapCdxIns.Dispose()
