@@ -36,12 +36,12 @@ Public Class claseImporteAtexto
         Carga_textos()
         Texto_moneda()
 
-        DblEntero = Int(Clase_DblImporte)
+        DblEntero = Int(Int(100 * Clase_DblImporte + 0.5) / 100)
         StrEntero = Mid(Str(DblEntero), 2)
         IntLongEntero = Len(StrEntero)
 
         DblDecimal = Clase_DblImporte - DblEntero
-        DblDecimal = Int(100 * (Clase_DblImporte - DblEntero + 0.005))
+        DblDecimal = Int(100 * Clase_DblImporte + 0.5) - 100 * DblEntero
         StrDecimal = Mid(Str(DblDecimal), 2)
 
         If Len(StrDecimal) = 1 Then
@@ -58,6 +58,8 @@ Public Class claseImporteAtexto
         If IntLongEntero > 9 Then
             IntMensaje = 1
             ExhibeMensaje()
+            Clase_StrImporte = ""
+            Exit Sub
         Else
             If IntLongEntero > 3 Then
                 If IntLongEntero > 6 Then
@@ -218,7 +220,7 @@ Public Class claseImporteAtexto
             IntLongitud = 3
             Define_texto()
             If BolBanMiles = False Then
-                Clase_StrImporte = Clase_StrImporte + "DE PESOS " + StrDecimal_100
+                Clase_StrImporte = Clase_StrImporte + "DE " + StrMonedaPlur + StrDecimal_100
             Else
                 Texto_Millones2()
             End If
