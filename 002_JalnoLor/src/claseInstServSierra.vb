@@ -76,6 +76,7 @@ Public Class claseInstServSierra
             p.WaitForExit()
         Catch ex As Exception
             output = ex.ToString
+            Exit Sub
         End Try
         IniciarServicio(strServicio)
     End Sub
