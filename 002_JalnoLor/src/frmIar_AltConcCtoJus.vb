@@ -153,6 +153,7 @@ Public Class frmIar_AltConcCtoJus
                 txtCli.Focus()
             End If
         End If
+        GuardarToolStripButton.Enabled = bolExisteCli
     End Sub
 
     Private Sub txtCli_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCli.KeyDown
@@ -258,7 +259,7 @@ Public Class frmIar_AltConcCtoJus
         Finally
             cmdCli.Dispose()
             dapCli.Dispose()
-            darCli.Close()
+            If darCli IsNot Nothing Then darCli.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -307,7 +308,7 @@ Public Class frmIar_AltConcCtoJus
                 strTipo = "M"
                 ' Built before Proceso_cancelar, which clears txtCli and lblCli.
                 strActividad = "Modificación: Concepto de costo justificado, " + txtCli.Text + " " + lblCli.Text.Trim + " " & cmbTip.SelectedItem
-                Call Registra_seguridad()
+                If Not bolError Then Call Registra_seguridad()
                 Beep()
             Else
                 ' Positional insert: key first, then type, matching the OpeJus column order.
@@ -317,7 +318,7 @@ Public Class frmIar_AltConcCtoJus
                 Call Actualiza_datos()
                 strTipo = "A"
                 strActividad = "Alta: Concepto de costo justificado, " + txtCli.Text + " " + lblCli.Text.Trim + " " & cmbTip.SelectedItem
-                Call Registra_seguridad()
+                If Not bolError Then Call Registra_seguridad()
                 Beep()
             End If
         Catch ex As Exception
@@ -348,7 +349,7 @@ Public Class frmIar_AltConcCtoJus
                 Call Actualiza_datos()
                 strTipo = "B"
                 strActividad = "Baja: Concepto de costo justificado, " + txtCli.Text + " " + lblCli.Text.Trim + " " & cmbTip.SelectedItem
-                Call Registra_seguridad()
+                If Not bolError Then Call Registra_seguridad()
                 Beep()
             Catch ex As Exception
                 MessageBox.Show(ex.Message.ToString)
@@ -405,13 +406,14 @@ Public Class frmIar_AltConcCtoJus
         Finally
             cmdConc.Dispose()
             dapConc.Dispose()
-            darConc.Close()
+            If darConc IsNot Nothing Then darConc.Close()
             cnnBDOpeConc.Close()
             cnnBDOpeConc.Dispose()
         End Try
     End Sub
 
     Private Sub Actualiza_datos()
+        bolError = False
         Try
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
@@ -420,6 +422,7 @@ Public Class frmIar_AltConcCtoJus
             cmdDatos.Parameters.AddWithValue("@Cve", ValorParam(txtCli.Text))
             cmdDatos.ExecuteNonQuery()
         Catch ex As Exception
+            bolError = True
             MessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             cmdDatos.Dispose()
