@@ -256,7 +256,7 @@ Partial Public Class frmIar_AltInsVta
         Me.grdCdx.ReadOnly = True
         Me.grdCdx.Size = New System.Drawing.Size(13, 13)
         Me.grdCdx.TabIndex = 143
-        Me.grdCdx.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DataGridTableStyle1})
+        Me.grdCdx.TableStyles.Add(New System.Windows.Forms.DataGridTableStyle())
         Me.grdCdx.Visible = False
         '
         'GroupBox2
@@ -460,8 +460,11 @@ Partial Public Class frmIar_AltInsVta
         Try
             ' With no rows SUM returns DBNull, and CDec then throws, so an empty table gives 0.
             decSum = CDec(cmdSum.ExecuteScalar())
+        Catch ex As InvalidCastException
+            decSum = 0
         Catch ex As Exception
             decSum = 0
+            MessageBox.Show(ex.Message)
         End Try
 
         strSum = "SELECT SUM(OpeVnc_Can) FROM OpeVnc"
