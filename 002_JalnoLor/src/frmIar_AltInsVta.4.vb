@@ -218,6 +218,7 @@ Partial Public Class frmIar_AltInsVta
             'proceso para Tabla Plus por Local y por Alm
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
+            Try
 
             intMax = davVta.Count
             Parametros_ProgressBar()
@@ -254,8 +255,10 @@ Partial Public Class frmIar_AltInsVta
                 Grabar_Anv()
             Next
             PBar1.Visible = False
+            Finally
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
+            End Try
             'Cargar_catalogo de total de Plus por Tip y por punta
             strCdx = "SELECT * FROM vwVtaPluAlto "
             Exhibe_Cdx()
@@ -265,6 +268,7 @@ Partial Public Class frmIar_AltInsVta
             '___________________________________________________
             cnnBDOpeBas.ConnectionString = modstrcnnBDOpe
             cnnBDOpeBas.Open()
+            Try
             ' Types 0 to 4 are totaled here. intMnuTip must hold at least six entries, because
             ' Inicializar_tipos clears indexes 0 to 5.
             For intI = 0 To 4
@@ -291,8 +295,10 @@ Partial Public Class frmIar_AltInsVta
 
                 Grabar_Rot()
             Next
+            Finally
             cnnBDOpeBas.Close()
             cnnBDOpeBas.Dispose()
+            End Try
 
 
             strVta = "SELECT * FROM vwVta "
@@ -594,11 +600,11 @@ Partial Public Class frmIar_AltInsVta
 
         dtpFecha.MinDate = New Date(modAno, 1, 1)
         dtpFecha.MaxDate = New Date(modAno, 12, 31)
-        ' For the current year, the latest day that can be picked is yesterday. Other years allow
-        ' the whole year.
+        ' For the current year, the latest day that can be picked is yesterday, or January 1 when
+        ' today is January 1. Other years allow the whole year.
         If Val(modAno) = Val(Today.Year.ToString) Then
             dtpFecha.MinDate = New Date(modAno, 1, 1)
-            dtpFecha.MaxDate = Today.Date.AddDays(-1)
+            dtpFecha.MaxDate = If(Today.DayOfYear > 1, Today.Date.AddDays(-1), dtpFecha.MinDate)
         Else
             dtpFecha.MinDate = New Date(modAno, 1, 1)
             dtpFecha.MaxDate = New Date(modAno, 12, 31)
