@@ -127,6 +127,8 @@ Partial Public Class frmIar_AltInsVta
             End With
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            bolError = True
 
         Finally
             ' Runs even when extraction fails, so the archive is not left open. Missing entries
@@ -171,6 +173,8 @@ Partial Public Class frmIar_AltInsVta
             FileCopy(strFue, strDes)
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            bolError = True
 
         End Try
     End Sub
@@ -205,7 +209,9 @@ Partial Public Class frmIar_AltInsVta
 
             FileCopy(strFue, strDes)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+            bolError = True
+            Exit Sub
         End Try
 
         Try
@@ -214,7 +220,9 @@ Partial Public Class frmIar_AltInsVta
 
             FileCopy(strFue, strDes)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+            bolError = True
+            Exit Sub
         End Try
 
         Try
@@ -278,7 +286,9 @@ Partial Public Class frmIar_AltInsVta
 
             FileCopy(strFue, strDes)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+            bolError = True
+            Exit Sub
         End Try
 
         Try
@@ -287,7 +297,9 @@ Partial Public Class frmIar_AltInsVta
 
             FileCopy(strFue, strDes)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+            bolError = True
+            Exit Sub
         End Try
 
         Try
