@@ -42,6 +42,7 @@ Partial Public Class frmIar_AltInsVta
 
         Call Descompacta_Bk()
 
+        Try
         If Valida_archivosTrfIar() Then
 
             bolErrTransf = False
@@ -153,6 +154,8 @@ Partial Public Class frmIar_AltInsVta
 
         End If
 
+        Finally
+
         cnnBDOpeIns.Close()
         cnnBDOpeIns.Dispose()
         cnnBDOpeIva.Close()
@@ -161,6 +164,7 @@ Partial Public Class frmIar_AltInsVta
         PBar1.Visible = False
         FileClose(1)
         FileClose(3)
+        End Try
 
     End Sub
     '-------------------------------------------------------
@@ -212,6 +216,7 @@ Partial Public Class frmIar_AltInsVta
 
         cnnBDUpc.ConnectionString = modstrcnnBDOpe
         cnnBDUpc.Open()
+        Try
 
         ' This relies on intReg, strOrder1 and strPathIar left by an earlier Verificar_IvaUpc run.
         ' Without that run there is no order file or line count.
@@ -258,14 +263,14 @@ Partial Public Class frmIar_AltInsVta
                                 If Mid(modVecFac, 65, 1) = "1" Then
                                     ' This uses the same three-way key choice as the lookup above:
                                     ' by UPC, or by derived code for zero-prefixed keys.
-                                    strDatos = "UPDATE OpeIns SET OpeIns_Iva = " & PreparaStr(strTabIvaUpc) & " WHERE OpeIns_Upc = " & PreparaStr(strUpc)
+                                    strDatos = "UPDATE OpeIns SET OpeIns_Iva = " & PreparaStr(strTabIvaUpc) & " WHERE OpeIns_Upc = " & PreparaStr(strUpc.Trim)
                                 ElseIf Mid(strUpc, 1, 6) = "000000" Then
 
                                     strCveUpc = "0" & Mid(strUpc.Trim, 8, 5)
                                     strDatos = "UPDATE OpeIns SET OpeIns_Iva = " & PreparaStr(strTabIvaUpc) & " WHERE OpeIns_Cve = " & PreparaStr(strCveUpc)
 
                                 Else
-                                    strDatos = "UPDATE OpeIns SET OpeIns_Iva = " & PreparaStr(strTabIvaUpc) & " WHERE OpeIns_Upc = " & PreparaStr(strUpc)
+                                    strDatos = "UPDATE OpeIns SET OpeIns_Iva = " & PreparaStr(strTabIvaUpc) & " WHERE OpeIns_Upc = " & PreparaStr(strUpc.Trim)
                                 End If
 
                                 Call Actualizar_PrecioUpc()
@@ -280,6 +285,7 @@ Partial Public Class frmIar_AltInsVta
 
         Loop
 
+        Finally
         cnnBDOpeIns.Close()
         cnnBDOpeIns.Dispose()
 
@@ -290,6 +296,7 @@ Partial Public Class frmIar_AltInsVta
         cnnBDUpc.Dispose()
 
         FileClose(3)
+        End Try
 
         PBar1.Visible = False
 
@@ -381,7 +388,7 @@ Partial Public Class frmIar_AltInsVta
             ' and on error.
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -475,7 +482,7 @@ Partial Public Class frmIar_AltInsVta
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -544,7 +551,7 @@ Partial Public Class frmIar_AltInsVta
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
