@@ -31,6 +31,7 @@ Partial Public Class frmIar_AltInsVta
         ' File number 1 stays open through the loop and is released by FileClose further down, so
         ' the Print calls here write to this report.
         FileOpen(1, strArchCdx, OpenMode.Output)
+        Try
 
         ' One connection serves every lookup in the loop, so Leer_Doc must close its reader before
         ' the next row is read.
@@ -86,6 +87,11 @@ Partial Public Class frmIar_AltInsVta
 
         cnnBDOpeDoc.Close()
         cnnBDOpeDoc.Dispose()
+        Catch ex As Exception
+            cnnBDOpeDoc.Close()
+            FileClose(1)
+            Throw
+        End Try
 
         PBar1.Visible = False
         ' FileClose takes an array of file numbers; this closes file 1.
@@ -142,7 +148,7 @@ Partial Public Class frmIar_AltInsVta
             cmdDoc.Dispose()
             dapDoc.Dispose()
             ' Closing the reader frees the shared connection for the next row's query.
-            darDoc.Close()
+            If darDoc IsNot Nothing Then darDoc.Close()
         End Try
 
     End Sub
@@ -381,8 +387,6 @@ Partial Public Class frmIar_AltInsVta
 
             Calcular_Vta()
             Calcular_Venta()
-
-            MessageBox.Show("                Venta del dia " + dtpFecha.Value.Date.ToShortDateString + Chr(13) + Chr(13) + "=== VENTA CUANTIFICADA CORRECTAMENTE ===" + Chr(13) + Chr(13) + "                " + Format(decT + decIva, "#,##0.00").ToString + "   Venta total" + Chr(13) + Chr(13) + "                " + Format(decPluTot, "##0").ToString + "   plus cuantificados" + Chr(13) + Chr(13), lblNumLoc.Text + " " + lblNombreLoc.Text, MessageBoxButtons.OK, MessageBoxIcon.None)
 
             Select Case decPluVnc
                 Case 0
