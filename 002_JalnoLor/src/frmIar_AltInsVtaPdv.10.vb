@@ -187,9 +187,9 @@ Partial Public Class frmIar_AltInsVtaPdv
                                 Else
                                     decCanIns = dr2!aVol
                                     decUnitIns = dr2!aPan       '*** Insumo es el último que se sube ***
-                                    ' This value is not defaulted. If aPde cannot convert, the
-                                    ' catch below skips the line and nothing is written for it.
-                                    decPorDsp = dr2!aPde
+                                    ' A missing waste percentage on a direct line also counts as
+                                    ' 0, so the line is still quantified.
+                                    decPorDsp = If(IsDBNull(dr2!aPde), 0D, CDec(dr2!aPde))
                                     ' The key is position, ingredient and warehouse, as in
                                     ' Grabar_Upc. One ingredient used by several dishes, bases or
                                     ' direct sales therefore accumulates in a single OpeCua row.
@@ -312,7 +312,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdBas.Dispose()
             dapBas.Dispose()
-            darBas.Close()
+            If darBas IsNot Nothing Then darBas.Close()
         End Try
     End Sub
 
@@ -332,10 +332,10 @@ Partial Public Class frmIar_AltInsVtaPdv
                     strCveInsC = strClavePos & strClaveIns & strClaveAlm
                     Leer_InsumoCuant()          'Verifica si están cuantificadas previamente
                     If bolExisteIns Then        'Existen registros previos de la clave del insumo
-                        ' A zero yield factor stores zero instead of dividing by it. This replaces
+                        ' A zero yield factor adds nothing instead of dividing by it. This keeps
                         ' any quantity already accumulated for the key.
                         If decFar = 0 Then
-                            decCanIns = 0
+                            decCanIns = decCanA
                         Else
                             ' Each ingredient of a base is quantified as dishes × base quantity in
                             ' the recipe × ingredient quantity per base × (1 + waste/100) ÷ yield
@@ -406,7 +406,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdInsC.Dispose()
             dapInsC.Dispose()
-            darInsC.Close()
+            If darInsC IsNot Nothing Then darInsC.Close()
         End Try
     End Sub
 
@@ -506,7 +506,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdCta.Dispose()
             dapCta.Dispose()
-            darCta.Close()
+            If darCta IsNot Nothing Then darCta.Close()
         End Try
     End Sub
 
@@ -603,7 +603,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
         End Try
     End Sub
 
