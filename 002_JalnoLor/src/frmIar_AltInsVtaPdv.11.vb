@@ -192,7 +192,7 @@ Partial Public Class frmIar_AltInsVtaPdv
             dapIns.Dispose()
             ' The reader is closed every call because cnnBDOpeIns stays open across the whole file
             ' loop and the next lookup needs it free.
-            darIns.Close()
+            If darIns IsNot Nothing Then darIns.Close()
         End Try
     End Sub
     ''' <summary>
@@ -226,7 +226,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdIva.Dispose()
             dapIva.Dispose()
-            darIva.Close()
+            If darIva IsNot Nothing Then darIva.Close()
         End Try
     End Sub
     Private Sub Descompacta_Bk()
@@ -376,6 +376,15 @@ Partial Public Class frmIar_AltInsVtaPdv
                 ' Validation failed. The sale file is not read and no report lines are written.
                 bolErrTransf = True
             End If
+        Catch exc As Exception
+            Select Case mMet
+                Case 0
+                    MessageBox.Show(exc.Message.ToString)
+                Case 1
+                    strMsgLog = exc.Message.ToString
+                    Grabar_ErrLog()
+            End Select
+        Finally
             cnnBDOpeIns.Close()
             cnnBDOpeIns.Dispose()
             cnnBDOpeIva.Close()
@@ -383,7 +392,6 @@ Partial Public Class frmIar_AltInsVtaPdv
             PBar1.Visible = False
             FileClose(1)
             FileClose(3)
-        Catch exc As Exception
         End Try
         Separar_BD()
     End Sub
@@ -498,7 +506,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -591,7 +599,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
