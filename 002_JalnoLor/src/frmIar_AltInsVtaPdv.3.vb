@@ -265,7 +265,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Me.grdCdx.ReadOnly = True
         Me.grdCdx.Size = New System.Drawing.Size(13, 13)
         Me.grdCdx.TabIndex = 143
-        Me.grdCdx.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DataGridTableStyle1})
+        Me.grdCdx.TableStyles.Add(New System.Windows.Forms.DataGridTableStyle())
         Me.grdCdx.Visible = False
         '
         'GroupBox2
@@ -478,11 +478,22 @@ Partial Public Class frmIar_AltInsVtaPdv
     strSum = "SELECT SUM(OpeVta_Imp) FROM OpeVta"
     cmdSum = New SqlClient.SqlCommand(strSum, cnnBDSum)
     Try
-      ' SUM over an empty table returns NULL, and CDec on DBNull throws, so the catch turns it
-      ' into zero.
-      decSum = CDec(cmdSum.ExecuteScalar)
+      ' SUM over an empty table returns NULL, which is taken as zero.
+      Dim objSum As Object = cmdSum.ExecuteScalar
+      If IsDBNull(objSum) Then
+        decSum = 0
+      Else
+        decSum = CDec(objSum)
+      End If
     Catch ex As Exception
       decSum = 0
+      Select Case mMet
+        Case 0
+          MessageBox.Show(ex.Message.ToString)
+        Case 1
+          strMsgLog = ex.Message.ToString
+          Grabar_ErrLog()
+      End Select
     End Try
     strSum = "SELECT SUM(OpeVnc_Can) FROM OpeVnc"
     cmdSum = New SqlClient.SqlCommand(strSum, cnnBDSum)
