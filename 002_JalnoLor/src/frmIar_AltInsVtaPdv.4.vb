@@ -68,6 +68,7 @@ Partial Public Class frmIar_AltInsVtaPdv
             End If
 
         Catch ex As Exception
+            davPag = New DataView(New DataTable("tabPag"))
             Select Case mMet
                 Case 0
                     MessageBox.Show(ex.Message.ToString)
@@ -161,6 +162,7 @@ Partial Public Class frmIar_AltInsVtaPdv
 
         End If
 
+        Try
         If Valida_archivosTrfIar() Then
             bolErrTransf = False
 
@@ -361,11 +363,18 @@ Partial Public Class frmIar_AltInsVtaPdv
             bolErrTransf = True
         End If
 
+        Finally
+            cnnBDOpeCta.Close()
+            cnnBDOpeCta.Dispose()
+            cnnBDOpe.Close()
+            cnnBDOpe.Dispose()
+
         ' The detach happens only when this run attached the day's database, even if validation
         ' failed.
         If Not chkVtaHoy.Checked Then
             Separar_BD()
         End If
+        End Try
 
     End Sub
 
@@ -433,7 +442,13 @@ Partial Public Class frmIar_AltInsVtaPdv
             cmdDatos.ExecuteNonQuery()
 
         Catch ex As Exception
-
+            Select Case mMet
+                Case 0
+                    MessageBox.Show(ex.Message.ToString)
+                Case 1
+                    strMsgLog = ex.Message.ToString
+                    Grabar_ErrLog()
+            End Select
         Finally
             cmdDatos.Dispose()
 
