@@ -50,9 +50,11 @@ Partial Public Class frmIar_AltInsVtaPdv
 		If Val(modAno) = Val(VB.Today.Year.ToString) Then
 			dtpFecha.MinDate = New Date(CInt(modAno), 1, 1)
 			' In the working year the picker ends today when character 166 of modVecCom is "1",
-			' and yesterday otherwise. Any other year allows the whole year.
+			' and yesterday otherwise, but never before January 1. Any other year allows the whole year.
 			If Mid(modVecCom, 166, 1) = "1" Then
 				dtpFecha.MaxDate = VB.Today.Date
+			ElseIf VB.Today.Date.AddDays(-1) < dtpFecha.MinDate Then
+				dtpFecha.MaxDate = dtpFecha.MinDate
 			Else
 				dtpFecha.MaxDate = VB.Today.Date.AddDays(-1)
 			End If
