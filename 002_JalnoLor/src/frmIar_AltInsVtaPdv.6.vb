@@ -48,6 +48,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         cnnBDOpeInsC.Open()
         cnnBDUpc.ConnectionString = modstrcnnBDOpe
         cnnBDUpc.Open()
+        Try
         decTotVta = 0
         decTotPlu = 0
         For intI = 0 To davCdx.Count - 1
@@ -175,6 +176,7 @@ Partial Public Class frmIar_AltInsVtaPdv
                 End If
             End If
         Next
+        Finally
         cnnBDOpe.Close()
         cnnBDOpe.Dispose()
         cnnBDOpePos.Close()
@@ -203,6 +205,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         cnnBDOpeInsC.Dispose()
         cnnBDUpc.Close()
         cnnBDUpc.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -437,7 +440,7 @@ Partial Public Class frmIar_AltInsVtaPdv
                         strClaveRec = "5" & strNumPlu
                         Actualizar_PrecioRec()
                     Else
-                        strCveUpc = Mid(strLinea, 49, 12)
+                        strCveUpc = strUpc.Trim
                         If Mid(strUpc, 1, 6) = "000000" Then
                             strCveUpc = "0" & Mid(strUpc.Trim, 8, 5)
                             strDatos = "UPDATE OpeIns SET OpeIns_Pve = " & PreparaStr(CStr(decPreUni)) & " WHERE OpeIns_Cve = " & PreparaStr(strCveUpc)
