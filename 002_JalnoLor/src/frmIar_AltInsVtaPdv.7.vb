@@ -18,7 +18,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         cnnBDOpeAju.ConnectionString = modstrcnnBDOpe
         cnnBDOpeAju.Open()
 
-        intMax = davVta.Count
+        intMax = davCta.Count
         Parametros_ProgressBar()
 
         'Marzo2013
@@ -141,6 +141,7 @@ Partial Public Class frmIar_AltInsVtaPdv
     End Sub
     Private Sub Grabar_CortDesc()
         Leer_CortDesc()
+        strCdc = ""
         ' When prices include tax, the adjustment is brought down to its pre-tax amount; for
         ' example, 116 at a rate of 16 becomes 116 / 1.16 = 100.
         If modIvi = "1" Then
@@ -243,11 +244,13 @@ Partial Public Class frmIar_AltInsVtaPdv
                         End Select
                 End Select
         End Select
-        ' This runs whatever statement strCdc holds at this point, so every branch above that
-        ' should write must assign it.
-        dapCdc.UpdateCommand = New SqlCommand(strCdc, cnnBDOpe)
-        strDatos = strCdc
-        Actualiza_datos2()
+        ' This runs only a statement that one of the branches above assigned to strCdc in this
+        ' call; otherwise nothing is written.
+        If strCdc <> "" Then
+            dapCdc.UpdateCommand = New SqlCommand(strCdc, cnnBDOpe)
+            strDatos = strCdc
+            Actualiza_datos2()
+        End If
     End Sub
     ''' <summary>
     ''' Reads the current A and B sales and cost of row strPtr in OpeCyd, so that Grabar_CortDesc
@@ -302,7 +305,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdCta.Dispose()
             dapCta.Dispose()
-            darCta.Close()
+            If darCta IsNot Nothing Then darCta.Close()
         End Try
     End Sub
     ''' <summary>
@@ -380,7 +383,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdOr1.Dispose()
             dapOr1.Dispose()
-            darOr1.Close()
+            If darOr1 IsNot Nothing Then darOr1.Close()
         End Try
     End Sub
     ''' <summary>
@@ -410,7 +413,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
         End Try
     End Sub
     ''' <summary>
@@ -439,7 +442,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdPos.Dispose()
             dapPos.Dispose()
-            darPos.Close()
+            If darPos IsNot Nothing Then darPos.Close()
         End Try
     End Sub
     ''' <summary>
@@ -526,7 +529,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
         End Try
     End Sub
 End Class
