@@ -89,9 +89,9 @@ Partial Public Class frmIar_AltInsVtaPdv
             strStaI = "SELECT * FROM OpeIar WHERE OpeIar_Cve = " & PreparaStr(strCve) & _
                      " AND OpeIar_Alm = " & PreparaStr(strNumAlm) & _
                      " AND OpeIar_NumSuc = " & PreparaStr(lblNumLoc.Text)
-            cmdSta = New SqlCommand(strStaI, cnnBDSta)
-            dapSta.SelectCommand = New SqlCommand(strStaI, cnnBDSta)
-            darSta = cmdIar.ExecuteReader
+            cmdSta = New SqlCommand(strStaI, cnnBDOpeIar)
+            dapSta.SelectCommand = New SqlCommand(strStaI, cnnBDOpeIar)
+            darSta = cmdSta.ExecuteReader
             If darSta.HasRows Then
                 If darSta.Read Then
                     Try
@@ -106,7 +106,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdSta.Dispose()
             dapSta.Dispose()
-            darSta.Close()
+            If darSta IsNot Nothing Then darSta.Close()
         End Try
     End Sub
     Private Sub Graba_Vpl()
@@ -386,6 +386,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Try
             strNumAlm = "001"
             bolExisteIar = False
+            darIar = Nothing
             If Mid(modVecFac, 89, 1) = "1" Then
                 strIar = "SELECT * FROM OpeIar WHERE OpeIar_Cve = " & PreparaStr(strClave) & " AND OpeIar_NumSuc = " & PreparaStr(lblNumLoc.Text)
             Else
@@ -416,7 +417,9 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdIar.Dispose()
             dapIar.Dispose()
-            darIar.Close()
+            If darIar IsNot Nothing Then
+                darIar.Close()
+            End If
         End Try
     End Sub
 End Class
