@@ -84,7 +84,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdRec.Dispose()
             dapRec.Dispose()
-            darRec.Close()
+            If darRec IsNot Nothing Then darRec.Close()
         End Try
 
     End Sub
@@ -137,7 +137,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdAnv.Dispose()
             dapAnv.Dispose()
-            darAnv.Close()
+            If darAnv IsNot Nothing Then darAnv.Close()
             cnnBDOpeAnv.Close()
             cnnBDOpeAnv.Dispose()
         End Try
@@ -295,7 +295,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdBas.Dispose()
             dapBas.Dispose()
-            darBas.Close()
+            If darBas IsNot Nothing Then darBas.Close()
         End Try
 
     End Sub
@@ -334,7 +334,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdBas.Dispose()
             dapBas.Dispose()
-            darBas.Close()
+            If darBas IsNot Nothing Then darBas.Close()
 
         End Try
 
@@ -357,7 +357,7 @@ Partial Public Class frmIar_AltInsVtaPdv
                     Catch ex As Exception
                         strNomPlu = ""
                     End Try
-                    strNcoPlu = EliminaComillas(strNomPlu)
+                    strNomPlu = EliminaComillas(strNomPlu)
 
                     Try
                         strNcoPlu = darBas.GetString(2).Trim
@@ -387,7 +387,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Finally
             cmdBas.Dispose()
             dapBas.Dispose()
-            darBas.Close()
+            If darBas IsNot Nothing Then darBas.Close()
 
         End Try
 
@@ -568,6 +568,7 @@ Partial Public Class frmIar_AltInsVtaPdv
 
             ' These connections stay open for the whole loop because the helpers called per row,
             ' such as Leer_decFr and Leer_Plu, use them without opening them.
+            Try
             cnnBDOpeInsRec.ConnectionString = modstrcnnBDOpe
             cnnBDOpeInsRec.Open()
 
@@ -666,6 +667,7 @@ Partial Public Class frmIar_AltInsVtaPdv
 
             End If
 
+            Finally
             cnnBDOpeInsRec.Dispose()
             cnnBDOpeInsRec.Close()
 
@@ -680,6 +682,7 @@ Partial Public Class frmIar_AltInsVtaPdv
 
             cnnBDOpe.Dispose()
             cnnBDOpe.Close()
+            End Try
 
         End If
 
