@@ -227,8 +227,11 @@ Partial Public Class frmIar_AltRegCdx
             End Select
         End If
         Cursor.Current = Cursors.WaitCursor
-        Inicia_Proceso()
-        Cursor.Current = Cursors.Default
+        Try
+            Inicia_Proceso()
+        Finally
+            Cursor.Current = Cursors.Default
+        End Try
 
         ' "A" marks this security log entry as an alta.
         Module1.strTipo = "A"
@@ -305,11 +308,16 @@ Partial Public Class frmIar_AltRegCdx
                 End If
             End If
         Catch Exc As Exception
-            MessageBox.Show(Exc.Message.ToString)
+            Select Case mMet
+                Case 0 : MessageBox.Show(Exc.Message.ToString)
+                Case 1
+                    strMsgLog = Exc.Message.ToString
+                    Grabar_ErrLog()
+            End Select
         Finally
-            cmdCli.Dispose()
+            If cmdCli IsNot Nothing Then cmdCli.Dispose()
             dapCli.Dispose()
-            darCli.Close()
+            If darCli IsNot Nothing Then darCli.Close()
             cnnBDOpeCli.Close()
             cnnBDOpeCli.Dispose()
         End Try
@@ -320,6 +328,7 @@ Partial Public Class frmIar_AltRegCdx
         ' Matches the 100 warehouse passes below, one progress step each.
         intMax = 100
         Parametros_ProgressBar()
+        Try
         cnnBDOpeVta.ConnectionString = modstrcnnBDOpe
         cnnBDOpeVta.Open()
         cnnBDOpeAlm.ConnectionString = modstrcnnBDOpe
@@ -363,6 +372,7 @@ Partial Public Class frmIar_AltRegCdx
                 Registrar_Cdx()
             End If
         Next
+        Finally
         ' The loop's connections are closed before the accounting entry step, which runs after
         ' every warehouse has been posted.
         cnnBDOpeVta.Close()
@@ -379,6 +389,7 @@ Partial Public Class frmIar_AltRegCdx
         cnnBDOpeIva.Dispose()
         cnnBDOpeDoc.Close()
         cnnBDOpeDoc.Dispose()
+        End Try
         If staCnx = "1" Then
             If Mid$(modVecCom, 106, 1) = "1" Then
                 Crear_PolizaContab()
@@ -465,7 +476,12 @@ Partial Public Class frmIar_AltRegCdx
                 decExt = decCan * decUni
                 Carga_grid()
             Catch Exc As Exception
-                MessageBox.Show(Exc.Message.ToString)
+                Select Case mMet
+                    Case 0 : MessageBox.Show(Exc.Message.ToString)
+                    Case 1
+                        strMsgLog = Exc.Message.ToString
+                        Grabar_ErrLog()
+                End Select
             End Try
         Next
         Grabar_Cdx()
@@ -479,8 +495,8 @@ Partial Public Class frmIar_AltRegCdx
             cmdIns = New SqlCommand(strIns, cnnBDOpeIns)
             dapIns.SelectCommand = New SqlCommand(strIns, cnnBDOpeIns)
             darIns = cmdIns.ExecuteReader
-            ' If the item is not found, strTiv and decIvaIns keep the values of the previous item,
-            ' because they are form fields and are not reset here.
+            ' If the item is not found, strTiv falls back to "1" as for a null value, and decIvaIns
+            ' is read for that type instead of keeping the previous item's values.
             If darIns.HasRows Then
                 If darIns.Read = True Then
                     Try
@@ -493,6 +509,10 @@ Partial Public Class frmIar_AltRegCdx
                     Leer_Iva()
                     decIvaIns = decPiv
                 End If
+            Else
+                strTiv = "1"
+                Leer_Iva()
+                decIvaIns = decPiv
             End If
         Catch Exc As Exception
             Select Case mMet
@@ -507,7 +527,7 @@ Partial Public Class frmIar_AltRegCdx
             ' The reader is closed on every call because cnnBDOpeIns stays open for the whole
             ' warehouse loop, and the next ExecuteReader on the same connection needs the previous
             ' reader closed.
-            darIns.Close()
+            If darIns IsNot Nothing Then darIns.Close()
         End Try
     End Sub
 
