@@ -391,7 +391,7 @@ Partial Public Class frmIar_AltRegCdx
     End Sub
     Private Sub Exhibe_Tipos()
         Try
-            dasCdx.Clear() 'Para limpiar el DataSet
+            If dasTip IsNot Nothing Then dasTip.Clear() 'Para limpiar el DataSet
             cnnBDOpeTip.ConnectionString = modstrcnnBDOpe
             cnnBDOpeTip.Open()
             strTipX = "SELECT * FROM vwTipos "
