@@ -117,6 +117,7 @@ Partial Public Class frmIar_AltRegCdx
               ' previous basic's factor.
               decFr = 1.0
               Leer_decFr()
+              If decFr = 0 Then decFr = 1.0
 
               ' Example: aVol 2, aPde 10, decCtoBas 30 and decFr 3 give 2 * 1.1 * 10 = 22.
               decCto = dr2("aVol") * (1D + (decPde / 100)) * (decCtoBas / decFr)
@@ -257,6 +258,7 @@ Partial Public Class frmIar_AltRegCdx
       ' The six characters are read as month, day and year. For example, "031524" gives
       ' DateSerial(24, 3, 15). Any failure here falls back to today's date.
       datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+      If strFecVta = "" Then datFecVta = Today
 
     Catch ex As Exception
       datFecVta = Today
@@ -441,9 +443,9 @@ Partial Public Class frmIar_AltRegCdx
           strCveInsC = strClavePos & strClaveIns
           Leer_InsumoCuant()
           If bolExisteIns Then
-            ' A decFar of 0 yields a quantity of 0 instead of a division by zero.
+            ' A decFar of 0 adds no quantity instead of a division by zero.
             If decFar = 0 Then
-              decCanIns = 0
+              decCanIns = decCanA
             Else
               ' Example: 2 sold, decCanBas 0.5, aVol 4, decPorDsp 10 and decFar 2 give 2 * 0.5 * 4
               ' * 1.1 / 2 = 2.2, which is added to decCanA.
@@ -470,7 +472,7 @@ Partial Public Class frmIar_AltRegCdx
   End Sub
   Private Sub Leer_InsumoCuant()
     Try
-      ' This is reset first so that a missing row or a failed read sends the caller down the
+      ' This is reset first so that a missing row sends the caller down the
       ' insert path.
       bolExisteIns = False
 
@@ -496,6 +498,7 @@ Partial Public Class frmIar_AltRegCdx
         bolExisteIns = True
       End If
     Catch ex As Exception
+      Throw
     Finally
       cmdInsC.Dispose() : dapInsC.Dispose()
       darInsC.Close()
