@@ -26,6 +26,7 @@ Partial Public Class frmIar_AltRegCdx
     Dim dasDoc As New DataSet
     Dim datDoc As DataTable
     Dim strDoc As String
+    Dim bolDocsCargados As Boolean
 
     Dim cmdDoc As SqlClient.SqlCommand
     Dim darDoc As SqlClient.SqlDataReader
@@ -181,7 +182,7 @@ Partial Public Class frmIar_AltRegCdx
         Finally
             cmdIva.Dispose()
             dapIva.Dispose()
-            darIva.Close()
+            If darIva IsNot Nothing Then darIva.Close()
 
         End Try
 
@@ -256,7 +257,7 @@ Partial Public Class frmIar_AltRegCdx
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
 
         End Try
 
@@ -273,6 +274,7 @@ Partial Public Class frmIar_AltRegCdx
             ' The document list is loaded before any delete runs, so every key used below is
             ' already in memory when the OpeMov and OpeDoc rows are removed.
             Cargar_Docs()
+            If Not bolDocsCargados Then Exit Sub
 
             ' The count comes from the default view, which has no sort or filter set, so it
             ' matches the rows of tabDoc indexed below one for one.
@@ -349,6 +351,7 @@ Partial Public Class frmIar_AltRegCdx
 
 
         Try
+            bolDocsCargados = False
             ' Clearing the old set first means that if the load below fails, davDoc, which still
             ' points at the old table, shows no rows instead of the previous list.
             dasDoc.Clear()
@@ -376,6 +379,7 @@ Partial Public Class frmIar_AltRegCdx
                 davDoc = New DataView
                 davDoc = dasDoc.Tables("tabDoc").DefaultView
             End If
+            bolDocsCargados = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message().ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
