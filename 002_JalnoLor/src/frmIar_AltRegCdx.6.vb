@@ -151,13 +151,15 @@ Partial Public Class frmIar_AltRegCdx
             decDeb = 0
             Select Case decDif
                 Case Is > 0 '120310
-                    decHab = decTotHab + Math.Abs(decDif)
+                    decHab = CDec(davCdx2.Item(davCdx2.Count - 1).Item("aHab")) + Math.Abs(decDif)
                 Case Is < 0
-                    decHab = decTotHab - Math.Abs(decDif)
+                    decHab = CDec(davCdx2.Item(davCdx2.Count - 1).Item("aHab")) - Math.Abs(decDif)
             End Select
             ' The last row in the view receives the adjustment.
             intCR = davCdx2.Count - 1
             grdCdx2.CurrentRowIndex = intCR
+            strCtaContab = davCdx2.Item(intCR).Item("aCta").ToString.Trim
+            strNomCta = davCdx2.Item(intCR).Item("aNom").ToString.Trim
             Ajustar_EnGrid2()
         End If
 
@@ -376,15 +378,18 @@ Partial Public Class frmIar_AltRegCdx
     Private Sub Crear_poliza()
         Try
 
+            ' Two-digit month, so March becomes "03".
+            strMesOpe = StrDup(2 - Len(datFecVta.Month.ToString), "0") + datFecVta.Month.ToString.Trim
+
             Selecciona_strIncFolioCnt()
+            bolErrorPol = False
             Genera_folioCnt()
+            If bolErrorPol Then Exit Sub
 
             ' Pads the folio to six digits, so 42 becomes "000042".
             strFolioCnt = StrDup(6 - Len(intFolioCnt.ToString.Trim), "0") & intFolioCnt.ToString.Trim
 
             strFechag = Format(datFecVta.Date, "yyyyMMdd").ToString
-            ' Two-digit month, so March becomes "03".
-            strMesOpe = StrDup(2 - Len(datFecVta.Month.ToString), "0") + datFecVta.Month.ToString.Trim
 
             Leer_TipPol()
             'Crear clave poliza
@@ -451,6 +456,8 @@ Partial Public Class frmIar_AltRegCdx
             cmdFolio = New SqlClient.SqlCommand(strIncFolioCnt, cnnBDCntFolio)
             intFolioCnt = cmdFolio.ExecuteScalar
         Catch ex As Exception
+            bolErrorPol = True
+            strClavePol = ""
             Select Case mMet
                 Case 0
                     MessageBox.Show(ex.Message.ToString)
