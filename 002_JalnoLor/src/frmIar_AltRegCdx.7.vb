@@ -105,8 +105,11 @@ Partial Public Class frmIar_AltRegCdx
         Dim strlRuta As String = Mid(CurDir(), 1, 2)
         Dim OpenBit As System.IO.StreamWriter
         OpenBit = My.Computer.FileSystem.OpenTextFileWriter(strlRuta + "\SierraDocs\Pdv" & "\Bitacora_Iar.log", True)
-        OpenBit.WriteLine((Format(Now, "dd-MMM-yyyy  HH:mm:ss  ")).ToUpper + strMsgLog, False)
-        OpenBit.Close()
+        Try
+            OpenBit.WriteLine((Format(Now, "dd-MMM-yyyy  HH:mm:ss  ")).ToUpper + strMsgLog)
+        Finally
+            OpenBit.Close()
+        End Try
 
     End Sub
 
