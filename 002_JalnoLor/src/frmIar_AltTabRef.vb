@@ -229,9 +229,9 @@ Partial Public Class frmIar_AltTabRef
         Catch Exc As Exception
             MessageBox.Show(Exc.Message.ToString, "Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            cmdOpe.Dispose()
+            If cmdOpe IsNot Nothing Then cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -289,9 +289,9 @@ Partial Public Class frmIar_AltTabRef
         Catch Exc As Exception
             MessageBox.Show(Exc.Message.ToString)
         Finally
-            cmdLoc.Dispose()
+            If cmdLoc IsNot Nothing Then cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -318,9 +318,9 @@ Partial Public Class frmIar_AltTabRef
         Catch Exc As Exception
             MessageBox.Show(Exc.Message.ToString)
         Finally
-            cmdLoc.Dispose()
+            If cmdLoc IsNot Nothing Then cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -383,6 +383,7 @@ Partial Public Class frmIar_AltTabRef
             txtPos.Focus()
 
         Catch Exc As Exception
+            MessageBox.Show(Exc.Message.ToString)
         End Try
 
     End Sub
