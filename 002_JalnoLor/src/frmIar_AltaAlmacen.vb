@@ -185,7 +185,7 @@ Public Class frmIar_AltaAlmacen
         ' Runs only once all three digits are present, whether typed or padded by txtCve_KeyDown.
         ' A valid key locks txtCve until Proceso_cancelar enables it again.
         If Len(txtCve.Text) = txtCve.MaxLength Then
-            If Val(txtCve.Text) < 0 Or Val(txtCve.Text) > 100 Then
+            If Val(txtCve.Text) < 1 Or Val(txtCve.Text) > 100 Then
                 ErrorProv.SetError(txtCve, "Almacén inválido.  Solo de 001 a 100.")
                 Beep()
                 Exit Sub
@@ -363,7 +363,7 @@ Public Class frmIar_AltaAlmacen
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If Not darAlm Is Nothing Then darAlm.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -378,8 +378,8 @@ Public Class frmIar_AltaAlmacen
             Exit Sub
         End If
 
-        ' With the interface off, the account and account name become NULL through PreparaStr, on
-        ' update as well as insert.
+        ' With the interface off, an insert stores the account and account name as NULL through
+        ' PreparaStr; an update leaves them as stored.
         If staCnx = "1" Then
             If ValidaCtaContab() = False Then
                 Exit Sub
@@ -409,15 +409,17 @@ Public Class frmIar_AltaAlmacen
             ' bolExisteAlm came from Leer_Almacen, or from Existe_Almacen if a delete was
             ' attempted since.
             If bolExisteAlm = True Then
-                strAlm = "UPDATE OpeAlm SET OpeAlm_Desc = " & PreparaStr(txtDesc.Text) _
-                & " ,OpeAlm_Cta = " & PreparaStr(strCtaContab) _
-                & " ,OpeAlm_Nom = " & PreparaStr(strDescX) _
-                & " ,OpeAlm_Scv = " & PreparaStr(strCtoVta) _
+                strAlm = "UPDATE OpeAlm SET OpeAlm_Desc = " & PreparaStr(txtDesc.Text)
+                If staCnx = "1" Then
+                    strAlm = strAlm & " ,OpeAlm_Cta = " & PreparaStr(strCtaContab) _
+                    & " ,OpeAlm_Nom = " & PreparaStr(strDescX)
+                End If
+                strAlm = strAlm & " ,OpeAlm_Scv = " & PreparaStr(strCtoVta) _
                 & " WHERE OpeAlm_Clave = " & PreparaStr(txtCve.Text)
                 dapAlm.UpdateCommand = New SqlCommand(strAlm, cnnBDOpe)
                 strDatos = strAlm
-                ' Actualiza_datos shows its own error and does not rethrow, so the audit entry
-                ' below is written even when the statement failed.
+                ' Actualiza_datos raises any error, so the audit entry below is written only
+                ' when the statement succeeded.
                 Actualiza_datos()
                 ' Audit type letters used by this form: M update, A insert, B delete.
                 strTipo = "M"
@@ -504,7 +506,7 @@ Public Class frmIar_AltaAlmacen
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If Not darAlm Is Nothing Then darAlm.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -512,8 +514,7 @@ Public Class frmIar_AltaAlmacen
     End Sub
 
     ''' <summary>
-    ''' Executes strDatos on its own connection; errors are shown and swallowed, never raised to the
-    ''' caller.
+    ''' Executes strDatos on its own connection; errors are raised to the caller, which shows them.
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
@@ -522,7 +523,7 @@ Public Class frmIar_AltaAlmacen
             cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
             cmdDatos.ExecuteNonQuery()
         Catch exc As Exception
-            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         Finally
             cmdDatos.Dispose()
             cnnBDOpe.Close()
@@ -565,7 +566,7 @@ Public Class frmIar_AltaAlmacen
     ''' then rejects accounts that still have sub-accounts.
     ''' </summary>
     Private Function ValidaCtaContab() As Boolean
-        strCtaContab = (txtCc1.Text & " " & txtCc2.Text & " " & txtCc3.Text).Trim
+        strCtaContab = (txtCc1.Text & " " & txtCc2.Text & " " & txtCc3.Text & " " & txtCc4.Text).Trim
         Select Case Len(strCtaContab)
             Case 4
                 Exhibe_Mayor()
@@ -972,6 +973,7 @@ Public Class frmIar_AltaAlmacen
     ''' Nothing.
     ''' </summary>
     Private Sub Leer_NomCta()
+        strCtaM123 = Nothing
         Try
             cnnBDCntNomCta.ConnectionString = modstrcnnBDCnt
             cnnBDCntNomCta.Open()
@@ -1013,7 +1015,7 @@ Public Class frmIar_AltaAlmacen
         Finally
             cmdCuenta.Dispose()
             dapCuenta.Dispose()
-            darCuenta.Close()
+            If Not darCuenta Is Nothing Then darCuenta.Close()
             cnnBDCnt.Close()
             cnnBDCnt.Dispose()
         End Try
@@ -1136,7 +1138,7 @@ Public Class frmIar_AltaAlmacen
         Finally
             cmdNivInf.Dispose()
             dapNivInf.Dispose()
-            darNivInf.Close()
+            If Not darNivInf Is Nothing Then darNivInf.Close()
             cnnBDCnt2.Close()
             cnnBDCnt2.Dispose()
         End Try
@@ -1296,7 +1298,7 @@ Public Class frmIar_AltaAlmacen
         Finally
             cmdCnt.Dispose()
             dapCnt.Dispose()
-            darCnt.Close()
+            If Not darCnt Is Nothing Then darCnt.Close()
             cnnBDCnt.Close()
             cnnBDCnt.Dispose()
         End Try
