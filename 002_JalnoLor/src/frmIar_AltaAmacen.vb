@@ -192,9 +192,9 @@ Public Class frmIar_AltaAmacen
     Private Sub txtCve_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCve.TextChanged
         ' The lookup waits for all three characters. A shorter entry is padded by KeyDown on
         ' Enter, which changes Text and fires this handler again. Val("000") is 0, which this
-        ' range test accepts.
+        ' range test rejects.
         If Len(txtCve.Text) = txtCve.MaxLength Then
-            If Val(txtCve.Text) < 0 Or Val(txtCve.Text) > 100 Then
+            If Val(txtCve.Text) < 1 Or Val(txtCve.Text) > 100 Then
                 ErrorProv.SetError(txtCve, "Almacén inválido.  Sólo de 001 a 100.")
                 Beep()
             Else
@@ -312,7 +312,7 @@ Public Class frmIar_AltaAmacen
         Finally
             cmdAlm2.Dispose()
             dapAlm2.Dispose()
-            darAlm2.Close()
+            If darAlm2 IsNot Nothing Then darAlm2.Close()
         End Try
     End Sub
 
@@ -418,7 +418,7 @@ Public Class frmIar_AltaAmacen
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -552,7 +552,7 @@ Public Class frmIar_AltaAmacen
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1067,7 +1067,7 @@ Public Class frmIar_AltaAmacen
         Finally
             cmdCuenta.Dispose()
             dapCuenta.Dispose()
-            darCuenta.Close()
+            If darCuenta IsNot Nothing Then darCuenta.Close()
             cnnBDCnt.Close()
             cnnBDCnt.Dispose()
         End Try
@@ -1195,7 +1195,7 @@ Public Class frmIar_AltaAmacen
         Finally
             cmdNivInf.Dispose()
             dapNivInf.Dispose()
-            darNivInf.Close()
+            If darNivInf IsNot Nothing Then darNivInf.Close()
             cnnBDCnt2.Close()
             cnnBDCnt2.Dispose()
         End Try
