@@ -451,6 +451,7 @@ Public Class frmIar_AltaCenCosto
             'Rutina de error
             System.Windows.Forms.MessageBox.Show("Error al actualizar datos:" + Err.Number.ToString() + " " + Err.Description, _
                 "Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+            Throw
         Finally
             cmdDatos.Dispose()
             cnnBDCnt.Close()
