@@ -426,7 +426,7 @@ Public Class frmIar_AltaCtaContab
                 strCdx = "EXEC sp_CdxSub2 " & PreparaStr(Mid(strCtaContab, 1, 14))   'Subcuenta 2
                 Me.Leer_Cdx()
                 If bolCdx Then
-                    MessageBox.Show("No se permite el alta de esta cuenta contable. " & Chr(13) & "La subcuenta " & Mid(strCtaContab, 1, 14) & " " & Me.lblSub1.Text & Chr(13) & "Tiene movimientos en cardex. ", "Alta no autorizada ", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                    MessageBox.Show("No se permite el alta de esta cuenta contable. " & Chr(13) & "La subcuenta " & Mid(strCtaContab, 1, 14) & " " & Me.lblSub2.Text & Chr(13) & "Tiene movimientos en cardex. ", "Alta no autorizada ", MessageBoxButtons.OK, MessageBoxIcon.Stop)
                     txtCc4.Text = ""
                     txtCc4.SelectAll()
                     txtCc4.Focus()
@@ -999,6 +999,7 @@ Public Class frmIar_AltaCtaContab
                 Me.dapCuenta.UpdateCommand = New SqlCommand(Me.strCuenta, Me.cnnBDCnt)
                 strDatos = strCuenta
                 Me.Actualiza_datos()
+                If bolError Then Exit Try
                 modClaveCnt = strCtaContab
                 strTipo = "M"
                 strActividad = "Modificación: Cuenta contable, " & Me.strCtaContab & ", " & Me.txtDesc.Text
@@ -1086,6 +1087,7 @@ Public Class frmIar_AltaCtaContab
                 Me.dapCuenta.InsertCommand = New SqlCommand(Me.strCuenta, Me.cnnBDCnt)
                 strDatos = strCuenta
                 Me.Actualiza_datos()
+                If bolError Then Exit Try
 
                 strTipo = "A"
                 strActividad = "Alta: Cuenta contable, " & Me.strCtaContab & ", " & Me.txtDesc.Text
@@ -1163,6 +1165,7 @@ Public Class frmIar_AltaCtaContab
                 Me.dapCuenta.DeleteCommand = New SqlCommand(Me.strCuenta, Me.cnnBDCnt)
                 strDatos = strCuenta
                 Me.Actualiza_datos()
+                If bolError Then Exit Sub
                 dapCuenta.Dispose()
 
                 strTipo = "B"
@@ -1254,13 +1257,15 @@ Public Class frmIar_AltaCtaContab
     End Sub
 
     Private Sub Actualiza_datos()
+        bolError = False
         Try
             cnnBDCnt.ConnectionString = modstrcnnBDCnt
             Me.cnnBDCnt.Open()
             Me.cmdDatos = New SqlCommand(Me.strDatos, Me.cnnBDCnt)
-            ' Errors are shown and not rethrown, so callers go on to their next step either way.
+            ' Errors are shown and not rethrown. bolError tells callers whether the statement failed.
             Me.cmdDatos.ExecuteNonQuery()
         Catch eSql As Exception
+            bolError = True
             MessageBox.Show("Error al actualizar datos:" & Err.Number & " " & Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Stop)
         Finally
             Me.cmdDatos.Dispose()
@@ -1411,6 +1416,7 @@ Public Class frmIar_AltaCtaContab
     End Sub
 
     Private Sub Asignar_VecCC()
+        If Len(modVecCC) < intMax Then modVecCC = modVecCC & StrDup(intMax - Len(modVecCC), "0")
         For intI = 1 To intMax
             If ctrlCC(intI).Checked Then
                 ' Mid assignment replaces characters in place, so positions beyond intMax keep
@@ -1453,6 +1459,14 @@ Public Class frmIar_AltaCtaContab
 
 
     Private Sub btnGrabarNivInf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGrabarNivInf.Click
+        Leer_CodAgr()
+        If strCodAgr = "" Or strCodAgr = Nothing Then
+            Beep()
+            Me.ErrorProv.SetError(Me.txtCodAgr, "No existe código agrupador en catálogo del SAT.")
+            Me.txtCodAgr.Focus()
+            Exit Sub
+        End If
+        Me.ErrorProv.SetError(Me.txtCodAgr, "")
         Beep()
         Respuesta = MessageBox.Show("Desea grabar código agrupador del SAT, en todos" & Chr(13) & _
         "los niveles inferiores del catálogo de cuentas ? " & Chr(13) & _
@@ -1548,7 +1562,7 @@ Public Class frmIar_AltaCtaContab
         Try
             Proceso_grabar()
         Catch eSql As Exception
-
+            MessageBox.Show(eSql.Message.ToString)
         End Try
     End Sub
 
