@@ -273,6 +273,7 @@ Partial Public Class frmIar_AltaLoc
                          " WHERE OpeSuc_Cve = " & PreparaStr(txtClave.Text)
                 dapLoc.UpdateCommand = New SqlCommand(strLoc, cnnBDAvt)
                 strDatos = strLoc : Actualiza_datos()
+                If bolError Then Exit Try
                 modClave = txtClave.Text
                 ' strTipo is also where Leer_Tipo returns a description, so the audit type is set
                 ' just before Registra_seguridad.
@@ -342,6 +343,7 @@ escape:
                    & PreparaStr(modDecIvaSuc) & ")"
             dapLoc.InsertCommand = New SqlCommand(strLoc, cnnBDAvt)
             strDatos = strLoc : Actualiza_datos()
+            If bolError Then Exit Try
             modClave = txtClave.Text
             strTipo = "A"
             strActividad = "Alta localización " & txtClave.Text.Trim & " " & cstrLoc1.Text.Trim & " " & cStrUrl.Text.Trim
@@ -510,7 +512,7 @@ escape:
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            DarLoc.Close()
+            If DarLoc IsNot Nothing Then DarLoc.Close()
             cnnBDAvt.Close()
             cnnBDAvt.Dispose()
         End Try
@@ -540,16 +542,18 @@ escape:
     End Sub
 
     ''' <summary>
-    ''' Errors are shown and not rethrown, so callers go on to set modClave and call
-    ''' Registra_seguridad whatever the outcome of the statement.
+    ''' Errors are shown and not rethrown; bolError is set on failure so callers skip modClave
+    ''' and Registra_seguridad.
     ''' </summary>
     Private Sub Actualiza_datos()
+        bolError = False
         Try
             cnnBDAvt.ConnectionString = modstrcnnBDOpe
             cnnBDAvt.Open()
             cmdDatos = New SqlCommand(strDatos, cnnBDAvt)
             cmdDatos.ExecuteNonQuery()
         Catch Exc As System.Exception
+            bolError = True
             MessageBox.Show("Error al actualizar datos:" & Err.Number & " " & Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             cmdDatos.Dispose()
@@ -584,6 +588,7 @@ escape:
         cStrUrl.Text = ""
         ctxtIva.Text = ""
         chkIva.Checked = False
+        rad0.Checked = True
         strVecSup = StrDup(8, "0")
         Limpiar_ErrorProv()
         cmbTipo.SelectedIndex = 0
