@@ -140,7 +140,7 @@ Public Class frmIar_AnoOperacion
 
         ' The comparison is done on text, which matches numeric order for four-digit years. For
         ' example, "1999" and "2100" are rejected.
-        If cmbAno.Text < "2000" Or cmbAno.Text > "2099" Then
+        If Not (cmbAno.Text Like "20##") Or cmbAno.Text < "2000" Or cmbAno.Text > "2099" Then
             Beep()
             ErrorProv.SetError(cmbAno, MsgErr(5))
             Return False
