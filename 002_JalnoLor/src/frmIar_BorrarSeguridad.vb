@@ -139,7 +139,7 @@ Public Class frmIar_BorrarSeguridad
             MessageBox.Show(exc.Message.ToString)
         Finally
             cmdSeguridad.Dispose()
-            darSeguridad.Close()
+            If darSeguridad IsNot Nothing Then darSeguridad.Close()
             cnnBDOpe2.Close()
             cnnBDOpe2.Dispose()
         End Try
@@ -173,6 +173,7 @@ Public Class frmIar_BorrarSeguridad
         Try
 
             'Procesa consulta 
+            bolError = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
 
@@ -181,6 +182,7 @@ Public Class frmIar_BorrarSeguridad
             cmdDatos.ExecuteNonQuery()
 
         Catch exc As Exception
+            bolError = True
             MessageBox.Show("Error al actualizar datos:" & Err.Number & " " & Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             cmdDatos.Dispose()
@@ -323,9 +325,10 @@ Public Class frmIar_BorrarSeguridad
 
                 'Actualiza datos
                 strDatos = strSeguridad
-                ' Actualiza_datos shows its own errors and does not rethrow, so the check, reseed
-                ' and logging below still run after a failed delete.
+                ' Actualiza_datos shows its own errors and does not rethrow; a failed delete
+                ' stops the process here.
                 Actualiza_datos()
+                If bolError Then Exit Sub
 
                 'Verifica informacion
                 Call Verifica_Seguridad()
