@@ -1020,13 +1020,14 @@ Public Class frmIar_CalcAnvAlmTip
     End Sub
 #End Region
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         ' Borrar_Ventas opens and closes cnnBDOpe by itself. It must finish before cnnBDOpe is
         ' opened below, because Open on an open connection throws.
         Borrar_Ventas()
         ' Uses file number 1 and closes it before file number 3 is opened.
         Calcular_registrosOrder1()
-        ChDir(strPathOrder)
         Try
+            ChDir(strPathOrder)
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cnnBDOpePlu.ConnectionString = modstrcnnBDOpe
@@ -1164,7 +1165,11 @@ Public Class frmIar_CalcAnvAlmTip
             ' The first line holds the date at positions 41–46: characters 1–2 are the month, 3–4
             ' the day, 5–6 a two-digit year. DateSerial maps years 0–29 to the 2000s and 30–99 to
             ' the 1900s.
-            datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+            If Len(strFecVta) < 6 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+            End If
         Catch
             datFecVta = Today
         End Try
@@ -1257,7 +1262,7 @@ Public Class frmIar_CalcAnvAlmTip
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
