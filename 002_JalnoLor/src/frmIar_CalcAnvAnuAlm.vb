@@ -851,7 +851,7 @@ Public Class frmIar_CalcAnvAnuAlm
     ''' <summary>
     ''' Recomputes aCto, aDif and aPor of each loaded row from its recipe, using the key "5" &amp;
     ''' PLU. The results stay in the in-memory table, and nothing here writes them back. Rows are
-    ''' read from the table by index, up to the view's count.
+    ''' read through the view, so only the visible rows are costed.
     ''' </summary>
     Private Sub Calcular_CostoDeVenta()
         cnnBDOpeRec.ConnectionString = modstrcnnBDOpe
@@ -860,7 +860,7 @@ Public Class frmIar_CalcAnvAnuAlm
         cnnBDOpeCdxPru.Open()
         For intI = 0 To davCdx.Count - 1
             Try
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx(intI).Row
                 strClaveRec = "5" & dr1("aPlu")
                 decCan = dr1("aCan")
                 decVta = dr1("aImp")
@@ -1241,8 +1241,11 @@ Public Class frmIar_CalcAnvAnuAlm
         ' exists for its key. Without the delete, a second run would double the totals.
         ' Borrar_Ventas opens and closes cnnBDOpe itself, so it must finish before cnnBDOpe is
         ' opened below.
-        Borrar_Ventas()
         Calcular_registrosOrder1()
+        If intMax = 0 Then
+            Exit Sub
+        End If
+        Borrar_Ventas()
         ' This changes the process working directory. strPathOrder itself was fixed when the form
         ' was created.
         ChDir(strPathOrder)
@@ -1481,7 +1484,9 @@ Public Class frmIar_CalcAnvAnuAlm
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then
+                darOpe.Close()
+            End If
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1558,7 +1563,9 @@ Public Class frmIar_CalcAnvAnuAlm
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then
+                darLoc.Close()
+            End If
             cnnBDLoc.Close()
             cnnBDLoc.Dispose()
         End Try
@@ -1610,7 +1617,9 @@ Public Class frmIar_CalcAnvAnuAlm
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then
+                darOpe.Close()
+            End If
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1643,13 +1652,14 @@ Public Class frmIar_CalcAnvAnuAlm
         Exhibe_Cdx()
         If Mid(modVecFac, 89, 1) = "1" Then
             fraSuc.Visible = True
-            ' Setting txtSuc.Text raises txtSuc_TextChanged when the value changes, which
-            ' reapplies the branch filter before the costing runs.
+            ' Setting txtSuc.Text raises txtSuc_TextChanged only when the value changes, so the
+            ' filters are reapplied below before the costing runs.
             txtSuc.Text = modNumLoc
         Else
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
         Calcular_CostoDeVenta()
         ' Exhibe total
         Exhibe_totales()
