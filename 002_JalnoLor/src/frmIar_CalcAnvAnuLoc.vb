@@ -312,9 +312,7 @@ Public Class frmIar_CalcAnvAnuLoc
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        If Me.grdCdx.CurrentRowIndex <> -1 Then
-            Exhibe_totales()
-        End If
+        Exhibe_totales()
     End Sub
 
     ''' <summary>
@@ -777,7 +775,7 @@ Public Class frmIar_CalcAnvAnuLoc
         For intI = 0 To davCdx.Count - 1
             Try
 
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx.Item(intI).Row
 
                 strClaveRec = "5" & dr1.Item("aPlu")
                 decCan = dr1.Item("aCan")
@@ -1062,6 +1060,8 @@ Public Class frmIar_CalcAnvAnuLoc
     ''' that is already open throws.
     ''' </summary>
     Private Sub Calcular_Ventas()
+
+        If Not bolExistePosb OrElse Dir(strPathOrder & "\" & strOrder1) = "" Then Exit Sub
 
         Borrar_Ventas()
         Calcular_registrosOrder1()
@@ -1367,7 +1367,7 @@ Public Class frmIar_CalcAnvAnuLoc
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1408,7 +1408,7 @@ Public Class frmIar_CalcAnvAnuLoc
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -1504,7 +1504,7 @@ Public Class frmIar_CalcAnvAnuLoc
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDLoc.Close()
             cnnBDLoc.Dispose()
         End Try
@@ -1550,7 +1550,7 @@ Public Class frmIar_CalcAnvAnuLoc
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1609,6 +1609,7 @@ Public Class frmIar_CalcAnvAnuLoc
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
 
         Calcular_CostoDeVenta()
         Exhibe_totales()
