@@ -234,7 +234,7 @@ Public Class frmIar_CalcAnvAnuTot
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If Not darOpe Is Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -351,13 +351,13 @@ Public Class frmIar_CalcAnvAnuTot
 
     End Sub
     ''' <summary>
-    ''' Totals are recalculated only when the filtered view has a current row.
+    ''' Totals are recalculated when the filtered view has a current row or has no rows at all.
     ''' </summary>
     Private Sub Procesa_grid()
         'Procesar filtro para lista
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        If grdCdx.CurrentRowIndex <> -1 Then
+        If grdCdx.CurrentRowIndex <> -1 Or davCdx.Count = 0 Then
             Exhibe_totales()
         End If
     End Sub
@@ -770,7 +770,7 @@ Public Class frmIar_CalcAnvAnuTot
         cnnBDOpeRec.Open()
         cnnBDOpeCdxPru.ConnectionString = modstrcnnBDOpe
         cnnBDOpeCdxPru.Open()
-        For intI = 0 To davCdx.Count - 1
+        For intI = 0 To dasCdx.Tables("tabCdx").Rows.Count - 1
             Try
                 dr1 = dasCdx.Tables("tabCdx").Rows(intI)
                 ' Recipes are keyed by "5" followed by the PLU.
@@ -1071,6 +1071,7 @@ Public Class frmIar_CalcAnvAnuTot
     ''' stays open for Actualiza_datos2 while the file is read.
     ''' </summary>
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         'Borrar registros de ventas
         Borrar_Ventas()
         'Calcula el número de registros que tiene la orden 1
@@ -1391,7 +1392,7 @@ Public Class frmIar_CalcAnvAnuTot
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If Not darLoc Is Nothing Then darLoc.Close()
             cnnBDLoc.Close()
             cnnBDLoc.Dispose()
         End Try
@@ -1454,7 +1455,7 @@ Public Class frmIar_CalcAnvAnuTot
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If Not darOpe Is Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1545,6 +1546,7 @@ Public Class frmIar_CalcAnvAnuTot
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
         Calcular_CostoDeVenta()
         Exhibe_totales()
     End Sub
