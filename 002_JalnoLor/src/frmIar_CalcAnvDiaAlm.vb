@@ -727,7 +727,7 @@ Public Class frmIar_CalcAnvDiaAlm
         cnnBDOpeRec.Open()
         cnnBDOpeCdxPru.ConnectionString = modstrcnnBDOpe
         cnnBDOpeCdxPru.Open()
-        For intI = 0 To davCdx.Count - 1
+        For intI = 0 To dasCdx.Tables("tabCdx").Rows.Count - 1
             Try
                 dr1 = dasCdx.Tables("tabCdx").Rows(intI)
                 ' The recipe key is "5" followed by the PLU, so "01234" gives "501234".
@@ -986,6 +986,13 @@ Public Class frmIar_CalcAnvDiaAlm
     ''' </summary>
     Private Sub Calcular_Ventas()
         'SUB PARA LEER Order1 Y ASIGNARLO A LA TABLA DE VENTAS
+        Try
+            FileOpen(3, strPathOrder & "\" & strOrder1, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+            FileClose(3)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
         Borrar_Ventas()
         ' This also sets datFecVta from the first line and sets intMax to the line count.
         Calcular_registrosOrder1()
@@ -1200,7 +1207,7 @@ Public Class frmIar_CalcAnvDiaAlm
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1229,6 +1236,7 @@ Public Class frmIar_CalcAnvDiaAlm
             Catch ex As Exception
                 datFecha2 = Today
             End Try
+            dtpFechaIni.MaxDate = DateTimePicker.MaximumDateTime
             dtpFechaIni.MinDate = datFecha1
             dtpFechaIni.MaxDate = datFecha2
             ' Setting the picker text fires ValueChanged, which refilters the grid.
@@ -1326,7 +1334,7 @@ Public Class frmIar_CalcAnvDiaAlm
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDLoc.Close()
             cnnBDLoc.Dispose()
         End Try
@@ -1373,7 +1381,7 @@ Public Class frmIar_CalcAnvDiaAlm
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
