@@ -1275,6 +1275,7 @@ Public Class frmIar_CalcAnvDiaLoc
     ''' throws. Errors on a single line are swallowed, so that line is skipped silently.
     ''' </summary>
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
 
         ' OpeVta is emptied first because Crear_PluVta adds to any existing row. Recalculating
         ' without this delete would double every total. Actualiza_datosOpe opens and closes
@@ -1590,7 +1591,7 @@ Public Class frmIar_CalcAnvDiaLoc
 
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1631,6 +1632,7 @@ Public Class frmIar_CalcAnvDiaLoc
                 datFecha2 = Today
             End Try
 
+            dtpFechaIni.MaxDate = DateTimePicker.MaximumDateTime
             dtpFechaIni.MinDate = datFecha1
             dtpFechaIni.MaxDate = datFecha2
             dtpFechaIni.Text = datFecha1.ToShortDateString
@@ -1711,7 +1713,7 @@ Public Class frmIar_CalcAnvDiaLoc
 
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
 
@@ -1803,7 +1805,7 @@ Public Class frmIar_CalcAnvDiaLoc
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDLoc.Close()
             cnnBDLoc.Dispose()
         End Try
@@ -1868,7 +1870,7 @@ Public Class frmIar_CalcAnvDiaLoc
 
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
