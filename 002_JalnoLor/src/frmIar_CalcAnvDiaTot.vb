@@ -529,20 +529,21 @@ Public Class frmIar_CalcAnvDiaTot
     Private Sub Exhibe_totales()
         Calcular_decTotImp()
         Leer_Vnc()
-        ' With modIvi "1" the VAT is taken out of decVnc, e.g. 116 at 16% gives 116 − 100 = 16.
+        ' With modIvi "1" the VAT is taken out of decTotVnc, e.g. 116 at 16% gives 116 − 100 = 16.
         ' Otherwise it is added on top of decTotVnc, e.g. 100 × 0.16 = 16.
         If modIvi = "1" Then
-            decIvaVnc = decVnc - (decVnc / (1 + (modIva / 100)))
+            decIvaVnc = decTotVnc - (decTotVnc / (1 + (modIva / 100)))
             decVnc = decTotVnc - decIvaVnc
         Else
             decIvaVnc = decTotVnc * (modIva / 100)
+            decVnc = decTotVnc
         End If
         decTotIva = decTotIva + decIvaVnc
 
         ' Gross sale = net + adjustments + VAT (including the Vnc VAT) + decVnc.
         decVtaBruta = decTotImp + decTotAju + decTotIva + decVnc
 
-        decTotCob = decTotVnc + decTotImp + decTotIva + decVnc
+        decTotCob = decTotImp + decTotIva + decVnc
         ' Collected total plus adjustments.
         decTotBruta = decTotCob + decTotAju
 
@@ -766,9 +767,9 @@ Public Class frmIar_CalcAnvDiaTot
         cnnBDOpeCdxPru.ConnectionString = modstrcnnBDOpe
         cnnBDOpeCdxPru.Open()
 
-        ' Walks the table by index up to the view's count. The two line up because Exhibe_Cdx has
-        ' just rebuilt the view with no filter or sort.
-        For intI = 0 To davCdx.Count - 1
+        ' Walks every row of the table by index, whatever filter the view has, so rows hidden by
+        ' the current filter are costed as well.
+        For intI = 0 To dasCdx.Tables("tabCdx").Rows.Count - 1
             Try
                 dr1 = dasCdx.Tables("tabCdx").Rows(intI)
                 ' The recipe key is "5" followed by the PLU, e.g. "01234" gives "501234". The same
@@ -823,6 +824,7 @@ Public Class frmIar_CalcAnvDiaTot
     Private Sub Leer_Rec()
         Try
             bolExisteRec = False
+            decPmi = 0
 
             strRec = "SELECT * FROM OpeRec WHERE OpeRec_Cve = @Cve"
             cmdRec = New SqlClient.SqlCommand(strRec, cnnBDOpeRec)
@@ -1088,6 +1090,7 @@ Public Class frmIar_CalcAnvDiaTot
     End Sub
 
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         ' OpeVta is emptied first because Crear_PluVta adds to whatever is stored. Without the
         ' delete, a second Calcular would double every amount. The delete opens and closes
         ' cnnBDOpe itself, so it must run before the Open below.
@@ -1371,7 +1374,7 @@ Public Class frmIar_CalcAnvDiaTot
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1403,8 +1406,9 @@ Public Class frmIar_CalcAnvDiaTot
                 datFecha2 = Today
             End Try
 
-            dtpFechaIni.MinDate = datFecha1
+            dtpFechaIni.MinDate = DateTimePicker.MinimumDateTime
             dtpFechaIni.MaxDate = datFecha2
+            dtpFechaIni.MinDate = datFecha1
             ' Setting Text fires ValueChanged, which reapplies the grid filter.
             dtpFechaIni.Text = datFecha1.ToShortDateString
             dtpFechaFin.Text = datFecha2.ToShortDateString
@@ -1499,7 +1503,7 @@ Public Class frmIar_CalcAnvDiaTot
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDLoc.Close()
             cnnBDLoc.Dispose()
 
@@ -1559,7 +1563,7 @@ Public Class frmIar_CalcAnvDiaTot
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
