@@ -1042,6 +1042,7 @@ Public Class frmIar_CalcAnvLocTip2
     ''' count lines and set datFecVta.
     ''' </summary>
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         Borrar_Ventas()
         Calcular_registrosOrder1()
         ChDir(strPathOrder)
@@ -1196,7 +1197,11 @@ Public Class frmIar_CalcAnvLocTip2
         End Try
         intMax = intReg
         Try
-            datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            If Val(Mid(strFecVta, 1, 2)) < 1 Or Val(Mid(strFecVta, 3, 2)) < 1 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            End If
         Catch exc As Exception
             datFecVta = Today
         End Try
@@ -1311,7 +1316,9 @@ Public Class frmIar_CalcAnvLocTip2
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then
+                darOpe.Close()
+            End If
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
