@@ -338,13 +338,13 @@ Public Class frmIar_CalcAnvTip
         decTotIva = 0
         If Not davCdx.Count <= 0 Then
             ' Setting CurrentRowIndex walks the grid through every row in view order and leaves
-            ' the last row selected. The cells are read without null fallbacks.
+            ' the last row selected. Empty net, adjustment, tax and cost cells count as zero.
             For intI = 1 To intReg
                 grdCdx.CurrentRowIndex = intI - 1
-                decSubImp = davCdx(grdCdx.CurrentRowIndex).Item("aNet")
-                decAju = davCdx(grdCdx.CurrentRowIndex).Item("aAjuTot")
-                decIva = davCdx(grdCdx.CurrentRowIndex).Item("aIva")
-                decCto = davCdx(grdCdx.CurrentRowIndex).Item("aCto")
+                decSubImp = If(IsDBNull(davCdx(grdCdx.CurrentRowIndex).Item("aNet")), 0D, davCdx(grdCdx.CurrentRowIndex).Item("aNet"))
+                decAju = If(IsDBNull(davCdx(grdCdx.CurrentRowIndex).Item("aAjuTot")), 0D, davCdx(grdCdx.CurrentRowIndex).Item("aAjuTot"))
+                decIva = If(IsDBNull(davCdx(grdCdx.CurrentRowIndex).Item("aIva")), 0D, davCdx(grdCdx.CurrentRowIndex).Item("aIva"))
+                decCto = If(IsDBNull(davCdx(grdCdx.CurrentRowIndex).Item("aCto")), 0D, davCdx(grdCdx.CurrentRowIndex).Item("aCto"))
                 decPlus = davCdx(grdCdx.CurrentRowIndex).Item("aCan")
                 decPluDif = davCdx(grdCdx.CurrentRowIndex).Item("aPlu")
                 decTotImp = decTotImp + decSubImp
@@ -708,13 +708,18 @@ Public Class frmIar_CalcAnvTip
                 decCtoUni = 0
                 Calcular_CostoUnitarioReceta()
                 dr1("aCto") = decCtoUni * decCan
-                dr1("aDif") = decVta - (decCtoUni * decCan)
-                If dr1("aImp") = 0 Then
+                decNet = If(IsDBNull(dr1("aNet")), 0D, dr1("aNet"))
+                dr1("aDif") = decNet - (decCtoUni * decCan)
+                If decNet <= 0 Then
                     dr1("aPor") = 0
                 Else
-                    ' Here margin and percent use aImp, not aNet. The percent is not turned into
-                    ' 100 minus the value as it is in Calcular_Porcentajes.
-                    dr1("aPor") = dr1("aCto") / dr1("aImp") * 100
+                    ' Margin and percent use aNet, and the percent becomes 100 minus the value
+                    ' when character 167 of modVecCom is "1", as in Calcular_Porcentajes.
+                    decPor = (decCtoUni * decCan) / decNet * 100
+                    If Mid(modVecCom, 167, 1) = "1" Then
+                        decPor = 100 - decPor
+                    End If
+                    dr1("aPor") = decPor
                 End If
             Catch ex As Exception
                 MessageBox.Show(ex.Message.ToString)
@@ -936,14 +941,17 @@ Public Class frmIar_CalcAnvTip
         End Try
     End Sub
     Private Sub Calcular_Ventas()
-        ' OpeVta is emptied first, so each run rebuilds it from the file alone. Running the
-        ' calculation twice does not double the figures.
-        Borrar_Ventas()
+        ' OpeVta is emptied once the file is open, so each run rebuilds it from the file alone.
+        ' Running the calculation twice does not double the figures.
         Calcular_registrosOrder1()
         ' ChDir changes the current directory for the whole process. The drive taken from CurDir
         ' for strPathOrder stays the same.
-        ChDir(strPathOrder)
         Try
+            ChDir(strPathOrder)
+            ' File number 3 is used here, while Calcular_registrosOrder1 uses number 1. The
+            ' counting pass has closed its file before this one opens.
+            FileOpen(3, strPathOrder & "\" & strOrder1, OpenMode.Input)
+            Borrar_Ventas()
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cnnBDOpePlu.ConnectionString = modstrcnnBDOpe
@@ -951,9 +959,6 @@ Public Class frmIar_CalcAnvTip
             cnnBDOpeIar.ConnectionString = modstrcnnBDOpe
             cnnBDOpeIar.Open()
 
-            ' File number 3 is used here, while Calcular_registrosOrder1 uses number 1. The
-            ' counting pass has closed its file before this one opens.
-            FileOpen(3, strPathOrder & "\" & strOrder1, OpenMode.Input)
             intI = 0
             decTotVta = 0
             decTotPlu = 0
@@ -1194,7 +1199,7 @@ Public Class frmIar_CalcAnvTip
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
