@@ -364,9 +364,7 @@ Public Class frmIar_CalcFugAnuTot
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        If grdCdx.CurrentRowIndex <> -1 Then
-            Exhibe_totales()
-        End If
+        Exhibe_totales()
     End Sub
     Private Sub Ejecuta_Proceso()
 
@@ -483,13 +481,15 @@ Public Class frmIar_CalcFugAnuTot
     ''' percentages, and the leak amount. An error in one month is shown and the loop goes on.
     ''' </summary>
     Private Sub Calcular_Porcentajes()
+        dasIfi = New DataSet
         Cargar_InvFisMes()
         Try
             ' The first row of vwCtoIfiMes holds the inventory columns Ini and Ene..Dic that
             ' Calcular_CtoVta reads.
             dr5 = dasIfi.Tables("tabIfi").Rows(0)
         Catch ex As Exception
-
+            dr5 = Nothing
+            MessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ' This is only called from Exhibe_Cdx right after the view is rebuilt with no filter. So
         ' davCdx.Count matches the table's row count here.
@@ -882,7 +882,7 @@ Public Class frmIar_CalcFugAnuTot
         cnnBDOpeCdxPru.Open()
         For intI = 0 To davCdx.Count - 1
             Try
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx.Item(intI).Row
                 'Calcular costo
 
                 strClaveRec = "5" & dr1.Item("aPlu")
@@ -1116,6 +1116,12 @@ Public Class frmIar_CalcFugAnuTot
     ''' </summary>
     Private Sub Calcular_Ventas()
 
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then
+            MessageBox.Show("No existe ninguna Venta instalada." & Chr(13) & _
+                            Chr(13) & "Instale la Venta.", "Venta, no instalada", MessageBoxButtons.OK, _
+                            MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
         ' OpeVta is emptied first so that running Calcular twice does not add the same file twice.
         ' It must run before cnnBDOpe is opened below, because Actualiza_datosOpe opens that
         ' connection itself.
@@ -1344,7 +1350,8 @@ Public Class frmIar_CalcFugAnuTot
         Catch ex As Exception
             MessageBox.Show(ex.Message.ToString, "Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            cmdOpe.Dispose() : dapOpe.Dispose() : darOpe.Close()
+            cmdOpe.Dispose() : dapOpe.Dispose()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1404,7 +1411,7 @@ Public Class frmIar_CalcFugAnuTot
     ''' </summary>
     Private Sub Calcular_CtoVta()
         decIfiIni = 0 : decIfiFin = 0
-        Select Case intMes
+        Select Case If(dr5 Is Nothing, 0, intMes)
             Case 1 'Enero
                 decIfiIni = CType(dr5("Ini"), Decimal)
                 decIfiFin = CType(dr5("Ene"), Decimal)
@@ -1525,7 +1532,9 @@ Public Class frmIar_CalcFugAnuTot
         Catch ex As Exception
             MessageBox.Show(ex.Message.ToString)
         Finally
-            cmdLoc.Dispose() : dapLoc.Dispose() : darLoc.Close() : cnnBDLoc.Close() : cnnBDLoc.Dispose()
+            cmdLoc.Dispose() : dapLoc.Dispose()
+            If darLoc IsNot Nothing Then darLoc.Close()
+            cnnBDLoc.Close() : cnnBDLoc.Dispose()
         End Try
     End Sub
 
@@ -1571,7 +1580,8 @@ Public Class frmIar_CalcFugAnuTot
         Catch ex As Exception
             MessageBox.Show(ex.Message.ToString, "Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            cmdOpe.Dispose() : dapOpe.Dispose() : darOpe.Close()
+            cmdOpe.Dispose() : dapOpe.Dispose()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
