@@ -638,7 +638,7 @@ Public Class frmIar_CalcVtaAlm
     ''' </summary>
     Private Sub Asigna_campos()
 
-        modClavePos = davCdx.Item(grdCdx.CurrentRowIndex).Item("aPos").ToString.Trim
+        If davCdx.Table.Columns.Contains("aPos") Then modClavePos = davCdx.Item(grdCdx.CurrentRowIndex).Item("aPos").ToString.Trim
         modClavePlu = davCdx.Item(grdCdx.CurrentRowIndex).Item("aPlu").ToString.Trim
 
     End Sub
@@ -649,6 +649,7 @@ Public Class frmIar_CalcVtaAlm
     Private Sub Leer_Plu()
         Try
             bolExistePlu = False
+            lblPlu.Text = ""
             cnnBDOpePlu.ConnectionString = modstrcnnBDOpe
 
             cnnBDOpePlu.Open()
@@ -1300,6 +1301,7 @@ Public Class frmIar_CalcVtaAlm
     Private Sub Calcular_Ventas()
         ' Borrar_Ventas opens and closes cnnBDOpe through Actualiza_datosOpe, so it has to finish
         ' before cnnBDOpe is opened below.
+        If Not bolExistePosb OrElse Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         Borrar_Ventas()
 
         Calcular_registrosOrder1()
@@ -1612,7 +1614,7 @@ Public Class frmIar_CalcVtaAlm
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
 
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
@@ -1839,6 +1841,8 @@ Public Class frmIar_CalcVtaAlm
         Exhibe_Cdx()
 
         Calcular_CostoDeVenta()
+
+        Ejecuta_Proceso()
 
         Exhibe_totales()
     End Sub
