@@ -269,6 +269,7 @@ Public Class frmIar_CalcVtaCdx
                 ' follow Exhibe_Cdx. No shown code saves them, and a reload through button 2
                 ' replaces them with what vwVta returns.
                 Calcular_CostoDeVenta()
+                Ejecuta_Proceso()
                 Exhibe_totales()
             Case 6
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -327,8 +328,9 @@ Public Class frmIar_CalcVtaCdx
                 Me.ErrorProv.SetError(txtLoc, "No existe la localización")
                 txtLoc.Focus()
             End If
+        Else
+            txtPos.Focus()
         End If
-        txtPos.Focus()
     End Sub
 
     '++++++++++++++++++++++
@@ -607,12 +609,12 @@ Public Class frmIar_CalcVtaCdx
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         Me.grdCdx.DataSource = davCdx
-        ' With no matching rows, CurrentRowIndex is -1 and the total labels are not refreshed.
+        ' With no matching rows, CurrentRowIndex is -1 and no row is selected.
         If Me.grdCdx.CurrentRowIndex <> -1 Then
             Me.grdCdx.Select(0)
-            Exhibe_totales()
 
         End If
+        Exhibe_totales()
     End Sub
 
     'Ejecuta_Proceso()
@@ -790,7 +792,7 @@ Public Class frmIar_CalcVtaCdx
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If Not darLoc Is Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -826,7 +828,7 @@ Public Class frmIar_CalcVtaCdx
         Finally
             cmdPos.Dispose()
             dapPos.Dispose()
-            darPos.Close()
+            If Not darPos Is Nothing Then darPos.Close()
             cnnBDOpePos.Close()
             cnnBDOpePos.Dispose()
         End Try
@@ -860,7 +862,7 @@ Public Class frmIar_CalcVtaCdx
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If Not darPlu Is Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
         End Try
@@ -894,7 +896,7 @@ Public Class frmIar_CalcVtaCdx
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If Not darAlm Is Nothing Then darAlm.Close()
             cnnBDOpeAlm.Close()
             cnnBDOpeAlm.Dispose()
         End Try
@@ -920,7 +922,7 @@ Public Class frmIar_CalcVtaCdx
             'Ahora creamos una nueva vista de datos (DataView)
             If Not dasCdx Is Nothing Then
                 ' Replacing davCdx drops any RowFilter set by Procesa_grid. Filters are applied
-                ' again only when a filter box changes.
+                ' again when a filter box changes or after a calculation.
                 davCdx = New DataView
 
                 'Al objeto DataView le asignamos la tabla de registros 
@@ -1513,6 +1515,15 @@ Public Class frmIar_CalcVtaCdx
     'Modificado   :                  *****
     '**************************
     Private Sub Calcular_Ventas()
+        ' ChDir changes the process working directory. It runs first so that a missing folder
+        ' stops the run before OpeVta is emptied. strPathOrder was fixed when the form was
+        ' created and does not change.
+        Try
+            ChDir(strPathOrder)
+        Catch exc As Exception
+            MessageBox.Show(exc.Message)
+            Exit Sub
+        End Try
         ' Borrar_Ventas empties OpeVta before the run, so the accumulated totals cover only the
         ' current file. It opens and closes cnnBDOpe itself, so it must run before cnnBDOpe is
         ' opened below, since Open on an open connection throws.
@@ -1522,10 +1533,6 @@ Public Class frmIar_CalcVtaCdx
         Calcular_registrosOrder1()
 
         Parametros_ProgressBar()
-        ' ChDir changes the process working directory and runs before the Try, so a missing folder
-        ' is not caught here. strPathOrder was fixed when the form was created and does not
-        ' change.
-        ChDir(strPathOrder)
 
         Try
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
@@ -1722,9 +1729,14 @@ Public Class frmIar_CalcVtaCdx
         Try
             ' The parts are read as month (1–2), day (3–4) and two-digit year (5–6). DateSerial
             ' rolls out-of-range parts over instead of failing and maps the two-digit year through
-            ' the system window, so Today is used only if DateSerial throws.
-            datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid _
-            (strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            ' the system window. Today is used when the date is missing or short, or when
+            ' DateSerial throws.
+            If Len(strFecVta) < 6 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid _
+                (strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            End If
         Catch exc As Exception
             datFecVta = Today
         End Try
