@@ -311,7 +311,9 @@ Public Class frmIar_CalcVtaLoc
                 txtLoc.Focus()
             End If
         End If
-        txtPlu.Focus()
+        If Len(txtLoc.Text) <> txtLoc.MaxLength OrElse bolExisteLoc = True Then
+            txtPlu.Focus()
+        End If
     End Sub
     Private Sub txtLoc_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtLoc.KeyDown
         If e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Down Then
@@ -1308,11 +1310,14 @@ Public Class frmIar_CalcVtaLoc
         ' Lee las ventas del archivo order1.que y las acumula por plu en la BD
         '----------------------------------------------------------------------------------
 
-        Borrar_Ventas()
-
         ' This pass only counts lines and takes the sale date from the first line; the file is
         ' opened again below for the actual posting.
         Calcular_registrosOrder1()
+        If bolError = True Then
+            Exit Sub
+        End If
+
+        Borrar_Ventas()
 
         ChDir(strPathOrder)
 
@@ -1458,6 +1463,7 @@ Public Class frmIar_CalcVtaLoc
     Private Sub Calcular_registrosOrder1()
         intReg = 0
         strFecVta = ""
+        bolError = False
         Try
             FileOpen(1, strPathOrder + "\" + strOrder1, OpenMode.Input)
 
@@ -1468,7 +1474,9 @@ Public Class frmIar_CalcVtaLoc
                 End If
                 intReg = intReg + 1
             Loop
-        Catch
+        Catch ex As Exception
+            bolError = True
+            MessageBox.Show(ex.Message)
         Finally
             FileClose(1)
         End Try
@@ -1477,8 +1485,12 @@ Public Class frmIar_CalcVtaLoc
 
         Try
             ' The first line carries the date as six characters: month in 1-2, day in 3-4, year in
-            ' 5-6. If building the date throws, today is used instead.
-            datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            ' 5-6. If the date is missing or short, or building it throws, today is used instead.
+            If Len(strFecVta) < 6 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            End If
         Catch ex As Exception
             datFecVta = Today
         End Try
@@ -1589,7 +1601,9 @@ Public Class frmIar_CalcVtaLoc
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then
+                darOpe.Close()
+            End If
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1758,6 +1772,8 @@ Public Class frmIar_CalcVtaLoc
         Exhibe_Cdx()
         ' Costing must follow Exhibe_Cdx, because it writes into the rows that call just loaded.
         Calcular_CostoDeVenta()
+        Calcular_Porcentajes()
+        Ejecuta_Proceso()
         Exhibe_totales()
 
     End Sub
@@ -1801,6 +1817,7 @@ Public Class frmIar_CalcVtaLoc
 
         decAjuNet = 0
         decAjuBru = 0
+        Dim davImp As DataView = davCdx.ToTable().DefaultView
         For intI = 0 To davCdx.Count - 1
             Try
                 decAju = davCdx(intI)("aAju")
@@ -1834,7 +1851,7 @@ Public Class frmIar_CalcVtaLoc
                     End Try
                     If decPor > 0 Then
                         decAju = decAju / (1 + decPor)
-                        davCdx(intI)("aAju") = decAju
+                        davImp(intI)("aAju") = decAju
                         decAjuNet = decAjuNet + decAju
                     End If
                 End If
@@ -1843,7 +1860,7 @@ Public Class frmIar_CalcVtaLoc
         ' The report receives the gross sum, while the per-row net values stay in the view passed
         ' as modDataView.
         modAju = decAjuBru
-        modDataView = davCdx
+        modDataView = davImp
         ' The same position-167 flag that flips percentages on screen tells the report which
         ' figure to print.
         If Mid(modVecCom, 167, 1) = "1" Then
