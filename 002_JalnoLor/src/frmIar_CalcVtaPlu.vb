@@ -452,11 +452,8 @@ Public Class frmIar_CalcVtaPlu
 
         Call Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        ' When the filter leaves no row the grid has no current row, so the totals keep the values
-        ' from the previous filter.
-        If grdCdx.CurrentRowIndex <> -1 Then
-            Call Exhibe_totales()
-        End If
+        ' Totals are worked out again even when the filter leaves no row, so they drop to zero.
+        Call Exhibe_totales()
 
     End Sub
 
@@ -568,6 +565,7 @@ Public Class frmIar_CalcVtaPlu
     Private Sub Leer_Plu()
         Try
             bolExistePlu = False
+            Me.lblPlu.Text = ""
             cnnBDOpePlu.ConnectionString = modstrcnnBDOpe
             cnnBDOpePlu.Open()
             strPlu = "SELECT * FROM OpePlu WHERE OpePlu_Plu = @Plu"
@@ -593,7 +591,7 @@ Public Class frmIar_CalcVtaPlu
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
         End Try
@@ -916,13 +914,16 @@ Public Class frmIar_CalcVtaPlu
                 dr1.Item("aCto") = decCtoUni * decCan
                 dr1.Item("aDif") = decVta - (decCtoUni * decCan)
 
-                ' Here the percentage is cost over aImp and is never inverted, whereas
-                ' Calcular_Porcentajes, used at Load, divides by aNet and follows position 167 of
-                ' modVecCom. A zero aImp gives 0 instead of a division error.
-                If dr1.Item("aImp") = 0 Then
+                ' As in Calcular_Porcentajes, used at Load, the percentage divides by aNet and
+                ' follows position 167 of modVecCom. A zero or negative aNet gives 0 instead of a
+                ' division error.
+                If dr1.Item("aNet") <= 0 Then
                     dr1.Item("aPor") = 0
                 Else
-                    dr1.Item("aPor") = (dr1.Item("aCto") / dr1.Item("aImp")) * 100
+                    dr1.Item("aPor") = (dr1.Item("aCto") / dr1.Item("aNet")) * 100
+                    If Mid(modVecCom, 167, 1) = "1" Then
+                        dr1.Item("aPor") = 100 - dr1.Item("aPor")
+                    End If
                 End If
             Catch Exc As Exception
                 MessageBox.Show(Exc.Message.ToString)
@@ -1378,7 +1379,11 @@ Public Class frmIar_CalcVtaPlu
             ' Example: "031524" gives DateSerial(24, 3, 15). This overwrites the date Load read
             ' from OpePrm, so printing after Calcular uses the file date, while lblFecVta and the
             ' grid caption keep the earlier one.
-            datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+            If strFecVta = "" Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+            End If
         Catch Exc2 As Exception
             datFecVta = Today
         End Try
@@ -1527,7 +1532,7 @@ Public Class frmIar_CalcVtaPlu
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
