@@ -652,7 +652,7 @@ Public Class frmIar_CalcVtaPos
         Ejecuta_Proceso()
 
         grdCdx.DataSource = davCdx
-        If grdCdx.CurrentRowIndex <> -1 Then
+        If grdCdx.CurrentRowIndex <> -1 OrElse davCdx.Count = 0 Then
             Exhibe_totales()
         End If
     End Sub
@@ -1266,12 +1266,17 @@ Public Class frmIar_CalcVtaPos
                 'Obtener la diferencia y porcentaje de utilidad
                 dr1("aDif") = decVta - (decCtoUni * decCan)
 
-                ' The cost percentage here is cost over aImp. A zero sale gives 0 instead of a
-                ' division error.
-                If dr1("aImp") = 0 Then
+                ' The cost percentage here is cost over aNet, as in Calcular_Porcentajes. A net of
+                ' zero or less gives 0 instead of a division error.
+                decNet = dr1("aNet")
+                If decNet <= 0 Then
                     dr1("aPor") = 0
                 Else
-                    dr1("aPor") = (dr1("aCto") / dr1("aImp")) * 100
+                    decPor = (dr1("aCto") / decNet) * 100
+                    If Mid(modVecCom, 167, 1) = "1" Then
+                        decPor = 100 - decPor
+                    End If
+                    dr1("aPor") = decPor
                 End If
 
             Catch Excep As Exception
@@ -1697,8 +1702,13 @@ Public Class frmIar_CalcVtaPos
         intMax = intReg
         Try
             ' The first line's six characters are read as month (1-2), day (3-4) and a two-digit
-            ' year (5-6) and passed to DateSerial. If that throws, today's date is used instead.
-            datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            ' year (5-6) and passed to DateSerial. If the date is missing or short, or that throws,
+            ' today's date is used instead.
+            If Len(strFecVta) < 6 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            End If
         Catch ex As Exception
             datFecVta = Today
         End Try
@@ -1830,7 +1840,7 @@ Public Class frmIar_CalcVtaPos
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1986,7 +1996,7 @@ Public Class frmIar_CalcVtaPos
             ' Only positive aAju values count. When character 174 of modVecCom is "1", each one is
             ' divided by 1 + aIva/aNet, e.g. aIva 16 on aNet 100 turns 58 into 50. The net figure
             ' is written back into the view passed to the report.
-            Try : decAju = davCdx.Item(intI)("aAju") : Catch ex As Exception : decAju = 0 : End Try
+            Try : decAju = davCdx.Item(intI).Row("aAju", DataRowVersion.Original) : Catch ex As Exception : decAju = 0 : End Try
             If decAju > 0 Then
                 decAjuBru = decAjuBru + decAju
                 If Mid(modVecCom, 174, 1) = "1" Then
