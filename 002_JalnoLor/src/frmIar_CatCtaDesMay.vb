@@ -176,8 +176,11 @@ Public Class frmIar_CatCtaDesMay
 
         ' The view is filtered in memory, so typing never queries the database again. The same
         ' expression is kept in modStrFiltro for code outside this form.
-        davCuenta.RowFilter = strFiltro
-        modStrFiltro = strFiltro
+        Try
+            davCuenta.RowFilter = strFiltro
+            modStrFiltro = strFiltro
+        Catch ex As System.Data.InvalidExpressionException
+        End Try
     End Sub
 
     Private Sub Inactivar_campos()
@@ -332,7 +335,7 @@ Public Class frmIar_CatCtaDesMay
             Registra_seguridad()
 
         Catch ex As Exception
-
+            MessageBox.Show("Error al imprimir reporte: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Cursor.Current = Cursors.Default
