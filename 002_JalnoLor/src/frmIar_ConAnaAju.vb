@@ -1415,9 +1415,13 @@ Public Class frmIar_ConAnaAju
         intMax = intReg
 
         Try
-            datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)) _
-                                    , Val(Mid(strFecVta, 1, 2)) _
-                                    , Val(Mid(strFecVta, 3, 2)))
+            If Len(strFecVta) < 6 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)) _
+                                        , Val(Mid(strFecVta, 1, 2)) _
+                                        , Val(Mid(strFecVta, 3, 2)))
+            End If
         Catch ex As Exception
             datFecVta = Today
         End Try
@@ -1544,7 +1548,7 @@ Public Class frmIar_ConAnaAju
 
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
