@@ -111,10 +111,13 @@ Partial Public Class frmIar_ConsultaCec
         If txtNombre.Text <> "" Then
             strFiltro = strFilNombre
         End If
-        davCec.RowFilter = strFiltro
         ' Other screens read the module-level filter, so it must match the filter applied to the
         ' grid.
-        modStrFiltro = strFiltro
+        Try
+            davCec.RowFilter = strFiltro
+            modStrFiltro = strFiltro
+        Catch ex As System.Data.InvalidExpressionException
+        End Try
     End Sub
 
 #End Region
@@ -218,6 +221,7 @@ Partial Public Class frmIar_ConsultaCec
             strActividad = "Reporte: Centros de costo."
             Registra_seguridad()
         Catch ex As Exception
+            MessageBox.Show("Error al imprimir: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
