@@ -170,18 +170,21 @@ Public Class frmIar_ConsultaGrupos
     End Sub
     Private Sub ImprimirToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImprimirToolStripButton.Click
         Cursor.Current = Cursors.WaitCursor
+        Dim frmImpRep As frmIar_ImpReportes = Nothing
         Try
             ' Set before the dialog opens so the report prints the filtered view.
             modRep = 1
             modDataView = davGpo
-            Dim frmImpRep As New frmIar_ImpReportes
+            frmImpRep = New frmIar_ImpReportes
             frmImpRep.ShowDialog()
-            frmImpRep.Dispose()
             strTipo = "R"
             strActividad = "Reporte: Grupos."
             ' Logged only after the report dialog closes without an exception.
             Registra_seguridad()
         Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If frmImpRep IsNot Nothing Then frmImpRep.Dispose()
         End Try
         Cursor.Current = Cursors.Default
     End Sub
