@@ -135,13 +135,12 @@ Public Class frmIar_ConsultaPlus
     End Sub
 
     ''' <summary>
-    ''' Totals are recounted only when the view has a current row. When a filter leaves no rows, the
-    ''' count labels keep their previous values.
+    ''' Totals are recounted after every filter change. When a filter leaves no rows, the count
+    ''' labels show zero.
     ''' </summary>
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdIns.DataSource = davIns
-        If grdIns.CurrentRowIndex = -1 Then Exit Sub
         Calcular_totales()
     End Sub
 
@@ -195,9 +194,12 @@ Public Class frmIar_ConsultaPlus
             End If
         End If
 
-        davIns.RowFilter = strFiltro
-        ' The final expression is exposed outside the form through modStrFiltro.
-        modStrFiltro = strFiltro
+        Try
+            davIns.RowFilter = strFiltro
+            ' The final expression is exposed outside the form through modStrFiltro.
+            modStrFiltro = strFiltro
+        Catch ex As System.Data.InvalidExpressionException
+        End Try
     End Sub
     Private Sub Inactivar_campos()
         grdIns.Enabled = False
