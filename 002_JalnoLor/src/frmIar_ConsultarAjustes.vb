@@ -356,9 +356,7 @@ Public Class frmIar_ConsultarAjustes
 
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        If grdCdx.CurrentRowIndex <> -1 Then
-            Exhibe_totales()
-        End If
+        Exhibe_totales()
 
     End Sub
 
@@ -401,7 +399,9 @@ Public Class frmIar_ConsultarAjustes
                 decSubImp = CDec(davCdx.Item(grdCdx.CurrentRowIndex)("aImp"))
                 decPlus = CDec(davCdx.Item(grdCdx.CurrentRowIndex)("aCan"))
                 decTotImp = decTotImp + decSubImp
-                decTotCto = decTotCto + decCto
+                If davCdx.Table.Columns.Contains("aCto") AndAlso Not IsDBNull(davCdx.Item(grdCdx.CurrentRowIndex)("aCto")) Then
+                    decTotCto = decTotCto + CDec(davCdx.Item(grdCdx.CurrentRowIndex)("aCto"))
+                End If
                 decTotPlus = decTotPlus + decPlus
             Next
         End If
@@ -479,7 +479,7 @@ Public Class frmIar_ConsultarAjustes
         Finally
             cmdPos.Dispose()
             dapPos.Dispose()
-            darPos.Close()
+            If Not darPos Is Nothing Then darPos.Close()
             cnnBDOpePos.Close()
             cnnBDOpePos.Dispose()
         End Try
@@ -794,7 +794,7 @@ Public Class frmIar_ConsultarAjustes
         Finally
             cmdRec.Dispose()
             dapRec.Dispose()
-            darRec.Close()
+            If Not darRec Is Nothing Then darRec.Close()
         End Try
 
     End Sub
@@ -917,7 +917,7 @@ Public Class frmIar_ConsultarAjustes
         Finally
             cmdBas.Dispose()
             dapBas.Dispose()
-            darBas.Close()
+            If Not darBas Is Nothing Then darBas.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -953,7 +953,7 @@ Public Class frmIar_ConsultarAjustes
         Finally
             cmdIar.Dispose()
             dapIar.Dispose()
-            darIar.Close()
+            If Not darIar Is Nothing Then darIar.Close()
         End Try
 
     End Sub
@@ -964,6 +964,10 @@ Public Class frmIar_ConsultarAjustes
         ' and closes that same connection object itself, and opening a SqlConnection that is
         ' already open throws InvalidOperationException. Emptying OpeVta first also means the
         ' accumulation in Crear_PluVta starts from nothing on every run.
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then
+            MessageBox.Show("No existe el archivo de venta.", "Venta, no instalada", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
         Borrar_Ventas()
         Calcular_registrosOrder1()
         ChDir(strPathOrder)
@@ -1111,7 +1115,11 @@ Public Class frmIar_ConsultarAjustes
         Try
             ' The six characters are read as month, day and year, two digits each. Anything
             ' unparsable falls back to today.
-            datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            If Not strFecVta Like "######" OrElse Mid(strFecVta, 1, 2) = "00" OrElse Mid(strFecVta, 3, 2) = "00" Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(CInt(Val(Mid(strFecVta, 5, 2))), CInt(Val(Mid(strFecVta, 1, 2))), CInt(Val(Mid(strFecVta, 3, 2))))
+            End If
         Catch ex As Exception
             datFecVta = Today
         End Try
@@ -1152,7 +1160,7 @@ Public Class frmIar_ConsultarAjustes
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If Not darPlu Is Nothing Then darPlu.Close()
         End Try
 
     End Sub
@@ -1227,7 +1235,7 @@ Public Class frmIar_ConsultarAjustes
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If Not darOpe Is Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1257,6 +1265,7 @@ Public Class frmIar_ConsultarAjustes
         ' freshly loaded table. Running them earlier would fill a table that Exhibe_Cdx then
         ' throws away.
         Calcular_CostoDeVenta()
+        Ejecuta_Proceso()
         Exhibe_totales()
 
     End Sub
