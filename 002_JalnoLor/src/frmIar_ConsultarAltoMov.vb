@@ -831,6 +831,10 @@ Public Class frmIar_ConsultarAltoMov
     Private Sub Leer_Rec()
         Try
             bolExisteRec = False
+            decPmi = 0
+            decPreVta = 0
+            decPorCto1 = 0
+            decPorCto2 = 0
             strRec = "SELECT * FROM OpeRec WHERE OpeRec_Cve = " & PreparaStr(strClaveRec)
             cmdRec = New SqlClient.SqlCommand(strRec, cnnBDOpeRec)
             dapRec.SelectCommand = New SqlClient.SqlCommand(strRec, cnnBDOpeRec)
@@ -1025,14 +1029,15 @@ Public Class frmIar_ConsultarAltoMov
         ' -----------------------------------------------------------------------------------------------------------
         ' Importa registros de Ventas del Pdv
         ' -----------------------------------------------------------------------------------------------------------
-        Borrar_Ventas()
-        ' Borrar_Ventas has just emptied OpeVta, so every run rebuilds it from the file alone and
-        ' a second run does not double the figures. This pass also sets datFecVta from the first
-        ' line and the line count in intMax.
+        ' Borrar_Ventas empties OpeVta once the file is open, so every run rebuilds it from the
+        ' file alone and a second run does not double the figures. This pass also sets datFecVta
+        ' from the first line and the line count in intMax.
         Calcular_registrosOrder1()
         ' ChDir changes the working directory of the whole process, not just this form.
         ChDir(strPathOrder)
         Try
+            FileOpen(3, strPathOrder & "\" & strOrder1, OpenMode.Input, OpenAccess.Default, OpenShare.Default)
+            Borrar_Ventas()
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             ' These stay open for the whole loop because Actualiza_datos2, Leer_PluVta and
             ' Leer_TabRef use cnnBDOpe, cnnBDOpePlu and cnnBDOpeIar without opening them.
@@ -1041,7 +1046,6 @@ Public Class frmIar_ConsultarAltoMov
             cnnBDOpePlu.Open()
             cnnBDOpeIar.ConnectionString = modstrcnnBDOpe
             cnnBDOpeIar.Open()
-            FileOpen(3, strPathOrder & "\" & strOrder1, OpenMode.Input, OpenAccess.Default, OpenShare.Default)
             intI = 0
             decTotVta = 0
             decTotPlu = 0
@@ -1179,7 +1183,11 @@ Public Class frmIar_ConsultarAltoMov
         End Try
         intMax = intReg
         Try
-            datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+            If Len(strFecVta) < 6 Then
+                datFecVta = Today
+            Else
+                datFecVta = DateSerial(Val(Mid(strFecVta, 5, 2)), Val(Mid(strFecVta, 1, 2)), Val(Mid(strFecVta, 3, 2)))
+            End If
         Catch ex As Exception
             datFecVta = Today
         End Try
@@ -1277,7 +1285,7 @@ Public Class frmIar_ConsultarAltoMov
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1513,6 +1521,7 @@ Public Class frmIar_ConsultarAltoMov
         Inicializar_camposTxt()
         strCdx = "SELECT * FROM vwVtaPluAlto ORDER BY aCan"
         Exhibe_Cdx()
+        Calcular_Porcentajes()
         Exhibe_totales()
         Cursor.Current = Cursors.Default
         txtPlu.Focus()
@@ -1526,6 +1535,7 @@ Public Class frmIar_ConsultarAltoMov
         strCdx = "SELECT * FROM vwVtaPluAlto ORDER BY aCan"
         Exhibe_Cdx()
         Calcular_CostoDeVenta()
+        Calcular_Porcentajes()
         Exhibe_totales()
 
     End Sub
