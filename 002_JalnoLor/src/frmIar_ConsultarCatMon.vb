@@ -25,7 +25,7 @@ Public Class frmIar_ConsultarCatMon
 
         ' Cleared first so closing without a choice leaves no code from an earlier lookup.
         modClaveConc = ""
-        mDes = ""
+        modDes = ""
 
         Inicializar_filtros()
         Exhibe_grid()
@@ -207,7 +207,7 @@ Public Class frmIar_ConsultarCatMon
             ' The audit entry is written only after the report dialog closes without an exception.
             Call Registra_seguridad()
         Catch exp As Exception
-            'donothing
+            MessageBox.Show("Error al imprimir reporte: " & Err.Number & " " & Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Cursor.Current = System.Windows.Forms.Cursors.Default
