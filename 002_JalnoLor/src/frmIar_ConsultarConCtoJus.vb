@@ -272,7 +272,7 @@ Partial Public Class frmIar_ConsultarConCtoJus
     End Sub
 
     Private Sub ImprimirToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImprimirToolStripButton.Click
-        Dim ImpForma As frmIar_ImpReportes
+        Dim ImpForma As frmIar_ImpReportes = Nothing
 
         Cursor.Current = Cursors.WaitCursor
 
@@ -287,7 +287,6 @@ Partial Public Class frmIar_ConsultarConCtoJus
             modFiltros = modFiltros & "   " & modNumLoc & " " & modNomLoc
             ImpForma = New frmIar_ImpReportes
             ImpForma.ShowDialog()
-            ImpForma.Dispose()
 
             '-- Registra seguridad
             strTipo = "R"
@@ -295,6 +294,11 @@ Partial Public Class frmIar_ConsultarConCtoJus
             Registra_seguridad()
 
         Catch exReportes As Exception
+            MessageBox.Show(exReportes.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If ImpForma IsNot Nothing Then
+                ImpForma.Dispose()
+            End If
         End Try
 
         Cursor.Current = Cursors.Default
