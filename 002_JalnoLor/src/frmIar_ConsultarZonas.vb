@@ -199,11 +199,12 @@ Public Class frmIar_ConsultarZonas
             frmRep.ShowDialog()
             frmRep.Dispose()
             ' Logging runs only after the report window closes; an exception before it skips the
-            ' log silently.
+            ' log and is shown to the user.
             strTipo = "R"
             strActividad = "Reporte: Zonas."
             Registra_seguridad()
         Catch ex As Exception
+            MessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Cursor.Current = Cursors.Default
 
