@@ -262,16 +262,18 @@ Public Class frmIar_CuaVta
             Case 2
                 Cursor.Current = Cursors.WaitCursor
                 Inicializar_camposTxt()
-                strCdx = "SELECT * FROM vwCua ORDER BY aCve"
+                If chkCua.Checked Then strCdx = "SELECT * FROM vwCuaInsAlm" Else strCdx = "SELECT * FROM vwCua ORDER BY aCve"
                 Exhibe_Cdx()
+                If chkCom.Checked Then Ajustar_UnidadCompra()
                 Exhibe_totales()
                 Cursor.Current = Cursors.Default
                 txtPos.Focus()
             Case 4
                 Cuantifica_Vta()
-                strCdx = "SELECT * FROM vwCua ORDER BY aCve"
+                If chkCua.Checked Then strCdx = "SELECT * FROM vwCuaInsAlm" Else strCdx = "SELECT * FROM vwCua ORDER BY aCve"
                 Exhibe_Cdx()
-                Exhibe_totales()
+                If chkCom.Checked Then Ajustar_UnidadCompra()
+                Procesa_grid()
             Case 6
                 Cursor.Current = Cursors.WaitCursor
                 modRep = 47
@@ -333,8 +335,10 @@ Public Class frmIar_CuaVta
                 ErrorProv.SetError(txtLoc, "No existe la localización")
                 txtLoc.Focus()
             End If
+        Else
+            Procesa_grid()
+            txtPos.Focus()
         End If
-        txtPos.Focus()
 
     End Sub
 
@@ -384,6 +388,8 @@ Public Class frmIar_CuaVta
                 ErrorProv.SetError(txtPos, "No existe terminal pos")
                 txtPos.Focus()
             End If
+        ElseIf txtPos.Text = "" Then
+            Procesa_grid()
         End If
 
     End Sub
@@ -501,6 +507,8 @@ Public Class frmIar_CuaVta
                 txtAlm.Focus()
 
             End If
+        ElseIf txtAlm.Text = "" Then
+            Procesa_grid()
         End If
 
     End Sub
@@ -626,16 +634,15 @@ Public Class frmIar_CuaVta
     End Sub
 
     ''' <summary>
-    ''' Reapplies the filter and refreshes the totals. Totals are skipped when the grid has no
-    ''' current row.
+    ''' Reapplies the filter and refreshes the totals.
     ''' </summary>
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
         If grdCdx.CurrentRowIndex <> -1 Then
             grdCdx.Select(0)
-            Exhibe_totales()
         End If
+        Exhibe_totales()
 
     End Sub
 
@@ -797,7 +804,7 @@ Public Class frmIar_CuaVta
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
 
@@ -835,7 +842,7 @@ Public Class frmIar_CuaVta
         Finally
             cmdPos.Dispose()
             dapPos.Dispose()
-            darPos.Close()
+            If darPos IsNot Nothing Then darPos.Close()
             cnnBDOpePos.Close()
             cnnBDOpePos.Dispose()
 
@@ -910,7 +917,7 @@ Public Class frmIar_CuaVta
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
 
@@ -949,7 +956,7 @@ Public Class frmIar_CuaVta
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
             cnnBDOpeAlm.Close()
             cnnBDOpeAlm.Dispose()
 
@@ -1086,12 +1093,14 @@ Public Class frmIar_CuaVta
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
+            bolError = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cmdDatos = New SqlClient.SqlCommand(strDatos, cnnBDOpe)
             cmdDatos.ExecuteNonQuery()
 
         Catch ex As Exception
+            bolError = True
             MessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             cmdDatos.Dispose()
@@ -1860,6 +1869,7 @@ Public Class frmIar_CuaVta
             ' Without the delete, a second run would double the totals. When davVta has no rows,
             ' nothing is deleted and the previous results remain.
             Borrar_CuantVta()
+            If bolError = True Then PBar1.Visible = False : Exit Sub
             For intI = 0 To davVta.Count - 1
                 PBar1.PerformStep()
                 ' Cuantifica_Receta reads its row through intR, so intI is copied before the call.
@@ -1931,7 +1941,11 @@ Public Class frmIar_CuaVta
                             Else
                                 decCanIns = dr2.Item("aVol")
                                 decUnitIns = dr2.Item("aPan")
-                                decPorDsp = dr2.Item("aPde")
+                                Try
+                                    decPorDsp = dr2.Item("aPde")
+                                Catch ex As Exception
+                                    decPorDsp = 0.0
+                                End Try
                                 ' The OpeCua key is the terminal code followed by the ingredient
                                 ' code. Rows aggregate per terminal and ingredient. Location and
                                 ' warehouse are written only on insert, so a row keeps those of
@@ -1987,9 +2001,9 @@ Public Class frmIar_CuaVta
                     strCveInsC = strClavePos & strClaveIns
                     Leer_InsumoCuant()
                     If bolExisteIns = True Then
-                        ' A zero yield records zero for this line instead of dividing by zero.
+                        ' A zero yield adds nothing for this line instead of dividing by zero.
                         If decFar = 0 Then
-                            decCanIns = 0.0
+                            decCanIns = decCanA
                         Else
                             ' Scales by the recipe line's base quantity and waste, then divides by
                             ' the base yield. Example: sold 10, base aVol 0.5, ingredient aVol 2,
@@ -2112,16 +2126,17 @@ Public Class frmIar_CuaVta
                         decCanA = 0.0
                     End Try
                 End If
-                ' Found is decided by HasRows. Any error is swallowed and leaves bolExisteIns
-                ' False, so the caller inserts.
+                ' Found is decided by HasRows. Any error goes to the caller, which reports it and
+                ' skips the line.
                 bolExisteIns = True
             End If
 
         Catch ex As Exception
+            Throw
         Finally
             cmdInsC.Dispose()
             dapInsC.Dispose()
-            darInsC.Close()
+            If darInsC IsNot Nothing Then darInsC.Close()
             cnnBDOpeInsC.Close()
             cnnBDOpeInsC.Dispose()
         End Try
@@ -2215,8 +2230,8 @@ Public Class frmIar_CuaVta
     ''' table, so filtered-out rows are converted too. Running it twice would divide twice.
     ''' </summary>
     Private Sub Ajustar_UnidadCompra()
-        If davCdx.Count > 0 Then
-            For intK = 0 To davCdx.Count - 1
+        If datCdx.Rows.Count > 0 Then
+            For intK = 0 To datCdx.Rows.Count - 1
                 Try
                     dr3 = dasCdx.Tables("tabCdx").Rows(intK)
                     Try
@@ -2255,10 +2270,15 @@ Public Class frmIar_CuaVta
             Ajustar_UnidadCompra()
         Else
             Me.Text = "INSUMOS CUANTIFICADOS  en  unidad de Análisis"
-            strCdx = "SELECT * FROM vwCua ORDER BY aCve"
+            If chkCua.Checked Then
+                strCdx = "SELECT * FROM vwCuaInsAlm"
+            Else
+                strCdx = "SELECT * FROM vwCua ORDER BY aCve"
+            End If
             ' Analysis units are restored by reloading, since the conversion overwrote the loaded
             ' quantities.
             Exhibe_Cdx()
+            Procesa_grid()
 
         End If
     End Sub
