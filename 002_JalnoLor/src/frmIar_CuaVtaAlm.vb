@@ -458,6 +458,8 @@ Public Class frmIar_CuaVtaAlm
                 ErrorProv.SetError(txtAlm, "No existe el almacen")
                 txtAlm.Focus()
             End If
+        ElseIf txtAlm.Text = "" Then
+            Procesa_grid()
         End If
 
     End Sub
@@ -545,8 +547,8 @@ Public Class frmIar_CuaVtaAlm
         Ejecuta_Proceso()
 
         grdCdx.DataSource = davCdx
-        ' On an empty result the totals are not refreshed and keep their previous values.
-        If grdCdx.CurrentRowIndex <> -1 Then Exhibe_totales()
+        ' Totals are refreshed even on an empty result, so they show zero.
+        Exhibe_totales()
     End Sub
 
     ''' <summary>
@@ -695,7 +697,7 @@ Public Class frmIar_CuaVtaAlm
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
 
@@ -729,7 +731,7 @@ Public Class frmIar_CuaVtaAlm
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
             cnnBDOpeAlm.Close()
             cnnBDOpeAlm.Dispose()
 
@@ -871,12 +873,14 @@ Public Class frmIar_CuaVtaAlm
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
+            bolError = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
             cmdDatos.ExecuteNonQuery()
 
         Catch Except As Exception
+            bolError = True
             MessageBox.Show(Except.Message.ToString(), _
                             "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
@@ -1648,6 +1652,7 @@ Public Class frmIar_CuaVtaAlm
         ' quantification is kept.
         If davVta.Count > 0 Then
             Borrar_CuantVta()
+            If bolError = True Then Exit Sub
             For intI = 0 To davVta.Count - 1
                 ' Cuantifica_Receta reads the row index from intR.
                 intR = intI
@@ -1724,7 +1729,11 @@ Public Class frmIar_CuaVtaAlm
                             Else
                                 decCanIns = dr2("aVol")
                                 decUnitIns = dr2("aPan")
-                                decPorDsp = dr2("aPde")
+                                Try
+                                    decPorDsp = dr2("aPde")
+                                Catch ex As Exception
+                                    decPorDsp = 0
+                                End Try
 
                                 ' The accumulation key is the position followed by the ingredient
                                 ' key. The same ingredient sold from one position merges into one
@@ -1734,7 +1743,7 @@ Public Class frmIar_CuaVtaAlm
                                 'Lee acumulado hasta el momento
                                 Leer_InsumoCuant()
                                 ' True when OpeCua already has a row for this key. A failed read
-                                ' also leaves it False, so the row is inserted.
+                                ' raises an error, and this ingredient is skipped.
                                 If bolExisteIns Then
                                     ' Adds this sale's usage to what is already stored under the
                                     ' same key. For example, 10 sold × 0.2 per portion × (1 +
@@ -1797,9 +1806,8 @@ Public Class frmIar_CuaVtaAlm
                     If bolExisteIns Then
                         ' Usage is sale quantity × basic quantity × ingredient quantity × waste,
                         ' divided by the factor from Leer_Bas. For example, 10 × 0.5 × 0.2 × 1.05
-                        ' ÷ 2 = 0.525. A factor of 0 gives a quantity of 0 instead of a division
-                        ' by zero.
-                        If decFar = 0 Then decCanIns = 0 Else _
+                        ' ÷ 2 = 0.525. A factor of 0 adds nothing instead of a division by zero.
+                        If decFar = 0 Then decCanIns = decCanA Else _
                         decCanIns = (decCanA + (decCanRec * decCanBas * decCanIns * (1 + (decPorDsp / 100)) * (1 / decFar)))
                         decUnitIns = decUnitIns * decCanIns
                         Modifica_InsumoCuant()
@@ -1925,11 +1933,12 @@ Public Class frmIar_CuaVtaAlm
             End If
 
         Catch Except As Exception
+            Throw
 
         Finally
             cmdInsC.Dispose()
             dapInsC.Dispose()
-            darInsC.Close()
+            If darInsC IsNot Nothing Then darInsC.Close()
 
             cnnBDOpeInsC.Close()
             cnnBDOpeInsC.Dispose()
@@ -2025,10 +2034,10 @@ Public Class frmIar_CuaVtaAlm
     ''' </summary>
     Private Sub Ajustar_UnidadCompra()
         'Ajusta cantidad a unidad de compra
-        If davCdx.Count > 0 Then
-            For intK = 0 To davCdx.Count - 1
+        If davCdx.Table.Rows.Count > 0 Then
+            For intK = 0 To davCdx.Table.Rows.Count - 1
                 Try
-                    dr3 = dasCdx.Tables("tabCdx").Rows(intK)
+                    dr3 = davCdx.Table.Rows(intK)
 
 
                     Try
@@ -2075,6 +2084,7 @@ Public Class frmIar_CuaVtaAlm
             ' instead.
             strCdx = "SELECT * FROM vwCuaInsAlm ORDER BY aAlm, aIns"
             Exhibe_Cdx()
+            Procesa_grid()
         End If
         Exhibe_Unidad()
 
@@ -2113,7 +2123,7 @@ Public Class frmIar_CuaVtaAlm
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
 
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
@@ -2168,6 +2178,7 @@ Public Class frmIar_CuaVtaAlm
         Inicializar_camposTxt()
         strCdx = "SELECT * FROM vwCuaInsAlm ORDER BY aAlm, aIns"
         Exhibe_Cdx()
+        If chkCom.Checked Then Ajustar_UnidadCompra()
         Exhibe_totales()
         Cursor.Current = System.Windows.Forms.Cursors.Default
         txtPlu.Focus()
@@ -2178,10 +2189,12 @@ Public Class frmIar_CuaVtaAlm
     ''' Recalculates OpeCua, then reloads the view so the grid shows the new quantities.
     ''' </summary>
     Private Sub CalcularToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalcularToolStripButton.Click
+        Cargar_Vta()
         Cuantifica_Vta()
         strCdx = "SELECT * FROM vwCuaInsAlm ORDER BY aAlm, aIns"
         Exhibe_Cdx()
-        Exhibe_totales()
+        If chkCom.Checked Then Ajustar_UnidadCompra()
+        Procesa_grid()
 
 
     End Sub
