@@ -444,9 +444,8 @@ Public Class frmIar_CuaVtaIns
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        ' With no rows left after filtering, the totals are not recalculated and keep their
-        ' previous values.
-        If grdCdx.CurrentRowIndex <> -1 Then
+        ' With no rows left after filtering, the totals are recalculated to zero.
+        If grdCdx.CurrentRowIndex <> -1 Or davCdx.Count = 0 Then
             Exhibe_totales()
         End If
     End Sub
@@ -582,7 +581,7 @@ Public Class frmIar_CuaVtaIns
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
         End Try
@@ -694,12 +693,14 @@ Public Class frmIar_CuaVtaIns
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
+            bolError = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
             cmdDatos.Parameters.AddRange(parDatos.ToArray)
             cmdDatos.ExecuteNonQuery()
         Catch exc As Exception
+            bolError = True
             MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             parDatos.Clear()
@@ -844,6 +845,25 @@ Public Class frmIar_CuaVtaIns
         End Try
     End Sub
 
+    Private Sub Cargar_Vta()
+        Try
+            cnnBDOpeVta.ConnectionString = modstrcnnBDOpe
+            cnnBDOpeVta.Open()
+            strVta = "SELECT * FROM vwVta "
+            dapVta.SelectCommand = New SqlCommand(strVta, cnnBDOpeVta)
+            dasVta = New DataSet
+            dapVta.Fill(dasVta, "tabVta")
+            datVta = dasVta.Tables("tabVta")
+            davVta = dasVta.Tables("tabVta").DefaultView
+        Catch exc As Exception
+            MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dapVta.Dispose()
+            cnnBDOpeVta.Close()
+            cnnBDOpeVta.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Recalculates all of OpeCua from the loaded sale rows. With no sale rows nothing is cleared,
     ''' and the previous figures stay.
@@ -854,6 +874,7 @@ Public Class frmIar_CuaVtaIns
             ' Clearing OpeCua first is required because each ingredient row accumulates onto what
             ' is already stored. Without it, every run would add on top of the last.
             Borrar_CuantVta()
+            If bolError = True Then Exit Sub
             For intI = 0 To davVta.Count - 1
                 ' Cuantifica_Receta takes its row index from the field intR, not a parameter.
                 intR = intI
@@ -868,6 +889,7 @@ Public Class frmIar_CuaVtaIns
             strDatos = strCua
             Actualiza_datos()
         Catch exc As Exception
+            bolError = True
             MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             dapCua.Dispose()
@@ -920,7 +942,11 @@ Public Class frmIar_CuaVtaIns
                                 'Insumo
                                 decCanIns = dr2.Item("aVol")
                                 decUnitIns = dr2.Item("aPan")
-                                decPorDsp = dr2.Item("aPde")
+                                Try
+                                    decPorDsp = dr2.Item("aPde")
+                                Catch ex As Exception
+                                    decPorDsp = 0
+                                End Try
                                 ' The OpeCua key is terminal plus ingredient. Sale rows of the
                                 ' same terminal that use the same ingredient add into one row.
                                 strCveInsC = strClavePos + strClaveIns
@@ -974,7 +1000,7 @@ Public Class frmIar_CuaVtaIns
                     If bolExisteIns = True Then
                         'Update
                         If decFar = 0 Then
-                            decCanIns = 0
+                            decCanIns = decCanA
                         Else
                             ' Example: 3 sold, 0.5 of base per unit, 0.2 of ingredient per base
                             ' unit, no waste, yield factor 2 gives 3 × 0.5 × 0.2 / 2 = 0.15, plus
@@ -1063,8 +1089,7 @@ Public Class frmIar_CuaVtaIns
     End Sub
     ''' <summary>
     ''' Sets bolExisteIns when an OpeCua row exists for strCveInsC and loads its current quantity
-    ''' into decCanA. Errors are swallowed and leave bolExisteIns False, so the caller goes on to
-    ''' insert.
+    ''' into decCanA. Errors go to the caller, which reports them and skips the line.
     ''' </summary>
     Private Sub Leer_InsumoCuant()
         Try
@@ -1092,10 +1117,11 @@ Public Class frmIar_CuaVtaIns
                 bolExisteIns = True
             End If
         Catch exc As Exception
+            Throw
         Finally
             cmdInsC.Dispose()
             dapInsC.Dispose()
-            darInsC.Close()
+            If darInsC IsNot Nothing Then darInsC.Close()
             cnnBDOpeInsC.Close()
             cnnBDOpeInsC.Dispose()
         End Try
@@ -1184,12 +1210,12 @@ Public Class frmIar_CuaVtaIns
     ''' </summary>
     Private Sub Ajustar_UnidadCompra()
         'Recalcular la cuantificación. Según el factor de conversión. 
-        If davCdx.Count <= 0 Then
+        If datCdx.Rows.Count <= 0 Then
             'No hay datos
         Else
-            For intK = 0 To davCdx.Count - 1
+            For intK = 0 To datCdx.Rows.Count - 1
                 Try
-                    dr3 = dasCdx.Tables("tabCdx").Rows(intK)
+                    dr3 = datCdx.Rows(intK)
                     Try
                         strClaveIns = dr3.Item("aIns")
                         'Dividir entre el factor de conversión para ver cuánto es en unidades de compra
@@ -1228,6 +1254,7 @@ Public Class frmIar_CuaVtaIns
             grdCdx.CaptionText = "INSUMOS CUANTIFICADOS  en  unidad  de  Análisis,    DEL  DIA  " & datFecVta.ToShortDateString
             strCdx = "SELECT * FROM vwCuaInsIns ORDER BY aIns"
             Exhibe_Cdx()
+            Procesa_grid()
         End If
         Exhibe_Unidad()
     End Sub
@@ -1261,7 +1288,7 @@ Public Class frmIar_CuaVtaIns
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -1272,20 +1299,23 @@ Public Class frmIar_CuaVtaIns
         Inicializar_camposTxt()
         strCdx = "SELECT * FROM vwCuaInsIns ORDER BY aIns"
         Exhibe_Cdx()
+        If chkCom.Checked = True Then Ajustar_UnidadCompra()
         Exhibe_totales()
         Cursor.Current = Cursors.Default
         txtPlu.Focus()
     End Sub
 
     ''' <summary>
-    ''' Rebuilds OpeCua from the sales, then reloads the grid in analysis units and recomputes the
+    ''' Rebuilds OpeCua from the sales, then reloads the grid in the selected unit and recomputes the
     ''' totals.
     ''' </summary>
     Private Sub CalcularToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalcularToolStripButton.Click
+        Cargar_Vta()
         Cuantifica_Vta() 'Realiza todo el proceso
         strCdx = "SELECT * FROM vwCuaInsIns ORDER BY aIns"
         Exhibe_Cdx()
-        Exhibe_totales()
+        If chkCom.Checked = True Then Ajustar_UnidadCompra()
+        Procesa_grid()
     End Sub
 
     ''' <summary>
