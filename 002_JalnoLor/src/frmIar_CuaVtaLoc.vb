@@ -430,8 +430,10 @@ Public Class frmIar_CuaVtaLoc
                 ErrorProv.SetError(txtLoc, "No existe la localización")
                 txtLoc.Focus()
             End If
+        Else
+            Procesa_grid()
+            txtPlu.Focus()
         End If
-        txtPlu.Focus()
     End Sub
 
     Private Sub txtLoc_KeyDown(sender As Object, e As KeyEventArgs) Handles txtLoc.KeyDown
@@ -519,6 +521,8 @@ Public Class frmIar_CuaVtaLoc
                 ErrorProv.SetError(txtAlm, "No existe el almacen")
                 txtAlm.Focus()
             End If
+        ElseIf txtAlm.Text = "" Then
+            Procesa_grid()
         End If
     End Sub
 
@@ -615,9 +619,9 @@ Public Class frmIar_CuaVtaLoc
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        ' Totals are recomputed only when the grid has a current row. With nothing matching, the
-        ' labels keep their previous values.
-        If grdCdx.CurrentRowIndex <> -1 Then
+        ' Totals are recomputed when the grid has a current row, or when nothing matches so the
+        ' labels drop to zero.
+        If grdCdx.CurrentRowIndex <> -1 Or davCdx.Count = 0 Then
             Exhibe_totales()
         End If
     End Sub
@@ -746,7 +750,7 @@ Public Class frmIar_CuaVtaLoc
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -778,7 +782,7 @@ Public Class frmIar_CuaVtaLoc
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
         End Try
@@ -810,7 +814,7 @@ Public Class frmIar_CuaVtaLoc
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
         End Try
@@ -842,7 +846,7 @@ Public Class frmIar_CuaVtaLoc
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
             cnnBDOpeAlm.Close()
             cnnBDOpeAlm.Dispose()
         End Try
@@ -951,6 +955,7 @@ Public Class frmIar_CuaVtaLoc
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
+            bolError = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
@@ -959,6 +964,7 @@ Public Class frmIar_CuaVtaLoc
             End If
             cmdDatos.ExecuteNonQuery()
         Catch ex As Exception
+            bolError = True
             MessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             parDatos = Nothing
@@ -1706,7 +1712,7 @@ Public Class frmIar_CuaVtaLoc
             ' Cleared only when there is at least one sale row. With no sales, the previous OpeCua
             ' contents stay as they are.
             Borrar_CuantVta()
-
+            If bolError = True Then Exit Sub
             For intI = 0 To davVta.Count - 1
                 intR = intI
                 Cuantifica_Receta()
@@ -1769,7 +1775,11 @@ Public Class frmIar_CuaVtaLoc
                             Else
                                 decCanIns = dr2("aVol")
                                 decUnitIns = dr2("aPan")
-                                decPorDsp = dr2("aPde")
+                                Try
+                                    decPorDsp = dr2("aPde")
+                                Catch ex As Exception
+                                    decPorDsp = 0
+                                End Try
                                 strCveInsC = strClavePos & strClaveIns
                                 ' Must run before the branch below, because it sets both
                                 ' bolExisteIns and decCanA.
@@ -1913,7 +1923,7 @@ Public Class frmIar_CuaVtaLoc
     End Sub
 
     ''' <summary>
-    ''' Any error is swallowed and bolExisteIns stays False, so the caller inserts a new row. If the
+    ''' Any error is passed on to the caller, which reports it and skips that line. If the
     ''' row exists but column 5 cannot be read, the stored quantity counts as 0.
     ''' </summary>
     Private Sub Leer_InsumoCuant()
@@ -1937,10 +1947,11 @@ Public Class frmIar_CuaVtaLoc
                 bolExisteIns = True
             End If
         Catch ex As Exception
+            Throw
         Finally
             cmdInsC.Dispose()
             dapInsC.Dispose()
-            darInsC.Close()
+            If darInsC IsNot Nothing Then darInsC.Close()
             cnnBDOpeInsC.Close()
             cnnBDOpeInsC.Dispose()
         End Try
@@ -2027,9 +2038,9 @@ Public Class frmIar_CuaVtaLoc
     ''' </summary>
     Private Sub Ajustar_UnidadCompra()
 
-        If davCdx.Count > 0 Then
+        If dasCdx.Tables("tabCdx").Rows.Count > 0 Then
 
-            For intK = 0 To davCdx.Count - 1
+            For intK = 0 To dasCdx.Tables("tabCdx").Rows.Count - 1
                 Try
                     dr3 = dasCdx.Tables("tabCdx").Rows(intK)
                     Try
@@ -2067,6 +2078,7 @@ Public Class frmIar_CuaVtaLoc
             ' reload is what undoes the division.
             strCdx = "SELECT * FROM vwCuaInsLoc ORDER BY aLoc, aIns"
             Exhibe_Cdx()
+            Procesa_grid()
         End If
         Exhibe_Unidad()
     End Sub
@@ -2098,7 +2110,7 @@ Public Class frmIar_CuaVtaLoc
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
@@ -2156,6 +2168,7 @@ Public Class frmIar_CuaVtaLoc
         strCdx = "SELECT * FROM vwCuaInsLoc ORDER BY aLoc, aIns"
 
         Exhibe_Cdx()
+        If chkCom.Checked Then Ajustar_UnidadCompra()
         Exhibe_totales()
 
         Cursor.Current = Cursors.Default
@@ -2167,10 +2180,12 @@ Public Class frmIar_CuaVtaLoc
     ''' Rebuilds OpeCua and then reloads the list, so the grid reflects the new quantities.
     ''' </summary>
     Private Sub CalcularToolStripButton_Click(sender As Object, e As EventArgs) Handles CalcularToolStripButton.Click
+        Cargar_Vta()
         Cuantifica_Vta()
         strCdx = "SELECT * FROM vwCuaInsLoc ORDER BY aLoc, aIns"
         Exhibe_Cdx()
-        Exhibe_totales()
+        If chkCom.Checked Then Ajustar_UnidadCompra()
+        Procesa_grid()
     End Sub
 
     Private Sub ImprimirToolStripButton1_Click(sender As Object, e As EventArgs) Handles ImprimirToolStripButton1.Click
