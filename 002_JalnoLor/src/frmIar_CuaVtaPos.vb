@@ -327,8 +327,7 @@ Public Class frmIar_CuaVtaPos
         strCdx = "SELECT * FROM vwCuaInsPos ORDER BY aPos, aIns"
         Exhibe_Cdx()
         Exhibe_totales()
-        ' Clearing the boxes fires their TextChanged handlers. txtPlu's handler reapplies an empty
-        ' filter, and the others do nothing at zero length.
+        ' Clearing the boxes fires their TextChanged handlers, which reapply an empty filter.
         Inicializar_camposTxt()
 
         ' Must run before the caption and date label are set, since both read datFecVta.
@@ -379,8 +378,10 @@ Public Class frmIar_CuaVtaPos
                 Me.ErrorProv.SetError(txtLoc, "No existe la localización")
                 txtLoc.Focus()
             End If
+        Else
+            Procesa_grid()
+            txtPos.Focus()
         End If
-        txtPos.Focus()
     End Sub
 
     Private Sub txtLoc_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtLoc.KeyDown
@@ -415,6 +416,8 @@ Public Class frmIar_CuaVtaPos
                 Me.ErrorProv.SetError(txtPos, "No existe terminal pos")
                 txtPos.Focus()
             End If
+        ElseIf txtPos.Text = "" Then
+            Procesa_grid()
         End If
     End Sub
     Private Sub txtPos_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPos.KeyDown
@@ -510,6 +513,8 @@ Public Class frmIar_CuaVtaPos
                 Me.ErrorProv.SetError(txtAlm, "No existe el almacen")
                 Me.txtAlm.Focus()
             End If
+        ElseIf txtAlm.Text = "" Then
+            Procesa_grid()
         End If
     End Sub
 
@@ -611,13 +616,13 @@ Public Class frmIar_CuaVtaPos
     End Sub
 
     ''' <summary>
-    ''' Applies the filters and rebinds. Totals are refreshed only when the grid reports a current
-    ''' row, so a result with no rows leaves the previous totals on screen.
+    ''' Applies the filters and rebinds. Totals are refreshed when the grid reports a current row,
+    ''' or when no row is left, so they drop to zero.
     ''' </summary>
     Private Sub Procesa_grid()
         Ejecuta_Proceso()
         grdCdx.DataSource = davCdx
-        If grdCdx.CurrentRowIndex <> -1 Then Exhibe_totales()
+        If grdCdx.CurrentRowIndex <> -1 Or davCdx.Count = 0 Then Exhibe_totales()
     End Sub
 
     Private Sub Ejecuta_Proceso()
@@ -767,7 +772,7 @@ Public Class frmIar_CuaVtaPos
         Finally
             cmdLoc.Dispose()
             dapLoc.Dispose()
-            darLoc.Close()
+            If darLoc IsNot Nothing Then darLoc.Close()
             cnnBDOpeLoc.Close()
             cnnBDOpeLoc.Dispose()
         End Try
@@ -801,7 +806,7 @@ Public Class frmIar_CuaVtaPos
         Finally
             cmdPos.Dispose()
             dapPos.Dispose()
-            darPos.Close()
+            If darPos IsNot Nothing Then darPos.Close()
             cnnBDOpePos.Close()
             cnnBDOpePos.Dispose()
         End Try
@@ -866,7 +871,7 @@ Public Class frmIar_CuaVtaPos
         Finally
             cmdPlu.Dispose()
             dapPlu.Dispose()
-            darPlu.Close()
+            If darPlu IsNot Nothing Then darPlu.Close()
             cnnBDOpePlu.Close()
             cnnBDOpePlu.Dispose()
         End Try
@@ -899,7 +904,7 @@ Public Class frmIar_CuaVtaPos
         Finally
             cmdAlm.Dispose()
             dapAlm.Dispose()
-            darAlm.Close()
+            If darAlm IsNot Nothing Then darAlm.Close()
             cnnBDOpeAlm.Close()
             cnnBDOpeAlm.Dispose()
         End Try
@@ -1026,11 +1031,13 @@ Public Class frmIar_CuaVtaPos
     ''' </summary>
     Private Sub Actualiza_datos()
         Try
+            bolError = False
             cnnBDOpe.ConnectionString = modstrcnnBDOpe
             cnnBDOpe.Open()
             cmdDatos = New SqlCommand(strDatos, cnnBDOpe)
             cmdDatos.ExecuteNonQuery()
         Catch exc As Exception
+            bolError = True
             MessageBox.Show(exc.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             cmdDatos.Dispose()
@@ -1610,6 +1617,7 @@ Public Class frmIar_CuaVtaPos
             ' Clearing first matters because Cuantifica_Receta adds onto any OpeCua row it finds,
             ' so a leftover row would be counted again.
             Borrar_CuantVta()
+            If bolError = True Then Exit Sub
             For intI = 0 To davVta.Count - 1
                 ' Cuantifica_Receta takes its row index through intR rather than a parameter.
                 intR = intI
@@ -1678,7 +1686,11 @@ Public Class frmIar_CuaVtaPos
                             Else
                                 decCanIns = CType(dr2.Item("aVol"), Decimal)
                                 decUnitIns = CType(dr2.Item("aPan"), Decimal)
-                                decPorDsp = CType(dr2.Item("aPde"), Decimal)
+                                Try
+                                    decPorDsp = CType(dr2.Item("aPde"), Decimal)
+                                Catch exc As Exception
+                                    decPorDsp = 0
+                                End Try
                                 ' The OpeCua key is terminal followed by ingredient, e.g. "03" and
                                 ' "12345" give "0312345". Warehouse and location are not in the
                                 ' key, so one row sums an ingredient across them and keeps the
@@ -1742,9 +1754,9 @@ Public Class frmIar_CuaVtaPos
                     Leer_InsumoCuant()
 
                     If bolExisteIns = True Then
-                        ' A zero decFar skips the division and sets the quantity to 0.
+                        ' A zero decFar skips the division and keeps the previous quantity.
                         If decFar = 0 Then
-                            decCanIns = 0
+                            decCanIns = decCanA
                         Else
                             ' Quantity is the previous total plus units sold times the basic's
                             ' volume in the recipe times the component's volume times (1 + recipe
@@ -1839,7 +1851,8 @@ Public Class frmIar_CuaVtaPos
     End Sub
     ''' <summary>
     ''' bolExisteIns is set when OpeCua already holds the key, and decCanA gets ordinal 5, the
-    ''' quantity value written by Alta_InsumoCuant. Any error is ignored and reads as not found.
+    ''' quantity value written by Alta_InsumoCuant. Any error goes to the caller, which reports it
+    ''' and skips the line.
     ''' decCanA keeps its old value when the key is absent; callers use it only when bolExisteIns is
     ''' True.
     ''' </summary>
@@ -1864,10 +1877,11 @@ Public Class frmIar_CuaVtaPos
                 bolExisteIns = True
             End If
         Catch exc As Exception
+            Throw
         Finally
             cmdInsC.Dispose()
             dapInsC.Dispose()
-            darInsC.Close()
+            If darInsC IsNot Nothing Then darInsC.Close()
             cnnBDOpeInsC.Close()
             cnnBDOpeInsC.Dispose()
         End Try
@@ -1948,10 +1962,10 @@ Public Class frmIar_CuaVtaPos
     ''' or zero aFco counts as 1.
     ''' </summary>
     Private Sub Ajustar_UnidadCompra()
-        If davCdx.Count > 0 Then
-            For intK = 0 To davCdx.Count - 1
+        If davCdx.Table.Rows.Count > 0 Then
+            For intK = 0 To davCdx.Table.Rows.Count - 1
                 Try
-                    dr3 = dasCdx.Tables("tabCdx").Rows(intK)
+                    dr3 = davCdx.Table.Rows(intK)
                     Try
                         strClaveIns = CType(dr3.Item("aIns"), String)
 
@@ -1978,8 +1992,7 @@ Public Class frmIar_CuaVtaPos
 
     ''' <summary>
     ''' Checking converts the rows already loaded. Unchecking reloads from vwCuaInsPos to restore
-    ''' analysis units instead of reversing the division, and the reload drops the box filters until
-    ''' one of them changes again.
+    ''' analysis units instead of reversing the division, then applies the box filters again.
     ''' </summary>
     Private Sub chkCom_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCom.CheckedChanged
         If chkCom.Checked = True Then
@@ -1989,6 +2002,7 @@ Public Class frmIar_CuaVtaPos
             grdCdx.CaptionText = "INSUMOS CUANTIFICADOS  en  unidad  de  Análisis,    DEL  DIA  " & datFecVta.ToShortDateString
             strCdx = "SELECT * FROM vwCuaInsPos ORDER BY aPos, aIns"
             Exhibe_Cdx()
+            Procesa_grid()
         End If
         Exhibe_Unidad()
     End Sub
@@ -2024,15 +2038,15 @@ Public Class frmIar_CuaVtaPos
         Finally
             cmdOpe.Dispose()
             dapOpe.Dispose()
-            darOpe.Close()
+            If darOpe IsNot Nothing Then darOpe.Close()
             cnnBDOpe.Close()
             cnnBDOpe.Dispose()
         End Try
     End Sub
 
     ''' <summary>
-    ''' Clears the filters and reloads from the database, which discards any purchase-unit
-    ''' conversion made in memory.
+    ''' Clears the filters and reloads from the database, in purchase units again when that box is
+    ''' checked.
     ''' </summary>
     Private Sub NuevoToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NuevoToolStripButton.Click
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -2040,6 +2054,7 @@ Public Class frmIar_CuaVtaPos
         Inicializar_camposTxt()
         strCdx = "SELECT * FROM vwCuaInsPos ORDER BY aPos, aIns"
         Exhibe_Cdx()
+        If chkCom.Checked = True Then Ajustar_UnidadCompra()
         Exhibe_totales()
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -2050,10 +2065,12 @@ Public Class frmIar_CuaVtaPos
     ''' Rebuilds OpeCua, then reloads the view so the grid and totals show the new figures.
     ''' </summary>
     Private Sub CalcularToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalcularToolStripButton.Click
+        Cargar_Vta()
         Cuantifica_Vta()
         strCdx = "SELECT * FROM vwCuaInsPos ORDER BY aPos, aIns"
         Exhibe_Cdx()
-        Exhibe_totales()
+        If chkCom.Checked = True Then Ajustar_UnidadCompra()
+        Procesa_grid()
     End Sub
     ''' <summary>
     ''' The report receives the current davCdx, so it prints what the grid shows: filtered rows, in
