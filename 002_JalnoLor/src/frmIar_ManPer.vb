@@ -137,8 +137,9 @@ Public Class frmIar_ManPer   '(Mantenimiento de Período)
             cmdDatos.ExecuteNonQuery()
 
         Catch ex As Exception
-            ' The error is shown but not rethrown, so the click handler still logs and closes.
+            ' The error is shown and rethrown, so the click handler neither logs nor closes.
             MessageBox.Show("Error al actualizar datos:" & Err.Number & " " & Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         Finally
             cmdDatos.Dispose()
             cnnBDOpe.Close()
@@ -157,7 +158,7 @@ Public Class frmIar_ManPer   '(Mantenimiento de Período)
 
             Beep()
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString, "Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Throw
         Finally
             dapOpe.Dispose()
         End Try
