@@ -458,6 +458,7 @@ Partial Public Class frmIar_MenuPrincipal
                 Case 1
                     strMsgLog = "Error en InstLoc.txtl"
                     Call Grabar_ErrLog()
+                    Me.Close()
                     Exit Sub
             End Select
         End Try
@@ -693,7 +694,7 @@ Partial Public Class frmIar_MenuPrincipal
                                     strVecRep = Mid(strVecEmp, 181, 9)
                                 Catch ex As Exception
                                     strVecEmp = StrDup(200, "0")
-                                    strVecRep = StrDup(5, "0")
+                                    strVecRep = StrDup(9, "0")
                                 End Try
 
                                 mMetVec = strVecRep
@@ -713,7 +714,7 @@ Partial Public Class frmIar_MenuPrincipal
 
                                 '  Verifica si hay reportes automáticos para esta empresa
 
-                                If strVecRep <> StrDup(5, "0") Then   ' Si hay reportes programados 
+                                If strVecRep <> StrDup(9, "0") Then   ' Si hay reportes programados 
 
                                     Call Leer_FechaVenta()   ' Revisa si es necesario generar el reporte
 
