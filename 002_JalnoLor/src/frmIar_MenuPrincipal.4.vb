@@ -48,6 +48,10 @@ Partial Public Class frmIar_MenuPrincipal
                               ";Initial Catalog=" & strBDOpe & ";POOLING=FALSE"
 
                 Leer_VentasDelMes()
+                If davMes Is Nothing Then
+                    modstrcnnBDOpe = modstrcnnBDOPEant
+                    Exit Sub
+                End If
 
                 ' Example: on the 10th, days 1 to 8 can be offered; the 9th and 10th cannot.
                 For intI = 1 To Today.Day
@@ -83,6 +87,7 @@ Partial Public Class frmIar_MenuPrincipal
                         ' closes.
                         Dim aFrmVtas As New frmIar_AltInsVtaPdv
                         aFrmVtas.ShowDialog()
+                        aFrmVtas.Dispose()
                         Cursor.Current = Cursors.Default
                     End If
                 Next intI
@@ -120,6 +125,7 @@ Partial Public Class frmIar_MenuPrincipal
             End If
 
         Catch exc As Exception
+            davMes = Nothing
             ' mMet 0 reports errors by message box, mMet 1 writes them to the error log.
             Select Case mMet
                 Case Is = 0
