@@ -120,9 +120,9 @@ Partial Public Class frmIar_MenuPrincipal
             RepInsInsumoToolStripMenuItem.Enabled = False
         End If
         If Mid(strVectorOpciones, 21, 1) = "1" Then
-            RepAnaAnuPorLocalizaciónToolStripMenuItem.Enabled = True
+            RepAnaPorLocalizaciónToolStripMenuItem.Enabled = True
         Else
-            RepAnaAnuPorLocalizaciónToolStripMenuItem.Enabled = False
+            RepAnaPorLocalizaciónToolStripMenuItem.Enabled = False
         End If
         If Mid(strVectorOpciones, 22, 1) = "1" Then
             RepAnaPorAlmacenToolStripMenuItem.Enabled = True
@@ -277,6 +277,7 @@ Partial Public Class frmIar_MenuPrincipal
                     Call Grabar_ErrLog()
             End Select
             Me.Close()
+            Exit Sub
         End If
         strFue = strPF & strDirSie & "\Interfase Argus\POSB_CSV"
         If File.Exists(strFue) = False Then
@@ -291,6 +292,7 @@ Partial Public Class frmIar_MenuPrincipal
                     Call Grabar_ErrLog()
             End Select
             Me.Close()
+            Exit Sub
         End If
 
         ' Dir returns an empty string when the path does not exist. Each copy therefore runs only
