@@ -260,6 +260,17 @@ Public Class CatalogosTests
     End Sub
 
     <Fact>
+    Public Sub A4_Concepto_de_un_cliente_que_no_existe_no_se_guarda()
+        Dim frm As New frmIar_AltConcCtoJus
+        frm.Show()
+        frm.txtCli.Text = "43"
+        Tecla(frm.txtCli, Keys.Enter)
+        Assert.Equal("No existe el cliente", frm.ErrorProv.GetError(frm.txtCli))
+        Assert.False(frm.GuardarToolStripButton.Enabled)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub R1_Tabla_de_interfase()
         Ejecutar(modstrBDOpe, "INSERT INTO OpePos VALUES ('97', 'TERMINAL DE PRUEBA')")
         Ejecutar(modstrBDOpe, "INSERT INTO OpePlu (OpePlu_Plu, OpePlu_Nom) VALUES ('99901', 'PLU DE PRUEBA')")
