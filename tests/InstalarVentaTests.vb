@@ -131,6 +131,23 @@ Public Class InstalarVentaTests
         Assert.Contains(Mensajes, Function(m) m.Contains("VENTA CUANTIFICADA CORRECTAMENTE"))
     End Sub
 
+    ''' <summary>A recipe line without a waste percentage is quantified with none.</summary>
+    <Fact>
+    Public Sub Instalar_cuantifica_el_insumo_sin_porcentaje_de_desperdicio()
+        Respaldo(datDia)
+        Ejecutar(modstrBDOpe, "DELETE FROM OpeAnv WHERE OpeAnv_Fec = @p0", Format(datDia, "yyyyMMdd"))
+        Ejecutar(modstrBDOpe, "UPDATE OpeCdx SET OpeCdx_Pde = NULL WHERE OpeCdx_Cve = '561111'")
+        ResponderMensajes()
+        Dim frm As frmIar_AltInsVtaPdv = Pantalla(datDia)
+        frm.InstalarToolStripButton.PerformClick()
+        Esperar()
+        frm.Close()
+
+        ' 2 ensaladas x 0.25 de lechuga
+        Assert.Equal(1, Cuenta("SELECT * FROM OpeCua WHERE OpeCua_Cve = '61100001601'"))
+        Assert.Equal(0.5D, CDec(Leer(modstrBDOpe, "SELECT OpeCua_Can FROM OpeCua WHERE OpeCua_Cve = '61100001601'").Rows(0)(0)))
+    End Sub
+
     ''' <summary>
     ''' S2: the unattended start opens the screen with mMet 1; its Load installs the day (mAud 1:
     ''' mdatFec1) with no message and closes.
