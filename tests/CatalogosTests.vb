@@ -126,6 +126,43 @@ Public Class CatalogosTests
     End Sub
 
     <Fact>
+    Public Sub A2_Almacen_sin_interfase_conserva_su_cuenta_al_cambiar_el_nombre()
+        Ejecutar(modstrBDOpe, "INSERT INTO OpeAlm VALUES ('092', 'ALMACEN CON CUENTA', '1199 0001 0001', 'CUENTA 1199 0001 0001', '0')")
+        modVecFac = StrDup(10, "0")
+        Dim frm As New frmIar_AltaAlmacen
+        frm.Show()
+        frm.txtCve.Text = "092"
+        frm.txtDesc.Text = "NOMBRE CAMBIADO"
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
+        Assert.Equal("NOMBRE CAMBIADO", Almacen("092").Rows(0)("OpeAlm_Desc").ToString.Trim)
+        Assert.Equal("1199 0001 0001", Almacen("092").Rows(0)("OpeAlm_Cta").ToString.Trim)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub A2_Cuenta_con_vector_de_centros_corto_se_graba()
+        Ejecutar(modstrBDCnt, "INSERT INTO CntCatSat VALUES ('101.01', '2', 'CAJA', '2')")
+        For Each strCta As String In {"1199", "1199 0001"}
+            Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre) VALUES (@p0, @p1)", strCta, "CUENTA " & strCta)
+        Next
+        Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre, CntCat_Cen, CntCat_CodAgr) VALUES ('1199 0001 0002', 'CUENTA VIEJA', '1', '101.01')")
+        Dim frm As New frmIar_AltaCtaContab
+        frm.Show()
+        frm.txtCc1.Text = "1199"
+        frm.txtCc2.Text = "0001"
+        frm.txtCc3.Text = "0002"
+        Tecla(frm.txtCc4, Keys.Enter)
+        Assert.Equal("CUENTA VIEJA", frm.txtDesc.Text.Trim)
+        frm.txtDesc.Text = "CUENTA CAMBIADA"
+        frm.txtCodAgr.Text = "101.01"
+        frm.GuardarToolStripButton.PerformClick()
+        Dim datCta As DataTable = Leer(modstrBDCnt, "SELECT CntCat_Nombre, CntCat_Cen FROM CntCat WHERE CntCat_Clave = '1199 0001 0002'")
+        Assert.Equal("CUENTA CAMBIADA", datCta.Rows(0)(0).ToString.Trim)
+        Assert.Equal("1000000000", Left(datCta.Rows(0)(1).ToString, 10))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub A2_Cuenta_contable_con_centros_de_costo()
         Ejecutar(modstrBDCnt, "INSERT INTO CntCec VALUES ('012', 'CENTRO DOCE')")
         Ejecutar(modstrBDCnt, "INSERT INTO CntCatSat VALUES ('101.01', '2', 'CAJA', '2')")
