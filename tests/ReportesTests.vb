@@ -256,6 +256,20 @@ Public Class ReportesTests
         Assert.Empty(Mensajes)
     End Sub
 
+    ''' <summary>A double-click on a row of Venta por almacén hands back its plu and closes the screen.</summary>
+    <Fact>
+    Public Sub Doble_clic_en_venta_por_almacen_devuelve_el_plu()
+        Abrir("frmIar_CalcVtaAlm")
+        modClavePlu = ""
+        Dim grdCdx As DataGrid = CType(Miembro(frmPantalla, "grdCdx"), DataGrid)
+        grdCdx.CurrentRowIndex = 0
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grdCdx, {EventArgs.Empty})
+        Esperar()
+        Assert.Equal("10001", modClavePlu)
+        Assert.False(frmPantalla.Visible)
+        Assert.Empty(Mensajes)
+    End Sub
+
     ''' <summary>With no sale installed (no POS-B file, position 137 off) the screen says so.</summary>
     <Fact>
     Public Sub Sin_venta_instalada_avisa()
