@@ -202,6 +202,18 @@ Public Class CatalogosTests
         frm.Close()
     End Sub
 
+    ''' <summary>An asterisk inside the name searched in the ledger accounts leaves the screen working.</summary>
+    <Fact>
+    Public Sub A2_Cuenta_buscada_con_asterisco()
+        Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre) VALUES ('1199', 'CUENTA 1199')")
+        Dim frm As New frmIar_CatCtaDesMay
+        frm.Show()
+        frm.txtNombre.Text = "CUENTA*1199"
+        frm.txtNombre.Text = "CUENTA 1199"
+        Assert.Equal(1, CType(frm.grdCuenta.DataSource, DataView).Count)
+        frm.Close()
+    End Sub
+
     <Fact>
     Public Sub A3_Localizaciones()
         ' The branches the licence allows: as many as there are now, plus the one the test adds.
