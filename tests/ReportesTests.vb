@@ -190,6 +190,24 @@ Public Class ReportesTests
         Reporte_con_filtro("frmIar_CuaVtaIns", "txtPlu", "100001", "cyrCuaInsIns.rpt", "HARINA", "CAFE GRANO", "100001")
     End Sub
 
+    ''' <summary>
+    ''' Insumos por almacén: with the grid filtered to one warehouse, "unidad de compra" converts the
+    ''' row shown (0.25 KG at 2 per CAJA gives 0.125 CAJA), not the first row of the table.
+    ''' </summary>
+    <Fact>
+    Public Sub R3_Unidad_de_compra_convierte_las_filas_filtradas()
+        Ejecutar(modstrBDOpe, "UPDATE OpeIns SET OpeIns_Fco = 2, OpeIns_Uco = 'CAJA'")
+        Abrir("frmIar_CuaVtaAlm")
+        CType(Miembro(frmPantalla, "txtAlm"), Control).Text = "002"
+        CType(Miembro(frmPantalla, "chkCom"), CheckBox).Checked = True
+        Esperar()
+        Dim davCua As DataView = CType(CType(Miembro(frmPantalla, "grdCdx"), DataGrid).DataSource, DataView)
+        Assert.Equal(1, davCua.Count)
+        Assert.Equal(0.125D, CDec(davCua(0)("aCan")))
+        Assert.Equal("CAJA", CStr(davCua(0)("aUni")).Trim)
+        Assert.Empty(Mensajes)
+    End Sub
+
     <Fact>
     Public Sub R4_Analisis_de_la_venta()
         Reporte_con_filtro("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "Alimentos", "", "POR LOCALIZACION")
