@@ -80,7 +80,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         Dim strlRuta As String = Mid(CurDir(), 1, 2)
         Dim OpenBit As System.IO.StreamWriter
         OpenBit = My.Computer.FileSystem.OpenTextFileWriter(strlRuta + "\SierraDocs\Pdv" & "\Bitacora_Iar.log", True)
-        OpenBit.WriteLine((Format(Now, "dd-MMM-yyyy  HH:mm:ss  ")).ToUpper + strMsgLog, False)
+        OpenBit.WriteLine((Format(Now, "dd-MMM-yyyy  HH:mm:ss  ")).ToUpper + strMsgLog)
         OpenBit.Close()
     End Sub
 
@@ -226,6 +226,7 @@ Partial Public Class frmIar_AltInsVtaPdv
         ' File number 1 stays open through the loop and is released by FileClose further down, so
         ' the Print calls here write to this report.
         FileOpen(1, strArchCdx, OpenMode.Output)
+        Try
 
         ' One connection serves every lookup in the loop, so Leer_Doc must close its reader before
         ' the next row is read.
@@ -281,6 +282,11 @@ Partial Public Class frmIar_AltInsVtaPdv
 
         cnnBDOpeDoc.Close()
         cnnBDOpeDoc.Dispose()
+        Catch ex As Exception
+            cnnBDOpeDoc.Close()
+            FileClose(1)
+            Throw
+        End Try
 
         PBar1.Visible = False
         ' FileClose takes an array of file numbers; this closes file 1.
@@ -337,7 +343,7 @@ Partial Public Class frmIar_AltInsVtaPdv
             cmdDoc.Dispose()
             dapDoc.Dispose()
             ' Closing the reader frees the shared connection for the next row's query.
-            darDoc.Close()
+            If darDoc IsNot Nothing Then darDoc.Close()
         End Try
 
     End Sub
@@ -374,10 +380,22 @@ Partial Public Class frmIar_AltInsVtaPdv
         cmdSum = New SqlCommand(strSum, cnnBDSum)
 
         Try
-            ' SUM over an empty table gives DBNull, which fails the conversion and so yields 0.
-            decSum = cmdSum.ExecuteScalar()
+            ' SUM over an empty table returns NULL, which is taken as zero.
+            Dim objSum As Object = cmdSum.ExecuteScalar()
+            If IsDBNull(objSum) Then
+                decSum = 0
+            Else
+                decSum = objSum
+            End If
         Catch ex As Exception
             decSum = 0
+            Select Case mMet
+                Case 0
+                    MessageBox.Show(ex.Message.ToString)
+                Case 1
+                    strMsgLog = ex.Message.ToString
+                    Grabar_ErrLog()
+            End Select
         End Try
 
         cnnBDSum.Close()
@@ -457,8 +475,6 @@ Partial Public Class frmIar_AltInsVtaPdv
 
             Calcular_Vta()
             Calcular_Venta()
-
-            MessageBox.Show("                Venta del dia " + dtpFecha.Value.Date.ToShortDateString + Chr(13) + Chr(13) + "=== VENTA CUANTIFICADA CORRECTAMENTE ===" + Chr(13) + Chr(13) + "                " + Format(decT + decIva, "#,##0.00").ToString + "   Venta total" + Chr(13) + Chr(13) + "                " + Format(decPluTot, "##0").ToString + "   plus cuantificados" + Chr(13) + Chr(13), lblNumLoc.Text + " " + lblNombreLoc.Text, MessageBoxButtons.OK, MessageBoxIcon.None)
 
             Select Case decPluVnc
                 Case 0
