@@ -98,7 +98,7 @@ Public Class claseValidarFormatoFecha
         SW = My.Computer.FileSystem.OpenTextFileWriter(Mid(CurDir(), 1, 2) + "\SierraDocs\Pdv\Bitacora_Iar.log", True)
         ' The month abbreviation comes from the current culture and is uppercased; the message
         ' text keeps its own case.
-        SW.WriteLine(Format(Now(), "dd-MMM-yyyy" & "  " & "HH:mm:ss" & "  ").ToUpper & strMsgLog, False)
+        SW.WriteLine(Format(Now(), "dd-MMM-yyyy" & "  " & "HH:mm:ss" & "  ").ToUpper & strMsgLog)
         SW.Close()
     End Sub
 

@@ -362,7 +362,7 @@ Public Class frmIar_AuditoriaIar
         ' D:\SierraDocs\Pdv\Bitacora_Iar.log. Each entry is appended.
         objBitCaja = My.Computer.FileSystem.OpenTextFileWriter(Mid(CurDir, 1, 2) + "\SierraDocs\Pdv\Bitacora_Iar.log", True)
         ' The timestamp is upper-cased so the month abbreviation appears in capitals.
-        objBitCaja.WriteLine(Format(Now, "dd-MMM-yyyy  HH:mm:ss  ").ToUpper + strmsgLog, False)
+        objBitCaja.WriteLine(Format(Now, "dd-MMM-yyyy  HH:mm:ss  ").ToUpper + strmsgLog)
         objBitCaja.Close()
     End Sub
     '

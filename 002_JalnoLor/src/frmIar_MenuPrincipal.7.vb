@@ -25,7 +25,7 @@ Partial Public Class frmIar_MenuPrincipal
     Private Sub Grabar_ErrLog()
         Dim objBitacora As StreamWriter
         objBitacora = My.Computer.FileSystem.OpenTextFileWriter(Mid(CurDir(), 1, 2) & "\SierraDocs\Pdv\Bitacora_Iar.log", True)
-        objBitacora.WriteLine(Format(Now, "dd-MMM-yyyy  HH:mm:ss  ").ToUpper & strMsgLog, False)
+        objBitacora.WriteLine(Format(Now, "dd-MMM-yyyy  HH:mm:ss  ").ToUpper & strMsgLog)
         objBitacora.Close()
     End Sub
 #End Region
