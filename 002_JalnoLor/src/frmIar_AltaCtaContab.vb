@@ -192,7 +192,7 @@ Public Class frmIar_AltaCtaContab
             Me.txtMon.Focus()
         Else
             Me.txtMon.Text = modClaveConc
-            Me.lblDesMon.Text = mDes
+            Me.lblDesMon.Text = modDes
             Me.txtMon.Focus()
         End If
 
