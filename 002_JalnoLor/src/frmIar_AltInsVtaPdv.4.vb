@@ -364,10 +364,10 @@ Partial Public Class frmIar_AltInsVtaPdv
         End If
 
         Finally
-            cnnBDOpeCta.Close()
-            cnnBDOpeCta.Dispose()
-            cnnBDOpe.Close()
-            cnnBDOpe.Dispose()
+        cnnBDOpeCta.Close()
+        cnnBDOpeCta.Dispose()
+        cnnBDOpe.Close()
+        cnnBDOpe.Dispose()
 
         ' The detach happens only when this run attached the day's database, even if validation
         ' failed.
