@@ -472,8 +472,7 @@ Partial Public Class frmIar_AltRegCdx
   End Sub
   Private Sub Leer_InsumoCuant()
     Try
-      ' This is reset first so that a missing row sends the caller down the
-      ' insert path.
+      ' This is reset first so that a missing row sends the caller down the insert path.
       bolExisteIns = False
 
       cnnBDOpeInsC.ConnectionString = modstrcnnBDOpe
