@@ -758,8 +758,8 @@ Public Class frmIar_CalcAnvAnuLoc
 #End Region
 
     ''' <summary>
-    ''' Fills aCto, aDif and aPor for each loaded row from its recipe, whose key is "5" plus the
-    ''' row's aPlu. Both connections are opened here because Leer_Rec and
+    ''' For each row that the filtered view shows, fills aCto, aDif and aPor from the recipe whose
+    ''' key is "5" plus the row's aPlu. Both connections are opened here because Leer_Rec and
     ''' Calcular_CostoUnitarioReceta use them without opening them.
     ''' </summary>
     Private Sub Calcular_CostoDeVenta()
