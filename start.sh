@@ -22,8 +22,8 @@ layout() {
   touch "$drv/NortevaDocs/norteva.txt" "$pf/Utilerias Sierra/Utilerias de Base de Datos SQL/SieIbd.exe" \
     "$pf/Utilerias SIERRA/Autorizar Licencia/SieKey.exe"
   echo "$2" > "$drv/NortevaDocs/InstLoc.txt"
-  cp "$top/001_dllActualizaBDOpe/src/TxtSat/c_ClaveProdServ.csv" "$pf/SoftEjemplo/Facturación/TxtSat/"
-  ln -sf "$top/002_JalnoLor/src/bin/Release/net48/JalnoLor.exe" "$pf/Norteva/interfase Argus/JalnoLor.Exe"
+  cp "$top/dllActualizaBDOpe/src/TxtSat/c_ClaveProdServ.csv" "$pf/SoftEjemplo/Facturación/TxtSat/"
+  ln -sf "$top/JalnoLor/src/bin/Release/net48/JalnoLor.exe" "$pf/Norteva/interfase Argus/JalnoLor.Exe"
 }
 if [ "${1:-}" = layout ]; then layout "$2" "$3"; exit; fi
 
@@ -31,7 +31,7 @@ dotnet build "$top/JalnoLor.slnx" -c Release -v q -nologo
 
 port=${PUERTO:-14330}
 data=$(mktemp -d /tmp/jalnolor-sql.XXXX)
-bd=$top/002_JalnoLor/src/BD
+bd=$top/JalnoLor/src/BD
 mono "$top/stubs/SqlServer/bin/Release/net48/SqlServer.exe" "$port" "$data" BDSeg="$bd/BDSeg.sql" \
   BDCnt_000001_2026="$bd/BDCnt.sql" BDOpe_000001_2026="$bd/BDOpe.sql" BDPdv="$bd/BDPdv.sql" > "$data/server.log" 2>&1 &
 svr=$!
@@ -42,4 +42,4 @@ mkdir -p /tmp/jalnolor
 layout /tmp/jalnolor "127.0.0.1,$port"
 echo "${MODO:-0}" > /t/NortevaDocs/mMet.txt
 cd /tmp/jalnolor
-mono "$top/002_JalnoLor/src/bin/Release/net48/JalnoLor.exe"
+mono "$top/JalnoLor/src/bin/Release/net48/JalnoLor.exe"

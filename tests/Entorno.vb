@@ -81,7 +81,7 @@ Public Module Entorno
         End Using
     End Function
 
-    ''' <summary>Creates database strBD in the stand-in from one of the program's scripts (002_JalnoLor/src/BD).</summary>
+    ''' <summary>Creates database strBD in the stand-in from one of the program's scripts (JalnoLor/src/BD).</summary>
     Public Sub CrearBase(ByVal strBD As String, ByVal strScript As String)
         Ejecutar("master", "CREATE DATABASE " & strBD)
         For Each strSql As String In Split(IO.File.ReadAllText(IO.Path.Combine(Environment.GetEnvironmentVariable("JALNOLOR_BD"), strScript)), vbLf & "GO")
