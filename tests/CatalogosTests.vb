@@ -126,6 +126,43 @@ Public Class CatalogosTests
     End Sub
 
     <Fact>
+    Public Sub A2_Almacen_sin_interfase_conserva_su_cuenta_al_cambiar_el_nombre()
+        Ejecutar(modstrBDOpe, "INSERT INTO OpeAlm VALUES ('092', 'ALMACEN CON CUENTA', '1199 0001 0001', 'CUENTA 1199 0001 0001', '0')")
+        modVecFac = StrDup(10, "0")
+        Dim frm As New frmIar_AltaAlmacen
+        frm.Show()
+        frm.txtCve.Text = "092"
+        frm.txtDesc.Text = "NOMBRE CAMBIADO"
+        Entorno.PulsarBoton(frm.tbaPrincipal, 8)
+        Assert.Equal("NOMBRE CAMBIADO", Almacen("092").Rows(0)("OpeAlm_Desc").ToString.Trim)
+        Assert.Equal("1199 0001 0001", Almacen("092").Rows(0)("OpeAlm_Cta").ToString.Trim)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub A2_Cuenta_con_vector_de_centros_corto_se_graba()
+        Ejecutar(modstrBDCnt, "INSERT INTO CntCatSat VALUES ('101.01', '2', 'CAJA', '2')")
+        For Each strCta As String In {"1199", "1199 0001"}
+            Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre) VALUES (@p0, @p1)", strCta, "CUENTA " & strCta)
+        Next
+        Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre, CntCat_Cen, CntCat_CodAgr) VALUES ('1199 0001 0002', 'CUENTA VIEJA', '1', '101.01')")
+        Dim frm As New frmIar_AltaCtaContab
+        frm.Show()
+        frm.txtCc1.Text = "1199"
+        frm.txtCc2.Text = "0001"
+        frm.txtCc3.Text = "0002"
+        Tecla(frm.txtCc4, Keys.Enter)
+        Assert.Equal("CUENTA VIEJA", frm.txtDesc.Text.Trim)
+        frm.txtDesc.Text = "CUENTA CAMBIADA"
+        frm.txtCodAgr.Text = "101.01"
+        frm.GuardarToolStripButton.PerformClick()
+        Dim datCta As DataTable = Leer(modstrBDCnt, "SELECT CntCat_Nombre, CntCat_Cen FROM CntCat WHERE CntCat_Clave = '1199 0001 0002'")
+        Assert.Equal("CUENTA CAMBIADA", datCta.Rows(0)(0).ToString.Trim)
+        Assert.Equal("1000000000", Left(datCta.Rows(0)(1).ToString, 10))
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub A2_Cuenta_contable_con_centros_de_costo()
         Ejecutar(modstrBDCnt, "INSERT INTO CntCec VALUES ('012', 'CENTRO DOCE')")
         Ejecutar(modstrBDCnt, "INSERT INTO CntCatSat VALUES ('101.01', '2', 'CAJA', '2')")
@@ -162,6 +199,18 @@ Public Class CatalogosTests
         Dim datCta As DataTable = Leer(modstrBDCnt, "SELECT CntCat_Nombre, CntCat_Cen FROM CntCat WHERE CntCat_Clave = '1199 0001 0002'")
         Assert.Equal("CUENTA NUEVA", datCta.Rows(0)(0).ToString.Trim)
         Assert.Equal("000000000001", Left(datCta.Rows(0)(1).ToString, 12))
+        frm.Close()
+    End Sub
+
+    ''' <summary>An asterisk inside the name searched in the ledger accounts leaves the screen working.</summary>
+    <Fact>
+    Public Sub A2_Cuenta_buscada_con_asterisco()
+        Ejecutar(modstrBDCnt, "INSERT INTO CntCat (CntCat_Clave, CntCat_Nombre) VALUES ('1199', 'CUENTA 1199')")
+        Dim frm As New frmIar_CatCtaDesMay
+        frm.Show()
+        frm.txtNombre.Text = "CUENTA*1199"
+        frm.txtNombre.Text = "CUENTA 1199"
+        Assert.Equal(1, CType(frm.grdCuenta.DataSource, DataView).Count)
         frm.Close()
     End Sub
 
@@ -256,6 +305,17 @@ Public Class CatalogosTests
         Assert.Equal("COMIDA DEL PERSONAL", frm.lblCli.Text)
         frm.BorrarToolStripButton.PerformClick()
         Assert.Equal(0, Leer(modstrBDOpe, "SELECT * FROM OpeJus WHERE OpeJus_Cve = '00042'").Rows.Count)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub A4_Concepto_de_un_cliente_que_no_existe_no_se_guarda()
+        Dim frm As New frmIar_AltConcCtoJus
+        frm.Show()
+        frm.txtCli.Text = "43"
+        Tecla(frm.txtCli, Keys.Enter)
+        Assert.Equal("No existe el cliente", frm.ErrorProv.GetError(frm.txtCli))
+        Assert.False(frm.GuardarToolStripButton.Enabled)
         frm.Close()
     End Sub
 

@@ -190,6 +190,24 @@ Public Class ReportesTests
         Reporte_con_filtro("frmIar_CuaVtaIns", "txtPlu", "100001", "cyrCuaInsIns.rpt", "HARINA", "CAFE GRANO", "100001")
     End Sub
 
+    ''' <summary>
+    ''' Insumos por almacén: with the grid filtered to one warehouse, "unidad de compra" converts the
+    ''' row shown (0.25 KG at 2 per CAJA gives 0.125 CAJA), not the first row of the table.
+    ''' </summary>
+    <Fact>
+    Public Sub R3_Unidad_de_compra_convierte_las_filas_filtradas()
+        Ejecutar(modstrBDOpe, "UPDATE OpeIns SET OpeIns_Fco = 2, OpeIns_Uco = 'CAJA'")
+        Abrir("frmIar_CuaVtaAlm")
+        CType(Miembro(frmPantalla, "txtAlm"), Control).Text = "002"
+        CType(Miembro(frmPantalla, "chkCom"), CheckBox).Checked = True
+        Esperar()
+        Dim davCua As DataView = CType(CType(Miembro(frmPantalla, "grdCdx"), DataGrid).DataSource, DataView)
+        Assert.Equal(1, davCua.Count)
+        Assert.Equal(0.125D, CDec(davCua(0)("aCan")))
+        Assert.Equal("CAJA", CStr(davCua(0)("aUni")).Trim)
+        Assert.Empty(Mensajes)
+    End Sub
+
     <Fact>
     Public Sub R4_Analisis_de_la_venta()
         Reporte_con_filtro("frmIar_CalcAnvLocTip2", "", "", "cyrVtaLocaTip.rpt", "Alimentos", "", "POR LOCALIZACION")
@@ -253,6 +271,20 @@ Public Class ReportesTests
         Assert.Equal({"0", "1"}, Tipos())
         cmbTip.SelectedIndex = 1
         Assert.Equal({"1"}, Tipos())
+        Assert.Empty(Mensajes)
+    End Sub
+
+    ''' <summary>A double-click on a row of Venta por almacén hands back its plu and closes the screen.</summary>
+    <Fact>
+    Public Sub Doble_clic_en_venta_por_almacen_devuelve_el_plu()
+        Abrir("frmIar_CalcVtaAlm")
+        modClavePlu = ""
+        Dim grdCdx As DataGrid = CType(Miembro(frmPantalla, "grdCdx"), DataGrid)
+        grdCdx.CurrentRowIndex = 0
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grdCdx, {EventArgs.Empty})
+        Esperar()
+        Assert.Equal("10001", modClavePlu)
+        Assert.False(frmPantalla.Visible)
         Assert.Empty(Mensajes)
     End Sub
 
