@@ -274,17 +274,64 @@ Public Class ReportesTests
         Assert.Empty(Mensajes)
     End Sub
 
-    ''' <summary>A double-click on a row of Venta por almacén hands back its plu and closes the screen.</summary>
+    ''' <summary>
+    ''' The analyses by classification show the classification the box holds, on opening and after
+    ''' Nuevo, though the branch box is left as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub Clasificacion_del_combo_filtra_al_abrir_y_con_nuevo()
+        For Each strForma As String In {"frmIar_CalcAnvAnuTip", "frmIar_CalcAnvDiaTip", "frmIar_CalcFugAnuTip"}
+            Abrir(strForma)
+            Dim cmbTip As ComboBox = CType(Miembro(frmPantalla, "cmbTip"), ComboBox)
+            Dim Tipos = Function() CType(CType(Miembro(frmPantalla, "grdCdx"), DataGrid).DataSource, DataView).ToTable(True, "aTip").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("aTip")))
+            Assert.Equal({"0"}, Tipos())
+            cmbTip.SelectedIndex = 1
+            CType(Miembro(frmPantalla, "NuevoToolStripButton"), ToolStripButton).PerformClick()
+            Esperar()
+            Assert.Equal({CStr(cmbTip.SelectedIndex)}, Tipos())
+        Next
+        Assert.Empty(Mensajes)
+    End Sub
+
+    ''' <summary>
+    ''' Venta por localización, the first time: the transfer folder lacks SNC_Export.exe, and the
+    ''' screen copies it from the installation in Program Files.
+    ''' </summary>
+    <Fact>
+    Public Sub R2_Venta_por_localizacion_copia_la_utileria_que_falta()
+        Dim strPF As String = Mid(CurDir(), 1, 2) & "/ProgramFiles"
+        Dim strInterfase As String = strPF & "/Software Ejemplo/interfase Pdv"
+        Dim bolPF As Boolean = Not Directory.Exists(strPF)
+        Environment.SetEnvironmentVariable("programfiles", strPF)
+        Directory.CreateDirectory(strInterfase)
+        File.WriteAllText(strInterfase & "/SNC_Export.exe", "utileria")
+        File.Delete(Path.Combine(strTrfIar, "SNC_Export.exe"))
+        Try
+            Abrir("frmIar_CalcVtaLoc")
+            Assert.Equal("utileria", File.ReadAllText(Path.Combine(strTrfIar, "SNC_Export.exe")))
+            Assert.Empty(Mensajes)
+        Finally
+            Directory.Delete(If(bolPF, strPF, strPF & "/Software Ejemplo"), True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A double-click on a row of Venta por almacén hands back its plu and closes the screen; so do
+    ''' the screens whose view has no terminal.
+    ''' </summary>
     <Fact>
     Public Sub Doble_clic_en_venta_por_almacen_devuelve_el_plu()
-        Abrir("frmIar_CalcVtaAlm")
-        modClavePlu = ""
-        Dim grdCdx As DataGrid = CType(Miembro(frmPantalla, "grdCdx"), DataGrid)
-        grdCdx.CurrentRowIndex = 0
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grdCdx, {EventArgs.Empty})
-        Esperar()
-        Assert.Equal("10001", modClavePlu)
-        Assert.False(frmPantalla.Visible)
+        For Each strForma As String In {"frmIar_CalcVtaAlm", "frmIar_CalcVtaLoc", "frmIar_CalcAnvAnuTip", "frmIar_CalcAnvDiaTip"}
+            Abrir(strForma)
+            modClavePlu = ""
+            Dim grdCdx As DataGrid = CType(Miembro(frmPantalla, "grdCdx"), DataGrid)
+            grdCdx.CurrentRowIndex = 0
+            GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grdCdx, {EventArgs.Empty})
+            Esperar()
+            If strForma = "frmIar_CalcVtaAlm" Then Assert.Equal("10001", modClavePlu)
+            Assert.NotEqual("", modClavePlu)
+            Assert.False(frmPantalla.Visible)
+        Next
         Assert.Empty(Mensajes)
     End Sub
 

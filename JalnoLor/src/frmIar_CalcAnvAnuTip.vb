@@ -183,8 +183,8 @@ Public Class frmIar_CalcAnvAnuTip
         Leer_LocAsignada()
         strCdx = "SELECT * FROM vwAnvAnuTip ORDER BY aMes, aTip"
         Exhibe_Cdx()
-        ' Setting txtSuc.Text raises TextChanged, which refilters the grid. A three-character
-        ' value also looks up the branch.
+        ' Setting txtSuc.Text raises TextChanged when the text changes, and a three-character value
+        ' looks up the branch. Procesa_grid then filters the fresh view by both boxes.
         If Mid(modVecFac, 89, 1) = "1" Then
             fraSuc.Visible = True
             txtSuc.Text = modNumLoc
@@ -192,6 +192,7 @@ Public Class frmIar_CalcAnvAnuTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Procesa_grid()
         Dim claResizeForm As New claseResizeForm
         claResizeForm.ResizeForm(Me, mWidht, mHeight)
         mGrd = grdCdx
@@ -302,10 +303,11 @@ Public Class frmIar_CalcAnvAnuTip
     End Sub
 
     ''' <summary>
-    ''' The row's POS and PLU keys are handed back through module variables before the form closes.
+    ''' The row's PLU key, and its POS key where the view has one, are handed back through module
+    ''' variables before the form closes.
     ''' </summary>
     Private Sub Asigna_campos()
-        modClavePos = davCdx(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
+        If davCdx.Table.Columns.Contains("aPos") Then modClavePos = davCdx(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
         modClavePlu = davCdx(grdCdx.CurrentRowIndex)("aPlu").ToString.Trim
     End Sub
 
@@ -567,7 +569,7 @@ Public Class frmIar_CalcAnvAnuTip
         cnnBDOpeCdxPru.ConnectionString = modstrcnnBDOpe : cnnBDOpeCdxPru.Open()
         For intI = 0 To davCdx.Count - 1
             Try
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx(intI).Row
                 ' The recipe key is "5" followed by the PLU, so aPlu "01234" gives "501234".
                 strClaveRec = "5" & dr1("aPlu")
                 decCan = dr1("aCan")
@@ -794,11 +796,12 @@ Public Class frmIar_CalcAnvAnuTip
     End Sub
 
     ''' <summary>
-    ''' The order matters. All of OpeVta is deleted first, then the file is counted and its date
-    ''' read, then every line is parsed and accumulated. The recalculation replaces all stored
-    ''' sales, whatever filters are on screen.
+    ''' The order matters. With the sales file there, all of OpeVta is deleted first, then the file
+    ''' is counted and its date read, then every line is parsed and accumulated. The recalculation
+    ''' replaces all stored sales, whatever filters are on screen.
     ''' </summary>
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         Borrar_Ventas()
         Calcular_registrosOrder1()
         ' ChDir changes the process's current directory for the rest of the session.
@@ -1173,6 +1176,7 @@ Public Class frmIar_CalcAnvAnuTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Procesa_grid()
         cmbTip.Focus()
         Cursor.Current = Cursors.Default
     End Sub
@@ -1192,6 +1196,7 @@ Public Class frmIar_CalcAnvAnuTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
         Calcular_CostoDeVenta()
         Exhibe_totales()
     End Sub

@@ -1420,6 +1420,7 @@ Public Class frmIar_CalcAnvDiaAlm
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
         Calcular_CostoDeVenta()
         Exhibe_totales()
     End Sub

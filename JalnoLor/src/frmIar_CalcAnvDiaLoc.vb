@@ -941,7 +941,7 @@ Public Class frmIar_CalcAnvDiaLoc
         cnnBDOpeCdxPru.Open()
         For intI = 0 To davCdx.Count - 1
             Try
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx(intI).Row
 
                 ' The recipe key is "5" followed by the item code, for example aPlu "12345" gives
                 ' "512345". The same key selects the ingredients in vwCdx.
@@ -1913,6 +1913,7 @@ Public Class frmIar_CalcAnvDiaLoc
             txtSuc.Text = ""
 
         End If
+        Ejecuta_Proceso()
         ' This runs after vwAnvLoc is reloaded, because it costs the freshly loaded rows. It
         ' overwrites aCto, aDif and aPor in the in-memory table only, and nothing here writes them
         ' back. Exhibe_totales then recomputes the footer from the new costs.

@@ -375,6 +375,7 @@ Public Class frmIar_CalcAnvDiaTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Procesa_grid()
         Dim resize As New claseResizeForm
         resize.ResizeForm(Me, mWidht, mHeight)
         mGrd = grdCdx
@@ -516,7 +517,7 @@ Public Class frmIar_CalcAnvDiaTip
     ''' The caller reads these module variables after this form closes.
     ''' </summary>
     Private Sub Asigna_campos()
-        modClavePos = davCdx.Item(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
+        If davCdx.Table.Columns.Contains("aPos") Then modClavePos = davCdx.Item(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
         modClavePlu = davCdx.Item(grdCdx.CurrentRowIndex)("aPlu").ToString.Trim
     End Sub
 
@@ -798,8 +799,8 @@ Public Class frmIar_CalcAnvDiaTip
     End Sub
 
     ''' <summary>
-    ''' Fills aCto, aDif and aPor of the loaded rows from recipe cost. The results live only in the
-    ''' in-memory table, and Exhibe_Cdx replaces them with the view's values. Leer_Rec and
+    ''' Fills aCto, aDif and aPor of the rows the view shows from recipe cost. The results live only
+    ''' in the in-memory table, and Exhibe_Cdx replaces them with the view's values. Leer_Rec and
     ''' Calcular_CostoUnitarioReceta expect the two connections opened here.
     ''' </summary>
     Private Sub Calcular_CostoDeVenta()
@@ -810,7 +811,7 @@ Public Class frmIar_CalcAnvDiaTip
 
         For intI = 0 To davCdx.Count - 1
             Try
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx(intI).Row
                 ' The recipe key is "5" followed by the PLU, so PLU "01234" looks up "501234".
                 strClaveRec = "5" & dr1("aPlu")
                 decCan = dr1("aCan")
@@ -1074,6 +1075,7 @@ Public Class frmIar_CalcAnvDiaTip
     ''' Actualiza_datosOpe opens and closes that same connection.
     ''' </summary>
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         'borrar la tabla de ventas
         Borrar_Ventas()
         'obtener la fecha de venta
@@ -1567,6 +1569,7 @@ Public Class frmIar_CalcAnvDiaTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Procesa_grid()
         cmbTip.Focus()
         Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
@@ -1586,6 +1589,7 @@ Public Class frmIar_CalcAnvDiaTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
         Calcular_CostoDeVenta()
         Exhibe_totales()
     End Sub

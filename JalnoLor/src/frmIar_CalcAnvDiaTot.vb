@@ -1669,6 +1669,7 @@ Public Class frmIar_CalcAnvDiaTot
             txtSuc.Enabled = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
 
         ' Recipe costs are worked out on the freshly loaded rows and written into the in-memory
         ' table. Exhibe_totales then adds up those new costs.

@@ -425,8 +425,8 @@ Public Class frmIar_CalcFugAnuTip
         Leer_FechaVta2()
         Cargar_CmbTip()
         ' Selecting index 0 raises SelectedIndexChanged, which sets a filter on the current
-        ' davCdx. Exhibe_Cdx then replaces davCdx with a fresh view. A filter is applied again
-        ' only if the txtSuc assignment below changes the text.
+        ' davCdx. Exhibe_Cdx then replaces davCdx with a fresh view, which Procesa_grid filters
+        ' again after the txtSuc assignment below.
         Inicializar_filtros()
         grdCdx.CaptionText = "ANALISIS  DE  LA  FUGA  ANUAL  POR  LOCALIZACION"
         lblFecVta.Text = datFecVta.ToShortDateString()
@@ -443,6 +443,7 @@ Public Class frmIar_CalcFugAnuTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Procesa_grid()
         Dim frmResizeForm As New claseResizeForm
         frmResizeForm.ResizeForm(Me, mWidht, mHeight)
         mGrd = grdCdx
@@ -1018,8 +1019,8 @@ Public Class frmIar_CalcFugAnuTip
     End Sub
 
     ''' <summary>
-    ''' Replaces aCto, aDif and aPor of each loaded row with a recipe-based cost. The recipe key is
-    ''' "5" followed by aPlu. cnnBDOpeRec and cnnBDOpeCdxPru are opened here and kept open for the
+    ''' Replaces aCto, aDif and aPor of each row the view shows with a recipe-based cost. The recipe
+    ''' key is "5" followed by aPlu. cnnBDOpeRec and cnnBDOpeCdxPru are opened here and kept open for the
     ''' loop because Leer_Rec and Calcular_CostoUnitarioReceta use them without opening them. This
     ''' runs after Exhibe_Cdx, so the leakage columns already in the rows were worked out from the
     ''' aCto that came from the view.
@@ -1031,7 +1032,7 @@ Public Class frmIar_CalcFugAnuTip
         cnnBDOpeCdxPru.Open()
         For intI = 0 To davCdx.Count - 1
             Try
-                dr1 = dasCdx.Tables("tabCdx").Rows(intI)
+                dr1 = davCdx(intI).Row
                 strClaveRec = "5" & dr1("aPlu")
                 decCan = dr1("aCan")
                 decVta = dr1("aImp")
@@ -1285,6 +1286,7 @@ Public Class frmIar_CalcFugAnuTip
     ''' them without opening them.
     ''' </summary>
     Private Sub Calcular_Ventas()
+        If Not System.IO.File.Exists(strPathOrder & "\" & strOrder1) Then Exit Sub
         Borrar_Ventas()
         Calcular_registrosOrder1()
         ChDir(strPathOrder)
@@ -1833,6 +1835,7 @@ Public Class frmIar_CalcFugAnuTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Procesa_grid()
         cmbTip.Focus()
         Cursor.Current = Cursors.Default
     End Sub
@@ -1852,6 +1855,7 @@ Public Class frmIar_CalcFugAnuTip
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
         Calcular_CostoDeVenta()
         Exhibe_totales()
     End Sub

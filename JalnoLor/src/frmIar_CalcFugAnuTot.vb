@@ -1630,6 +1630,7 @@ Public Class frmIar_CalcFugAnuTot
             fraSuc.Visible = False
             txtSuc.Text = ""
         End If
+        Ejecuta_Proceso()
 
         ' Runs after Exhibe_Cdx. The recipe cost therefore reaches the grid columns and the totals
         ' below, but not the leak figures already computed.

@@ -580,12 +580,12 @@ Public Class frmIar_CalcVtaLoc
 
     End Sub
     ''' <summary>
-    ''' The chosen row's terminal and PLU are passed back through module fields before the
-    ''' double-click closes the form.
+    ''' The chosen row's PLU, and its terminal where the view has one, are passed back through
+    ''' module fields before the double-click closes the form.
     ''' </summary>
     Private Sub Asigna_campos()
 
-        modClavePos = davCdx(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
+        If davCdx.Table.Columns.Contains("aPos") Then modClavePos = davCdx(grdCdx.CurrentRowIndex)("aPos").ToString.Trim
         modClavePlu = davCdx(grdCdx.CurrentRowIndex)("aPlu").ToString.Trim
 
     End Sub
@@ -1003,6 +1003,12 @@ Public Class frmIar_CalcVtaLoc
     ''' </summary>
     Private Sub Validar_CarpetaTrfIar()
 
+        strPF = System.Environment.GetEnvironmentVariable("processor_architecture")
+        If strPF = "AMD64" Then
+            strPF = System.Environment.GetEnvironmentVariable("programfiles(x86)")
+        Else
+            strPF = System.Environment.GetEnvironmentVariable("programfiles")
+        End If
         If System.IO.Directory.Exists(strPathOrder) = False Then
             System.IO.Directory.CreateDirectory(strPathOrder)
         End If
