@@ -799,8 +799,8 @@ Public Class frmIar_CalcAnvDiaTip
     End Sub
 
     ''' <summary>
-    ''' Fills aCto, aDif and aPor of the rows the view shows from recipe cost. The results live only
-    ''' in the in-memory table, and Exhibe_Cdx replaces them with the view's values. Leer_Rec and
+    ''' Fills aCto, aDif and aPor of the shown rows from recipe cost. The results live only in the
+    ''' in-memory table, and Exhibe_Cdx replaces them with the view's values. Leer_Rec and
     ''' Calcular_CostoUnitarioReceta expect the two connections opened here.
     ''' </summary>
     Private Sub Calcular_CostoDeVenta()

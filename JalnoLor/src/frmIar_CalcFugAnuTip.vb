@@ -1019,8 +1019,8 @@ Public Class frmIar_CalcFugAnuTip
     End Sub
 
     ''' <summary>
-    ''' Replaces aCto, aDif and aPor of each row the view shows with a recipe-based cost. The recipe
-    ''' key is "5" followed by aPlu. cnnBDOpeRec and cnnBDOpeCdxPru are opened here and kept open for the
+    ''' Replaces aCto, aDif and aPor of each shown row with a recipe-based cost. The recipe key is
+    ''' "5" followed by aPlu. cnnBDOpeRec and cnnBDOpeCdxPru are opened here and kept open for the
     ''' loop because Leer_Rec and Calcular_CostoUnitarioReceta use them without opening them. This
     ''' runs after Exhibe_Cdx, so the leakage columns already in the rows were worked out from the
     ''' aCto that came from the view.
